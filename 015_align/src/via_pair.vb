@@ -1,0 +1,7 @@
+''' <summary>
+''' Either via stays Nothing until assigned.
+''' </summary>
+Public Class via_pair
+    Public Property via1 As MGCPCB.Via
+    Public Property via2 As MGCPCB.Via
+End Class

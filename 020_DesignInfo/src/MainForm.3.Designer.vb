@@ -1,0 +1,51 @@
+Partial Class MainForm
+	Inherits System.Windows.Forms.Form
+
+	Private WithEvents lbl_get_label_images As System.Windows.Forms.Label
+	Private WithEvents cmd_sync_variants As System.Windows.Forms.Button
+	Public WithEvents lbl_sync_variants As System.Windows.Forms.Label
+	Private WithEvents lbl_status As System.Windows.Forms.Label
+	Private WithEvents lbl_status_label As System.Windows.Forms.Label
+	Public WithEvents dgv_variants As System.Windows.Forms.DataGridView
+	Private WithEvents lbl_net_colors As System.Windows.Forms.Label
+	Private WithEvents cmd_net_colors As System.Windows.Forms.Button
+	Public WithEvents lbl_new_variant As System.Windows.Forms.Label
+	Public WithEvents lbl_delete_variant As System.Windows.Forms.Label
+	Public WithEvents cmd_clear As System.Windows.Forms.Button
+	Public WithEvents tooltip As System.Windows.Forms.ToolTip
+	Public WithEvents cmd_delete_variant As System.Windows.Forms.Button
+	Public WithEvents lbl_variants As System.Windows.Forms.Label
+	Public WithEvents cmd_new_variant As System.Windows.Forms.Button
+	Private WithEvents cmd_copy_schemes As System.Windows.Forms.Button
+	Private WithEvents lbl_copy_schemes As System.Windows.Forms.Label
+	Public WithEvents reason_for_change As System.Windows.Forms.TextBox
+	Private WithEvents lbl_reason_for_change As System.Windows.Forms.Label
+	Private WithEvents lbl_complete_coversheet As System.Windows.Forms.Label
+	Private WithEvents cmd_complete_coversheet As System.Windows.Forms.Button
+	Private WithEvents lbl_open_a_file As System.Windows.Forms.Label
+	Public WithEvents rb_ear As System.Windows.Forms.RadioButton
+	Public WithEvents rb_itar As System.Windows.Forms.RadioButton
+	Private WithEvents cmd_open_a_file As System.Windows.Forms.Button
+	Private WithEvents project_num As System.Windows.Forms.TextBox
+	Private WithEvents change_num As System.Windows.Forms.TextBox
+	Private WithEvents network_num As System.Windows.Forms.TextBox
+	Private WithEvents activity As System.Windows.Forms.TextBox
+	Private WithEvents description As System.Windows.Forms.TextBox
+	Public WithEvents pcb_pn As System.Windows.Forms.TextBox
+	Public WithEvents mechanical_designer As System.Windows.Forms.TextBox
+	Public WithEvents pcb_pn_rev As System.Windows.Forms.TextBox
+	Public WithEvents pcb_fab_drawing_rev As System.Windows.Forms.TextBox
+	Public WithEvents design_files_zip_rev As System.Windows.Forms.TextBox
+	Public WithEvents engineer As System.Windows.Forms.TextBox
+	Public WithEvents coordinator As System.Windows.Forms.TextBox
+	Public WithEvents program_manager As System.Windows.Forms.TextBox
+	Public WithEvents pcb_designer As System.Windows.Forms.TextBox
+	Public WithEvents design_files_zip As System.Windows.Forms.TextBox
+	Public WithEvents pcb_fab_drawing As System.Windows.Forms.TextBox
+	Public WithEvents dlg_open As System.Windows.Forms.OpenFileDialog
+	Private WithEvents cmd_save_data As System.Windows.Forms.Button
+	Public WithEvents dlg_save As System.Windows.Forms.SaveFileDialog
+	Private WithEvents grp_design_packet As System.Windows.Forms.GroupBox
+	Private WithEvents grp_engineering As System.Windows.Forms.GroupBox
+	Public WithEvents lbl_mechanical_engineer As System.Windows.Forms.Label
+End Class
