@@ -69,7 +69,7 @@ Partial Public Class MainForm
 		mode=3
 	End Sub
 	
-	Sub CheckBox1CheckedChanged(sender As Object, e As EventArgs)
+	Sub CheckBox1CheckedChanged(sender As Object, e As EventArgs) Handles checkBox1.CheckedChanged
 		If checkBox1.Checked= True Then
 			Me.TopMost=True
 		Else
