@@ -1,8 +1,7 @@
-' Stand-in for the PCB CAD program's application object (ProgIDs MGCPCB.ExpeditionPCBApplication and
-' MGCPCB.Application). The CAD program itself is not rebuilt: started, it holds one open, empty,
-' in-memory design as ActiveDocument.
+' Stand-in for the PCB CAD program's application object (ProgID MGCPCB.Application; the subclass
+' ExpeditionPCBApplication answers MGCPCB.ExpeditionPCBApplication). The CAD program itself is not
+' rebuilt: started, it holds one open, empty, in-memory design as ActiveDocument.
 Namespace MGCPCB
-    <System.Runtime.InteropServices.ProgId("MGCPCB.ExpeditionPCBApplication")>
     Public Class Application
         Public Property ActiveDocument As Document
         Public Property Gui As Gui
