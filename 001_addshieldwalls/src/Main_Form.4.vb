@@ -20,7 +20,7 @@ Partial Public Class Main_Form
                 Select Case mod_public_items.shield_side
                     Case 0 'Solder mask is on the Top side
                         For Each mask_eng_shape As MASKENGINEAUTOMATIONCONTROLLERLib.Shape In mask.Shapes
-                            Dim shape_items As Object = mask_eng_shape.Unit(EMaskEngineUnit.emeUnitCurrent)
+                            Dim shape_items As Object = mask_eng_shape.PointsArray(EMaskEngineUnit.emeUnitCurrent)
                             ' Points arrive as a 2D array with X in row 0 and Y in row 1, so the
                             ' count is the upper bound of dimension 2 plus one. A bound of 4 gives
                             ' 5 points.
@@ -35,7 +35,7 @@ Partial Public Class Main_Form
                         ' Cutouts go into fab_gfx, which holds the last solid placed, so this pass
                         ' must run after all solids exist.
                         For Each mask_eng_shape As MASKENGINEAUTOMATIONCONTROLLERLib.Shape In mask.Shapes
-                            Dim shape_items As Object = mask_eng_shape.Unit(EMaskEngineUnit.emeUnitCurrent)
+                            Dim shape_items As Object = mask_eng_shape.PointsArray(EMaskEngineUnit.emeUnitCurrent)
                             If mask_eng_shape.Solid = False Then
                                 fab_gfx.Geometry.PutCutout(shape_items)
                             End If
@@ -43,7 +43,7 @@ Partial Public Class Main_Form
 
                     Case 1 'Solder mask is on the Bottom side
                         For Each mask_eng_shape As MASKENGINEAUTOMATIONCONTROLLERLib.Shape In mask.Shapes
-                            Dim shape_items As Object = mask_eng_shape.Unit(EMaskEngineUnit.emeUnitCurrent)
+                            Dim shape_items As Object = mask_eng_shape.PointsArray(EMaskEngineUnit.emeUnitCurrent)
                             Dim num_points As Integer = UBound(shape_items, 2) + 1
                             If mask_eng_shape.Solid Then
                                 fab_gfx = .PutFabricationLayerGfx(EPcbFabricationType.epcbFabSoldermask, EPcbSide.epcbSideBottom, 0, num_points, shape_items)
@@ -52,7 +52,7 @@ Partial Public Class Main_Form
                         Next
 
                         For Each mask_eng_shape As MASKENGINEAUTOMATIONCONTROLLERLib.Shape In mask.Shapes
-                            Dim shape_items As Object = mask_eng_shape.Unit(EMaskEngineUnit.emeUnitCurrent)
+                            Dim shape_items As Object = mask_eng_shape.PointsArray(EMaskEngineUnit.emeUnitCurrent)
                             ' A failed cutout is reported, then the loop goes on to the next
                             ' shape.
                             Try

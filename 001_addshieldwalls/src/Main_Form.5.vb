@@ -40,7 +40,7 @@ Partial Public Class Main_Form
             If doc.TransactionStart(EPcbDRCMode.epcbDRCModeNone) = True Then
                 For Each shape In walls.Shapes
                     If shape.Solid = True Then
-                        points = shape.Point(EMaskEngineUnit.emeUnitCurrent)
+                        points = shape.PointsArray(EMaskEngineUnit.emeUnitCurrent)
                         ' The point array holds one point per column, so the count is the upper
                         ' bound of dimension 2 plus one. Columns 0 to 4 give 5 points.
                         numpoints = UBound(points, 2) + 1
@@ -49,7 +49,7 @@ Partial Public Class Main_Form
                         ' do cutouts now
                         For Each cutout_shape In walls.Shapes
                             If cutout_shape.Solid = False Then
-                                userlayergfx.Geometry.PutCutout(cutout_shape.Point(EMaskEngineUnit.emeUnitCurrent))
+                                userlayergfx.Geometry.PutCutout(cutout_shape.PointsArray(EMaskEngineUnit.emeUnitCurrent))
                             End If
                         Next cutout_shape
                         ' delete_shield_objects finds objects by this property name alone. The
@@ -104,7 +104,7 @@ Partial Public Class Main_Form
                     Next pr
                     pb_status.PerformStep()
                     ' DoEvents lets the label and progress bar repaint during a long loop.
-                    Application.DoEvents()
+                    System.Windows.Forms.Application.DoEvents()
                     i += 1
                 Next fabricationlayergfx
                 ' The bar is reset so the next object kind starts from zero.
@@ -132,7 +132,7 @@ Partial Public Class Main_Form
                         End If
                     Next pr
                     pb_status.PerformStep()
-                    Application.DoEvents()
+                    System.Windows.Forms.Application.DoEvents()
                     i += 1
                 Next conductivearea
                 pb_status.Value = 0
@@ -162,7 +162,7 @@ Partial Public Class Main_Form
                             End If
                         Next pr
                         pb_status.PerformStep()
-                        Application.DoEvents()
+                        System.Windows.Forms.Application.DoEvents()
                         i += 1
                     Next userlayergfx
                     pb_status.Value = 0
@@ -189,7 +189,7 @@ Partial Public Class Main_Form
                         End If
                     Next pr
                     pb_status.PerformStep()
-                    Application.DoEvents()
+                    System.Windows.Forms.Application.DoEvents()
                     i += 1
                 Next placementobstruct
                 pb_status.Value = 0
@@ -220,7 +220,7 @@ Partial Public Class Main_Form
         ' get tested.
         For Each ug In ugs
             g = ug.Geometry ' right, so starting with g as geometry from the userlayergfx
-            p = g.Point(EPcbUnit.epcbUnitCurrent)
+            p = g.PointsArray(EPcbUnit.epcbUnitCurrent)
             ' right, so at this point we have checked the userlayergfx, and grabbed it's geometry
 
             If p(2, 1) = 0 Then
@@ -304,7 +304,7 @@ Partial Public Class Main_Form
             p = Nothing
 
             g = ug.Geometry ' right, so starting with g as geometry from the userlayergfx
-            p = g.Point(EPcbUnit.epcbUnitCurrent)
+            p = g.PointsArray(EPcbUnit.epcbUnitCurrent)
             ' right, so at this point we have checked the userlayergfx, and grabbed it's geometry
 
             If Not p(2, 1) = 0 Then
@@ -408,7 +408,7 @@ Partial Public Class Main_Form
             p = Nothing
 
             g = ug.Geometry ' right, so starting with g as geometry from the userlayergfx
-            p = g.Point(EPcbUnit.epcbUnitCurrent)
+            p = g.PointsArray(EPcbUnit.epcbUnitCurrent)
             ' right, so at this point we have checked the userlayergfx, and grabbed it's geometry
 
             If p(2, 1) = 0 Then

@@ -35,7 +35,7 @@ Partial Public Class Main_Form
 #End Region  ' Windows Form Designer generated code
 
 #Region "     Events and main initialization routines"
-	Public Sub Txt_wall_bend_radiusTextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+	Public Sub Txt_wall_bend_radiusTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Txt_wall_bend_radius.TextChanged
 		' A lone "." or an empty box is allowed while typing. The setting keeps its previous value
 		' until the text is numeric.
 		If txt_wall_bend_radius.Text = "." Then
@@ -52,12 +52,12 @@ Partial Public Class Main_Form
 		End If
 	End Sub
 
-	Public Sub Cmd_remove_gatesClick(ByVal sender As Object, ByVal e As System.EventArgs)
+	Public Sub Cmd_remove_gatesClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Cmd_remove_gates.Click
 		remove_gates()
 	End Sub
 
 
-	Public Sub Txt_gate_openingTextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+	Public Sub Txt_gate_openingTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Txt_gate_opening.TextChanged
 		If txt_gate_opening.Text = "." Then
 			Exit Sub
 		End If
@@ -72,7 +72,7 @@ Partial Public Class Main_Form
 	End Sub
 
 
-	Private Sub txt_wall_thickness_ext_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+	Private Sub txt_wall_thickness_ext_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt_wall_thickness_ext.TextChanged
 		If txt_wall_thickness_ext.Text = "." Then
 			Exit Sub
 		End If
@@ -86,7 +86,7 @@ Partial Public Class Main_Form
 		End If
 
 	End Sub
-	Public Sub Txt_wall_thicknessTextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+	Public Sub Txt_wall_thicknessTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Txt_wall_thickness.TextChanged
 		If txt_wall_thickness.Text = "." Then
 			Exit Sub
 		End If
@@ -101,7 +101,7 @@ Partial Public Class Main_Form
 	End Sub
 
 
-	Public Sub Txt_smoothing_factorTextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+	Public Sub Txt_smoothing_factorTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Txt_smoothing_factor.TextChanged
 		' Unlike most fields, a lone "." is cleared here instead of being allowed while typing.
 		If txt_smoothing_factor.Text = "." Then
 			txt_smoothing_factor.Text = ""
@@ -117,7 +117,7 @@ Partial Public Class Main_Form
 
 	End Sub
 
-	Public Sub txt_mousehole_clearanceTextChanged(sender As Object, e As EventArgs)
+	Public Sub txt_mousehole_clearanceTextChanged(sender As Object, e As EventArgs) Handles txt_mousehole_clearance.TextChanged
 		' A lone "." is cleared here instead of being allowed while typing.
 		If txt_mousehole_clearance.Text = "." Then
 			txt_mousehole_clearance.Text = ""
@@ -133,7 +133,7 @@ Partial Public Class Main_Form
 	End Sub
 
 
-	Public Sub Txt_overall_gate_lengthTextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+	Public Sub Txt_overall_gate_lengthTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Txt_overall_gate_length.TextChanged
 		If txt_overall_gate_length.Text = "." Then
 			Exit Sub
 		End If
@@ -147,7 +147,7 @@ Partial Public Class Main_Form
 		End If
 	End Sub
 
-	Public Sub Txt_route_border_offsetTextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+	Public Sub Txt_route_border_offsetTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Txt_route_border_offset.TextChanged
 		If txt_route_border_offset.Text = "." Then
 			Exit Sub
 		End If
@@ -163,7 +163,7 @@ Partial Public Class Main_Form
 
 	End Sub
 
-	Public Sub Txt_wall_cutout_clearanceTextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+	Public Sub Txt_wall_cutout_clearanceTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Txt_wall_cutout_clearance.TextChanged
 		If txt_wall_cutout_clearance.Text = "." Then
 			Exit Sub
 		End If
@@ -178,7 +178,7 @@ Partial Public Class Main_Form
 
 	End Sub
 
-	Public Sub Txt_cutout_to_route_clearanceTextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+	Public Sub Txt_cutout_to_route_clearanceTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Txt_cutout_to_route_clearance.TextChanged
 		If txt_cutout_to_route_clearance.Text = "." Then
 			Exit Sub
 		End If
@@ -192,7 +192,7 @@ Partial Public Class Main_Form
 		End If
 	End Sub
 
-	Public Sub Txt_cutout_to_sm_clearanceTextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+	Public Sub Txt_cutout_to_sm_clearanceTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Txt_cutout_to_sm_clearance.TextChanged
 		If txt_cutout_to_sm_clearance.Text = "." Then
 			Exit Sub
 		End If
@@ -206,7 +206,7 @@ Partial Public Class Main_Form
 		End If
 	End Sub
 
-	Public Sub Chk_sm_board_outineCheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+	Public Sub Chk_sm_board_outineCheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Chk_sm_board_outine.CheckedChanged
 		' bo_sm_clearance always mirrors the checkbox state.
 		If chk_sm_board_outine.Checked = True Then
 			bo_sm_clearance = True
@@ -215,19 +215,19 @@ Partial Public Class Main_Form
 		End If
 	End Sub
 
-	Public Sub Cmd_save_board_outlineClick(ByVal sender As Object, ByVal e As System.EventArgs)
+	Public Sub Cmd_save_board_outlineClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Cmd_save_board_outline.Click
 		save_board_outline()
 	End Sub
 
-	Public Sub Cmd_restore_board_outlineClick(ByVal sender As Object, ByVal e As System.EventArgs)
+	Public Sub Cmd_restore_board_outlineClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Cmd_restore_board_outline.Click
 		restore_board_outline()
 	End Sub
 
-	Private Sub rb_shields_go_through_CheckedChanged(sender As Object, e As EventArgs)
+	Private Sub rb_shields_go_through_CheckedChanged(sender As Object, e As EventArgs) Handles rb_shields_go_through.CheckedChanged
 		set_shield_mode()
 	End Sub
 
-	Private Sub rb_top_shield_CheckedChanged(sender As Object, e As EventArgs)
+	Private Sub rb_top_shield_CheckedChanged(sender As Object, e As EventArgs) Handles rb_top_shield.CheckedChanged
 		set_shield_side_mode()
 	End Sub
 
@@ -239,12 +239,12 @@ Partial Public Class Main_Form
 
 
 
-	Private Sub cmd_add_touch_shields_to_board_outline_Click(sender As Object, e As EventArgs)
+	Private Sub cmd_add_touch_shields_to_board_outline_Click(sender As Object, e As EventArgs) Handles cmd_add_touch_shields_to_board_outline.Click
 		' Saving is optional, and the walls are built whichever answer is given.
 		If MessageBox.Show(Me, "Do you want to save the PCB?", "Save?", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
 			lbl_status.Text = "Saving PCB . . ."
 			' Lets the label repaint before the save blocks the form.
-			Application.DoEvents()
+			System.Windows.Forms.Application.DoEvents()
 			doc.Save()
 		End If
 
@@ -321,7 +321,7 @@ Partial Public Class Main_Form
 
 		For Each mtg_hole In mtg_holes
 
-			x = mtg_hole(EPcbUnit.epcbUnitCurrent)
+			x = mtg_hole.PositionX(EPcbUnit.epcbUnitCurrent)
 			y = mtg_hole.PositionY(EPcbUnit.epcbUnitCurrent)
 
 			'' We want to oversize all holes, both racked and unracked
@@ -374,7 +374,7 @@ Partial Public Class Main_Form
 
 
 		lbl_status.Text = "Clearing conductive areas"
-		Application.DoEvents()
+		System.Windows.Forms.Application.DoEvents()
 		' DRC is off while cutting. If the transaction does not start, the conductive areas are
 		' left as they are, but the wall artwork below is still cut.
 		If doc.TransactionStart(EPcbDRCMode.epcbDRCModeNone) = True Then
@@ -416,9 +416,9 @@ Partial Public Class Main_Form
 		''  now clean up all the actual wall artwork so that plots of these layers show the clearance gaps
 
 		lbl_status.Text = "Clearing Actual Wall Shapes"
-		Application.DoEvents()
+		System.Windows.Forms.Application.DoEvents()
 
-		ug = doc.UserLayerGfxs(EPcbSelectionType.epcbSelectAll, "GALROZA_RF_WALLS", False)
+		ug = doc.UserLayerGfxs(EPcbSelectionType.epcbSelectAll, rf_walls_output_userlayer, False)
 
 		' Every wall graphic is cut by every clearance shape, so the work grows as graphics times
 		' shapes.
@@ -429,7 +429,7 @@ Partial Public Class Main_Form
 			Next mskshp
 		Next
 
-		ug = doc.UserLayerGfxs(EPcbSelectionType.epcbSelectAll, "GALROZA_RF_WALLS_2", False)
+		ug = doc.UserLayerGfxs(EPcbSelectionType.epcbSelectAll, rf_walls_output_userlayer & "_2", False)
 
 		For Each ug_gfx In ug
 			For Each mskshp In mask_engine_smclear.Shapes
@@ -439,7 +439,7 @@ Partial Public Class Main_Form
 		Next
 
 		lbl_status.Text = "Done clearing conductive areas"
-		Application.DoEvents()
+		System.Windows.Forms.Application.DoEvents()
 
 		mask_engine_1 = Nothing
 		mskeng = Nothing

@@ -74,7 +74,7 @@ Partial Public Class Main_Form
         usr_lay_gfxs2 = doc.UserLayerGfxs(EPcbSelectionType.epcbSelectAll, cbo_rf_walls_clear_userlayer_1.Text, False)
 
         'If this is the first iteration of the shield wall program, then there won't
-        'be a user layer with the wall geometry on the "ARX_RF_WALLS" user layer.  That is needed as the source geometry for the clearance areas.
+        'be a user layer with the wall geometry on the rf_walls_output_userlayer user layer.  That is needed as the source geometry for the clearance areas.
 
         mask1.Clear()
 
@@ -105,7 +105,7 @@ Partial Public Class Main_Form
                         'Add each poly on the wire to the cutout array
                         For Each usr_lay_gfx In usr_lay_gfxs
                             plane_geometry = usr_lay_gfx.Geometry
-                            pts = plane_geometry.Item(EPcbUnit.epcbUnitCurrent)
+                            pts = plane_geometry.PointsArray(EPcbUnit.epcbUnitCurrent)
 
                             ' PutCutout runs before the mask add. If it throws, the shape is left
                             ' out of the mask as well, and the empty Catch moves on to the next
@@ -122,7 +122,7 @@ Partial Public Class Main_Form
 
                         For Each usr_lay_gfx In usr_lay_gfxs2
                             plane_geometry = usr_lay_gfx.Geometry
-                            pts = plane_geometry.Item(EPcbUnit.epcbUnitCurrent)
+                            pts = plane_geometry.PointsArray(EPcbUnit.epcbUnitCurrent)
 
                             Try
                                 plane.Geometry.PutCutout(pts)
@@ -160,7 +160,7 @@ Partial Public Class Main_Form
                         'Add each poly on the wire to the cutout array
                         For Each usr_lay_gfx In usr_lay_gfxs
                             plane_geometry = usr_lay_gfx.Geometry
-                            pts = plane_geometry.Item(EPcbUnit.epcbUnitCurrent)
+                            pts = plane_geometry.PointsArray(EPcbUnit.epcbUnitCurrent)
 
                             Try
                                 fab_layer_gfx.Geometry.PutCutout(pts)
@@ -171,7 +171,7 @@ Partial Public Class Main_Form
 
                         For Each usr_lay_gfx In usr_lay_gfxs2
                             plane_geometry = usr_lay_gfx.Geometry
-                            pts = plane_geometry.Item(EPcbUnit.epcbUnitCurrent)
+                            pts = plane_geometry.PointsArray(EPcbUnit.epcbUnitCurrent)
 
                             Try
                                 fab_layer_gfx.Geometry.PutCutout(pts)
@@ -205,7 +205,7 @@ Partial Public Class Main_Form
                         'Add each poly on the wire to the cutout array
                         For Each usr_lay_gfx In usr_lay_gfxs
                             plane_geometry = usr_lay_gfx.Geometry
-                            pts = plane_geometry.Item(EPcbUnit.epcbUnitCurrent)
+                            pts = plane_geometry.PointsArray(EPcbUnit.epcbUnitCurrent)
 
                             Try
                                 place_ob.Geometry.PutCutout(pts)
@@ -216,7 +216,7 @@ Partial Public Class Main_Form
 
                         For Each usr_lay_gfx In usr_lay_gfxs2
                             plane_geometry = usr_lay_gfx.Geometry
-                            pts = plane_geometry.Item(EPcbUnit.epcbUnitCurrent)
+                            pts = plane_geometry.PointsArray(EPcbUnit.epcbUnitCurrent)
 
                             Try
                                 place_ob.Geometry.PutCutout(pts)
@@ -243,14 +243,14 @@ Partial Public Class Main_Form
         'Oversize the mask and add to the conductive areas as cutouts
         'Add mask to the user layer
 
-        rf_walls_usrlay_gfxs = doc.UserLayerGfxs(EPcbSelectionType.epcbSelectAll, "ARX_RF_WALLS", False)
-        ' Every graphic on the fixed ARX_RF_WALLS layer gets every grown shape cut from it. This
+        rf_walls_usrlay_gfxs = doc.UserLayerGfxs(EPcbSelectionType.epcbSelectAll, rf_walls_output_userlayer, False)
+        ' Every graphic on the RF walls output layer gets every grown shape cut from it. This
         ' runs after TransactionEnd, so these edits are outside that transaction. If the layer is
         ' empty, nothing is cut.
         For Each usr_lay_gfx In rf_walls_usrlay_gfxs
             'Create the inner area using the mask
             For Each aShape In mask1.Shapes
-                pts = aShape.Item(EMaskEngineUnit.emeUnitCurrent)
+                pts = aShape.PointsArray(EMaskEngineUnit.emeUnitCurrent)
                 usr_lay_gfx.Geometry.PutCutout(pts)
             Next
         Next
@@ -269,7 +269,7 @@ Partial Public Class Main_Form
         usr_lay_gfxs3 = doc.UserLayerGfxs(EPcbSelectionType.epcbSelectAll, cbo_rf_walls_clear_userlayer_2.Text, False)
 
         'If this is the first iteration of the shield wall program, then there won't
-        'be a user layer with the wall geometry on the "ARX_RF_WALLS" user layer.  That is needed as the source geometry for the clearance areas.
+        'be a user layer with the wall geometry on the rf_walls_output_userlayer user layer.  That is needed as the source geometry for the clearance areas.
 
         'Now add the bottom side conductive areas and fills with the SHIELDS property set
         If doc.TransactionStart(EPcbDRCMode.epcbDRCModeNone) = True Then
@@ -294,7 +294,7 @@ Partial Public Class Main_Form
                         'Add each poly on the wire to the cutout array
                         For Each usr_lay_gfx In usr_lay_gfxs
                             plane_geometry = usr_lay_gfx.Geometry
-                            pts = plane_geometry.Item(EPcbUnit.epcbUnitCurrent)
+                            pts = plane_geometry.PointsArray(EPcbUnit.epcbUnitCurrent)
 
                             Try
                                 plane.Geometry.PutCutout(pts)
@@ -308,7 +308,7 @@ Partial Public Class Main_Form
 
                         For Each usr_lay_gfx In usr_lay_gfxs3
                             plane_geometry = usr_lay_gfx.Geometry
-                            pts = plane_geometry.Item(EPcbUnit.epcbUnitCurrent)
+                            pts = plane_geometry.PointsArray(EPcbUnit.epcbUnitCurrent)
 
                             Try
                                 plane.Geometry.PutCutout(pts)
@@ -347,7 +347,7 @@ Partial Public Class Main_Form
                         'Add each poly on the wire to the cutout array
                         For Each usr_lay_gfx In usr_lay_gfxs
                             plane_geometry = usr_lay_gfx.Geometry
-                            pts = plane_geometry.Item(EPcbUnit.epcbUnitCurrent)
+                            pts = plane_geometry.PointsArray(EPcbUnit.epcbUnitCurrent)
 
                             Try
                                 fab_layer_gfx.Geometry.PutCutout(pts)
@@ -358,7 +358,7 @@ Partial Public Class Main_Form
 
                         For Each usr_lay_gfx In usr_lay_gfxs3
                             plane_geometry = usr_lay_gfx.Geometry
-                            pts = plane_geometry.Item(EPcbUnit.epcbUnitCurrent)
+                            pts = plane_geometry.PointsArray(EPcbUnit.epcbUnitCurrent)
 
                             Try
                                 fab_layer_gfx.Geometry.PutCutout(pts)
@@ -395,7 +395,7 @@ Partial Public Class Main_Form
                         'Add each poly on the wire to the cutout array
                         For Each usr_lay_gfx In usr_lay_gfxs
                             plane_geometry = usr_lay_gfx.Geometry
-                            pts = plane_geometry.Item(EPcbUnit.epcbUnitCurrent)
+                            pts = plane_geometry.PointsArray(EPcbUnit.epcbUnitCurrent)
 
                             Try
                                 place_ob2.Geometry.PutCutout(pts)
@@ -406,7 +406,7 @@ Partial Public Class Main_Form
 
                         For Each usr_lay_gfx In usr_lay_gfxs3
                             plane_geometry = usr_lay_gfx.Geometry
-                            pts = plane_geometry.Item(EPcbUnit.epcbUnitCurrent)
+                            pts = plane_geometry.PointsArray(EPcbUnit.epcbUnitCurrent)
 
                             Try
                                 place_ob2.Geometry.PutCutout(pts)
@@ -430,11 +430,11 @@ Partial Public Class Main_Form
         'Oversize the mask and add to the conductive areas as cutouts
         'Add mask to the user layer
 
-        rf_walls_usrlay_gfxs = doc.UserLayerGfxs(EPcbSelectionType.epcbSelectAll, "ARX_RF_WALLS_2", False)
+        rf_walls_usrlay_gfxs = doc.UserLayerGfxs(EPcbSelectionType.epcbSelectAll, rf_walls_output_userlayer & "_2", False)
         For Each usr_lay_gfx In rf_walls_usrlay_gfxs
             'Create the inner area using the mask
             For Each aShape In mask2.Shapes
-                pts = aShape.Item(EMaskEngineUnit.emeUnitCurrent)
+                pts = aShape.PointsArray(EMaskEngineUnit.emeUnitCurrent)
                 usr_lay_gfx.Geometry.PutCutout(pts)
             Next
         Next
@@ -448,7 +448,7 @@ Partial Public Class Main_Form
     End Sub
 
 
-    Private Sub t1_Tick(sender As Object, e As EventArgs)
+    Private Sub t1_Tick(sender As Object, e As EventArgs) Handles PollTimer.Tick
 
         Dim net_name As String
         Dim net_num As Integer
@@ -518,7 +518,7 @@ Partial Public Class Main_Form
 
     End Sub
 
-    Private Sub rb_shields_touch_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub rb_shields_touch_CheckedChanged(sender As Object, e As EventArgs) Handles rb_shields_touch.CheckedChanged
         set_shield_mode()
     End Sub
 

@@ -100,6 +100,10 @@ Partial Public Class Main_Form
     ''' </summary>
     Public nets_load_complete As Boolean
 
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
     ''' <summary>
     ''' Called with disposing True from Dispose() and with False from the finalizer. Managed
     ''' components are released only in the True case, because during finalization they may

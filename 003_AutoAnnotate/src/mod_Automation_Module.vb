@@ -37,7 +37,7 @@ Public Module mod_Automation_Module
     Public setup_path As String
     Public place_comps_config_path As String
     Public support_docs_path As String
-    Public log As StringBuilder
+    Public log As New StringBuilder
     'Constraint Manager variables
     Public cmapp As Ces.Application
     Public cmobj As MGCConstraints.ConstraintsAuto
@@ -286,8 +286,7 @@ validateError2:
         ' The length passed equals the 1-based position of the last backslash, so the backslash is
         ' kept. For example, "C:\d\x.prj" gives "C:\d\".
         design_dir_path = prj_path.Substring(0, InStrRev(prj_path, "\"))
-        ' log_entry writes here, so it cannot be used until setup_paths has run. The log
-        ' StringBuilder must also have been created first.
+        ' log_entry writes here, so it cannot be used until setup_paths has run.
         log_path = design_dir_path + "auto_annotate_log.txt"
 
     End Sub

@@ -99,6 +99,7 @@ Public Class Main_Form
 
     Sub go()
         Debug.Print("go")
+        do_setup()
         Dim vias As MGCPCB.Vias
         Dim pins As MGCPCB.Pins
 
@@ -1263,9 +1264,9 @@ outofhere1:
 
 
         Select Case a1
-            Case Is >= 0, Is < 90
+            Case Is < 90
                 ta = 360 - (90 - a1)
-            Case Is > 270, Is <= 360
+            Case Is > 270
                 ta = a1 - 90
         End Select
 
@@ -1431,10 +1432,10 @@ outofhere1:
 
         If ft_side = "L" Then
             Select Case a1
-                Case Is >= 0, Is <= 90
+                Case 0 To 90
                     offset_a = a1 + 90
                     fa = 360 - (90 - a1)
-                Case Is >= 270, Is <= 360
+                Case 270 To 360
                     offset_a = a1 - 270
                     fa = a1 - 90
             End Select
@@ -1442,10 +1443,10 @@ outofhere1:
 
         ElseIf ft_side = "R" Then
             Select Case a1
-                Case Is >= 0, Is <= 90
+                Case 0 To 90
                     offset_a = a1 + 270
                     fa = 360 - (90 - a1)
-                Case Is >= 270, Is <= 360
+                Case 270 To 360
                     offset_a = a1 - 90
                     fa = a1 - 90
             End Select

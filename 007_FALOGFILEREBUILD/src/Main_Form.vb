@@ -114,10 +114,11 @@ Public Class Main_Form
 
         For i = f1AList.Count - 1 To 1 Step -1
 
+            ' After a RemoveAt the next line moves up to i; at the end of the list there is none.
             If InStr(f1AList(i), "ForwardAnnotation Page") > 0 Then f1AList.RemoveAt(i)
-            If InStr(f1AList(i), "PartsDB Property: Description =") > 0 Then f1AList.RemoveAt(i)
+            If i < f1AList.Count AndAlso InStr(f1AList(i), "PartsDB Property: Description =") > 0 Then f1AList.RemoveAt(i)
             ' A run of blank lines shrinks to a single blank line.
-            If f1AList(i) = "" And f1AList(i - 1) = "" Then f1AList.RemoveAt(i)
+            If i < f1AList.Count AndAlso f1AList(i) = "" And f1AList(i - 1) = "" Then f1AList.RemoveAt(i)
         Next
 
         Debug.Print("there are " & f1AList.Count & " lines in the file")

@@ -180,7 +180,7 @@ Partial Public Class Main_Form
                     If Row.TextString <> T.RefDes Then Continue For
                     'same refdes on silk layer
                     If Row.Format.Height(EPcbUnit.epcbUnitCurrent) < silk_text_width * 2 Then
-                        Row.Format(EPcbUnit.epcbUnitCurrent) = 0.001
+                        Row.Format.StrokeWidth(EPcbUnit.epcbUnitCurrent) = 0.001
                         Continue For
                     End If
                     layer_height = Row.Format.Height(EPcbUnit.epcbUnitCurrent)
@@ -188,7 +188,7 @@ Partial Public Class Main_Form
                     ' text that is not a number throws here, inside the open transaction. Example:
                     ' height 1.5 with factor 0.1 gives 0.15.
                     new_layer_height = layer_height * txt_stroke_factor.Text
-                    Row.Format(EPcbUnit.epcbUnitCurrent) = new_layer_height
+                    Row.Format.StrokeWidth(EPcbUnit.epcbUnitCurrent) = new_layer_height
                     Row.Format.Font = lst_silk_fonts.Text
                     ' Upside-down text is turned to 0 degrees, and its refdes is recorded so the
                     ' engineer can review it afterwards.

@@ -41,13 +41,13 @@ Partial Public Class Main_Form
     Sub set_status(ByVal str As String)
         Me.lbl_status.Text = str
         ' DoEvents lets the label repaint while long work runs on the UI thread.
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
     End Sub
 
     Sub set_pb(ByVal n As Integer)
         ' The value must lie within the bar's Minimum and Maximum, or the ProgressBar throws.
         Me.pb_status.Value = n
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
     End Sub
 
     Sub add_list_item(ByVal str As String)
@@ -60,7 +60,7 @@ Partial Public Class Main_Form
         If list.Contains(str) Then Exit Sub
         lst_need_to_fix.Items.Add(str)
         save_error_list()
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
     End Sub
 
     Sub Main_FormLoad(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -72,6 +72,7 @@ Partial Public Class Main_Form
         proceed = True
         get_ver()
         get_mglaunch()
+        sdd_home = System.Environment.GetEnvironmentVariable("SDD_HOME") & "\"
 
         If proceed = False Then
             MsgBox("Unable to find registry keys needed for automation access to EXpedition.")
@@ -140,11 +141,34 @@ Partial Public Class Main_Form
         hostname = System.Net.Dns.GetHostName
         ' One file per user and host, so several engineers can log to the same share without
         ' sharing a file.
-        log_path = "\\fileserver.example\shared\system\ECAD\log\uat\" & username & "_" & hostname & ".log"
+        log_path = My.Settings.log_folder & username & "_" & hostname & ".log"
 
         lbl_status.Text = "Ready"
 
     End Sub
 
+    ''' <summary>
+    ''' Fills the size, distance and factor boxes (their change handlers set the module values) and
+    ''' picks the first font of each list.
+    ''' </summary>
+    Function setup_initial_values() As Boolean
+        txt_assy_refdes_ht_start.Text = "50"
+        txt_min_assy_refdes_ht.Text = "20"
+        txt_silk_refdes_ht_start.Text = "50"
+        txt_min_silk_refdes_ht.Text = "20"
+        txt_max_cross_distance.Text = "100"
+        txt_dist_past_part_edge.Text = "50"
+        txt_assylfactor.Text = "0.5"
+        txt_assyplace_l_factor.Text = "1"
+        txt_assyplace_h_factor.Text = "1"
+        txt_silklfactor.Text = "0.5"
+        txt_silkplace_l_factor.Text = "1"
+        txt_silkplace_h_factor.Text = "1"
+        txt_stroke_factor.Text = "0.1"
+        txt_aspect_ratio.Text = "1"
+        If lst_assy_fonts.Items.Count > 0 Then lst_assy_fonts.SelectedIndex = 0
+        If lst_silk_fonts.Items.Count > 0 Then lst_silk_fonts.SelectedIndex = 0
+        Return True
+    End Function
 
 End Class

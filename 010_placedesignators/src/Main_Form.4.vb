@@ -468,7 +468,7 @@ place_failure:
         Exit Sub
 ' Applies the position, height and orientation held in rct by the check that passed.
 place_success:
-        fabtxt_obj(MGCPCB.EPcbUnit.epcbUnitCurrent) = rct.cx
+        fabtxt_obj.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent) = rct.cx
         fabtxt_obj.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent) = rct.cy
         fabtxt_obj.Format.Height(MGCPCB.EPcbUnit.epcbUnitCurrent) = rct.h
         fabtxt_obj.Format.Orientation(MGCPCB.EPcbAngleUnit.epcbAngleUnitDegrees) = rct.o

@@ -418,6 +418,53 @@ Partial Public Class Main_Form
     End Function
 
     ''' <summary>
+    ''' The assembly counterpart of place_silk_refdes_starter: orders the chosen parts by size and
+    ''' places their assembly refdes on a background thread, top side then bottom side.
+    ''' </summary>
+    Public Function place_assy_refdes_starter() As Boolean
+        Dim cs As MGCPCB.Components
+        If one_comp = True Then
+            cs = doc.Components(EPcbSelectionType.epcbSelectAll, EPcbComponentType.epcbCompAll, EPcbCelltype.epcbCelltypeAll, one_comp_ref)
+        ElseIf comp_selected = 1 Then
+            cs = doc.Components(EPcbSelectionType.epcbSelectSelected, EPcbComponentType.epcbCompAll, EPcbCelltype.epcbCelltypePackage, "*")
+        Else
+            cs = doc.Components(EPcbSelectionType.epcbSelectAll, EPcbComponentType.epcbCompAll, EPcbCelltype.epcbCelltypePackage, "*")
+        End If
+
+        current_unit = doc.CurrentUnit
+        doc.CurrentUnit = EPcbUnit.epcbUnitMils
+        txt_type = 1
+        If one_comp = False Then
+            side = 1
+            setup_layers()
+        End If
+
+        need_to_fix.Clear()
+        assyfont_str = lst_assy_fonts.Text
+        assy_refdes_ht_start = txt_assy_refdes_ht_start.Text
+        min_assy_refdes_ht = txt_min_assy_refdes_ht.Text
+        max_cross_dist = txt_max_cross_distance.Text
+        dist_past_part_edge = txt_dist_past_part_edge.Text
+        If one_comp = False Then
+            lst_need_to_fix.Items.Clear()
+        End If
+        order_comps_by_size(cs)
+
+        Dim thread1 As New System.Threading.Thread(Sub()
+                                                       process_assy_designators()
+                                                       If one_comp = False AndAlso Not terminate Then
+                                                           side = 2
+                                                           setup_layers()
+                                                           process_assy_designators()
+                                                       End If
+                                                       doc.CurrentUnit = current_unit
+                                                   End Sub)
+        thread1.IsBackground = True
+        thread1.Start()
+        Return True
+    End Function
+
+    ''' <summary>
     ''' Same setup as place_silk_refdes_starter. Only the thread target differs.
     ''' </summary>
     Public Function place_tp_silk_refdes_starter() As Boolean

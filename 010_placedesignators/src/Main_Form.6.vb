@@ -295,6 +295,14 @@ Partial Public Class Main_Form
     End Function
 
 
+    Public Sub assy_auto_place_terminated()
+        status_value = "Assy Auto Place has been terminated."
+        lbl_status.Invoke(New set_status_value(AddressOf set_status), status_value)
+        pb_value = 0
+        pb_status.Invoke(New set_pb_value(AddressOf set_pb), pb_value)
+        setup_layers_for_assy()
+    End Sub
+
     Public Sub silk_auto_place_terminated()
         status_value = "Silk Auto Place has been terminated."
         lbl_status.Invoke(New set_status_value(AddressOf set_status), status_value)

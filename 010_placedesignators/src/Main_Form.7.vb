@@ -75,7 +75,7 @@ Partial Public Class Main_Form
             ' Labels on neither list skip sizing and the search and go straight to pin 1 via
             ' move_silk_text.
             If Not reflist_to_preserve.Contains(fixed_refdes) Then
-                origin_x = fabtxt_obj(EPcbUnit.epcbUnitCurrent)
+                origin_x = fabtxt_obj.PositionX(EPcbUnit.epcbUnitCurrent)
                 origin_y = fabtxt_obj.PositionY(EPcbUnit.epcbUnitCurrent)
                 GoTo move_silk_text
             End If
@@ -146,7 +146,7 @@ Partial Public Class Main_Form
             If InStr(fixed_refdes, "_") > 0 Then
                 fixed_refdes = Mid(fixed_refdes, 1, InStr(fixed_refdes, "_") - 1)
                 fixed_refdes = fixed_refdes & "*"
-                origin_x = fabtxt_obj(EPcbUnit.epcbUnitCurrent)
+                origin_x = fabtxt_obj.PositionX(EPcbUnit.epcbUnitCurrent)
                 origin_y = fabtxt_obj.PositionY(EPcbUnit.epcbUnitCurrent)
                 move_silk_text_to_origin(fabtxt_obj, origin_x, origin_y)
                 txt_obj = fabtxt_obj.Parent
@@ -337,7 +337,7 @@ move_silk_text:
 skip_location_fix:
 
         ' Success path: rct holds the free spot's centre, height and angle.
-        fabtxt_obj(EPcbUnit.epcbUnitCurrent) = rct.cx
+        fabtxt_obj.PositionX(EPcbUnit.epcbUnitCurrent) = rct.cx
         fabtxt_obj.PositionY(EPcbUnit.epcbUnitCurrent) = rct.cy
         fabtxt_obj.Format.Height(EPcbUnit.epcbUnitCurrent) = rct.h
 
@@ -418,7 +418,7 @@ skip_location_fix:
                     ' If several pins share the first name, the last one matched sets the
                     ' position.
                     If tmp_pin.Name = first_pin Then
-                        x = tmp_pin(EPcbUnit.epcbUnitCurrent)
+                        x = tmp_pin.PositionX(EPcbUnit.epcbUnitCurrent)
                         y = tmp_pin.PositionY(EPcbUnit.epcbUnitCurrent)
                     End If
                 Next

@@ -361,7 +361,7 @@ Partial Public Class Main_Form
             extent = pl_item.Extrema
         End If
 
-        view.SetExtentsEx(extent(MGCPCB.EPcbUnit.epcbUnitCurrent), extent.MinY(MGCPCB.EPcbUnit.epcbUnitCurrent), _
+        view.SetExtentsEx(extent.MinX(MGCPCB.EPcbUnit.epcbUnitCurrent), extent.MinY(MGCPCB.EPcbUnit.epcbUnitCurrent), _
                                                         extent.MaxX(MGCPCB.EPcbUnit.epcbUnitCurrent), _
                                                         extent.MaxY(MGCPCB.EPcbUnit.epcbUnitCurrent), _
                                                         True, _
@@ -739,11 +739,11 @@ Partial Public Class Main_Form
         Dim i As Integer
         If chk_preserve_chk_all.Checked = True Then
 
-            For i = 0 To chklst_move.Items.Count - 1
+            For i = 0 To chklst_preserve.Items.Count - 1
                 chklst_preserve.SetItemChecked(i, True)
             Next
         Else
-            For i = 0 To chklst_move.Items.Count - 1
+            For i = 0 To chklst_preserve.Items.Count - 1
                 chklst_preserve.SetItemChecked(i, False)
 
             Next

@@ -68,7 +68,6 @@ Public Module Module_Public_Items
 
     Public dsp As DisplayControl
     Public view As MGCPCB.View
-    Public gui As Gui
     Public globl As GlobalDisplayControl
 
     Public comp_gfx As UserLayerGfx

@@ -52,7 +52,7 @@ Public Class assyref_interactive
         Dim fabtxt_obj As FabricationLayerText
         lbl_status.Text = "Move Text in Progress . . ."
         ' Lets the status label repaint before the long loop starts.
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         Dim comps As Components
         comps = doc.Components(EPcbSelectionType.epcbSelectSelected, EPcbComponentType.epcbCompAll, EPcbCelltype.epcbCelltypePackage, "*")
 
@@ -582,7 +582,7 @@ Public Class assyref_interactive
         Dim n As Integer
 
         ' The button stays dark red while texts are collected and returns to Gainsboro when done.
-        cmd_hide.BackColor = Color.DarkRed
+        cmd_hide.BackColor = System.Drawing.Color.DarkRed
 
         ' The tiny size is about 0.1 mil in every unit: 0.0001 in equals 0.1 mil, and 0.0025 mm or
         ' 2.5 um is about 0.098 mil. Any other unit leaves both sizes at 0.
@@ -609,7 +609,7 @@ Public Class assyref_interactive
         If comps.Count = 0 Then
             'if NO components are selected, then hide the selected refdestexts.
             hide_selected_refdes_texts()
-            cmd_hide.BackColor = Color.Gainsboro()
+            cmd_hide.BackColor = System.Drawing.Color.Gainsboro()
             Exit Sub
         Else
             pb_status.Maximum = comps.Count
@@ -663,7 +663,7 @@ Public Class assyref_interactive
             ftm_thread.IsBackground = True
             ftm_thread.Start()
 
-            cmd_hide.BackColor = Color.Gainsboro()
+            cmd_hide.BackColor = System.Drawing.Color.Gainsboro()
 
             doc.TransactionEnd(True)
         End If

@@ -24,6 +24,15 @@ Public Class Main_Form
     End Sub
 
     ''' <summary>
+    ''' Connects to the running CAD program and follows the active layer of its licensed document.
+    ''' </summary>
+    Shadows Sub Load()
+        get_ver()
+        MGCPCB_Connect()
+        If doc IsNot Nothing Then AddHandler doc.OnActiveLayerChange, AddressOf doc_onactivelayerchange
+    End Sub
+
+    ''' <summary>
     ''' Invoke runs set_status on the thread that owns the label, so the label is only written from
     ''' the UI thread whichever thread raises the layer change.
     ''' </summary>

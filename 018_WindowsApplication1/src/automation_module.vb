@@ -41,7 +41,7 @@ Public Class arc
     Property x2 As Double
     Property y2 As Double
 End Class
-Public Class line2
+Public Class line
     ' line2 supports application needs, specifically dealing with lines with preset end points
     ' a vector can be put into a line where there are no end points specified.  If this were
     ' to be public, then it might be interpreted that this class should enable vector math

@@ -152,13 +152,10 @@ Public Class Line
             y2_ = value
         End Set
     End Property
-    Property Vector() As vector2
+    ReadOnly Property Vector() As vector2
         Get
             Return vector_
         End Get
-        Set(ByVal value As vector2)
-            vector_ = value
-        End Set
     End Property
     Property length() As Double
         Get

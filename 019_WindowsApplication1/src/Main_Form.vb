@@ -66,7 +66,7 @@ Partial Public Class Main_Form
         Dim folder_path As String
         Dim license_file As String
 
-        folder_path = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\ObroRix"
+        folder_path = System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData) & "\ObroRix"
 
         If Directory.Exists(folder_path) Then
             license_file = folder_path & "\Obrorix_License.txt"
@@ -520,7 +520,7 @@ next_net:
 
         Me.Close()
 
-        Application.Exit()
+        System.Windows.Forms.Application.Exit()
 
     End Sub
 
@@ -994,7 +994,7 @@ pin_section:
         trace_ar.Clear()
         For Each tr In net_traces
             geom = tr.Geometry
-            trace_ar.Add(geom.PointsArray)
+            trace_ar.Add(geom.PointsArray(EPcbUnit.epcbUnitCurrent))
         Next
 
         Dim connection_type As Integer
@@ -1264,16 +1264,16 @@ join_traces:
 
         Select Case a1
             Case 0
-                distance = nc(layer, "(Master)")
+                distance = nc.Spacing(layer, "(Master)")
 
             Case 90
-                distance = nc(layer, "(Master)")
+                distance = nc.Spacing(layer, "(Master)")
             Case 180
-                distance = nc(layer, "(Master)")
+                distance = nc.Spacing(layer, "(Master)")
             Case 270
-                distance = nc(layer, "(Master)")
+                distance = nc.Spacing(layer, "(Master)")
             Case Else
-                distance = nc(layer, "(Master)") + conv_factor
+                distance = nc.Spacing(layer, "(Master)") + conv_factor
 
         End Select
 
@@ -1489,16 +1489,16 @@ join_traces:
 
         Select Case a1
             Case 0
-                p2p_distance = nc(layer, "(Master)")
+                p2p_distance = nc.Spacing(layer, "(Master)")
 
             Case 90
-                p2p_distance = nc(layer, "(Master)")
+                p2p_distance = nc.Spacing(layer, "(Master)")
             Case 180
-                p2p_distance = nc(layer, "(Master)")
+                p2p_distance = nc.Spacing(layer, "(Master)")
             Case 270
-                p2p_distance = nc(layer, "(Master)")
+                p2p_distance = nc.Spacing(layer, "(Master)")
             Case Else
-                p2p_distance = nc(layer, "(Master)") + conv_factor
+                p2p_distance = nc.Spacing(layer, "(Master)") + conv_factor
 
         End Select
         Dim a11 As Double
@@ -1563,7 +1563,7 @@ join_traces:
         For Each pin_pad In pin_pads
             geoms = pin_pad.Geometries
             For Each geom In geoms
-                geom_ptary = geom.PointsArray
+                geom_ptary = geom.PointsArray(EPcbUnit.epcbUnitCurrent)
                 For i = 0 To UBound(geom_ptary, 2)
 
                 Next
@@ -1647,7 +1647,7 @@ join_traces:
 
             If total_distance_offset > distance Then
                 MsgBox("The specified offset distance will not fit with the pin to via spacing.  Increase the pin to via spacing by at least " & total_distance_offset - distance & " and try again.")
-                Application.Exit()
+                System.Windows.Forms.Application.Exit()
                 Me.Close()
             End If
         End If

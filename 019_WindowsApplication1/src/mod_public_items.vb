@@ -191,7 +191,7 @@ Public Module mod_public_items
         For Each p In pads
             If p.Layer = layer Then
                 via_extrema = p.Extrema
-                ViaPadRadius = (via_extrema.MaxX(MGCPCB.EPcbUnit.epcbUnitCurrent) - via_extrema(MGCPCB.EPcbUnit.epcbUnitCurrent)) / 2
+                ViaPadRadius = (via_extrema.MaxX(MGCPCB.EPcbUnit.epcbUnitCurrent) - via_extrema.MinX(MGCPCB.EPcbUnit.epcbUnitCurrent)) / 2
             End If
         Next
 
@@ -216,8 +216,8 @@ Public Module mod_public_items
                 'place vias within the board outline
                 '<-----* *----->
                 stackup_extrema = doc.BoardOutline.Extrema
-                x_diff = stackup_extrema.MaxX(MGCPCB.EPcbUnit.epcbUnitCurrent) - stackup_extrema(MGCPCB.EPcbUnit.epcbUnitCurrent)
-                v1x = stackup_extrema(MGCPCB.EPcbUnit.epcbUnitCurrent) + x_diff
+                x_diff = stackup_extrema.MaxX(MGCPCB.EPcbUnit.epcbUnitCurrent) - stackup_extrema.MinX(MGCPCB.EPcbUnit.epcbUnitCurrent)
+                v1x = stackup_extrema.MinX(MGCPCB.EPcbUnit.epcbUnitCurrent) + x_diff
                 v1y = 0
                 v2x = stackup_extrema.MaxX(MGCPCB.EPcbUnit.epcbUnitCurrent) - x_diff
                 ' The y offset is four pad radii, two pad diameters. Example: a radius of 10 gives

@@ -384,7 +384,7 @@ Partial Public Class MainForm
         '' many fields disappear from the file and changes the content even though all old var names are allowed to
         '' stay in the file.  READ the fix_design_info() function for more info.
 
-        If File.Exists(design_info_path) Then
+        If IO.File.Exists(design_info_path) Then
 
             ' Execution continues after open_a_file with whatever design_info_path then holds.
             If InStr(design_info_path, "Design_Info.txt") < 1 Then

@@ -427,12 +427,12 @@ Partial Public Class MainForm
                 ' If the download fails, the template location is treated as a local or network
                 ' file path.
                 Try
-                    If File.Exists(design_info_template_url) Then
+                    If IO.File.Exists(design_info_template_url) Then
                         Debug.Print("the design_info_template_url file exists")
                         ' File.Copy without overwrite throws if the destination already exists,
                         ' which lands in the message below. If the source path does not exist
                         ' either, nothing is copied and no message is shown.
-                        File.Copy(design_info_template_url, destination_path)
+                        IO.File.Copy(design_info_template_url, destination_path)
                     End If
                 Catch ex2 As Exception
                     '   Display a messagebox error message for the error

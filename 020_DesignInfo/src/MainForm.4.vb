@@ -221,6 +221,16 @@ Partial Class MainForm
             oWord_App = Nothing
         End If
     End Sub
+    ''' <summary>
+    ''' Puts the value in the named bookmark of the cover sheet and keeps the bookmark around the new
+    ''' text. A bookmark the template lacks is left out.
+    ''' </summary>
+    Public Sub update_bookmark(ByVal bookmark_name As String, ByVal value As Object, ByVal word_app As Microsoft.Office.Interop.Word.Application, ByVal word_doc As Microsoft.Office.Interop.Word.Document)
+        If Not word_doc.Bookmarks.Exists(bookmark_name) Then Exit Sub
+        Dim rng As Microsoft.Office.Interop.Word.Range = word_doc.Bookmarks(bookmark_name).Range
+        rng.Text = value & ""
+        word_doc.Bookmarks.Add(bookmark_name, rng)
+    End Sub
     Public Sub get_name_data(ByVal name As String)
         ' Backslash has to be escaped first. Otherwise the backslashes added by the later
         ' replacements would be escaped again. For example, "a*b" becomes "a\2ab", and each of

@@ -384,7 +384,7 @@ Partial Public Class MainForm
         End If
 
         sl3.Length = 0
-        For k = 1 To mod_Automation_Module.data.Count - 1
+        For k = 0 To mod_Automation_Module.data.Count - 1
             sl3.AppendLine(CType(mod_Automation_Module.data.Item(k), String))
         Next
 
@@ -433,7 +433,7 @@ Partial Public Class MainForm
         End If
 
         sl3.Length = 0
-        For k = 1 To mod_Automation_Module.data.Count - 1
+        For k = 0 To mod_Automation_Module.data.Count - 1
             sl3.AppendLine(CType(mod_Automation_Module.data.Item(k), String))
         Next
 
@@ -505,7 +505,7 @@ Partial Public Class MainForm
             End If
 
             sl3.Length = 0
-            For k = 1 To mod_Automation_Module.data.Count - 1
+            For k = 0 To mod_Automation_Module.data.Count - 1
                 sl3.AppendLine(CType(mod_Automation_Module.data.Item(k), String))
             Next
 
@@ -543,7 +543,7 @@ Partial Public Class MainForm
             End If
 
             sl3.Length = 0
-            For k = 1 To mod_Automation_Module.data.Count - 1
+            For k = 0 To mod_Automation_Module.data.Count - 1
                 sl3.AppendLine(CType(mod_Automation_Module.data.Item(k), String))
             Next
 
@@ -592,7 +592,7 @@ Partial Public Class MainForm
         Next
 
         sl3.Length = 0
-        For q = 1 To sl.Count - 1
+        For q = 0 To sl.Count - 1
 
             sl3.AppendLine(CType(sl(q), String))
 
@@ -713,7 +713,7 @@ Partial Public Class MainForm
 
                     Try
                         Dim sa As String()
-                        sa = CType(.ItemArray, String())
+                        sa = .ItemArray.Cast(Of String)().ToArray()
 
                     Catch ex As Exception
 
@@ -784,13 +784,13 @@ Partial Public Class MainForm
 
             Next
 
+            'save the file
+            '
+            mod_Automation_Module.save_file(sl3.ToString, "10", mod_Automation_Module.filename)
+
         End If
 
 update_vmgr_configuration_file:
-
-        'save the file
-        '
-        mod_Automation_Module.save_file(sl3.ToString, "10", mod_Automation_Module.filename)
 
         '-----------------------------------------------------------------------------------------------------------------
         'if VmgrDxd.cfg exists then update it

@@ -51,7 +51,7 @@ Partial Public Class MainForm
         End If
         ' The reference file must be found before copying, because every copied scheme is patched
         ' from it.
-        For Each file In schemeFiles
+        For Each file As FileInfo In schemeFiles
             file_name = file.Name.ToString()
             ' Any file whose name contains "bottom_layer.dcs" is taken as the reference, and the
             ' last match wins. The copy loops skip only the exact name "bottom_layer.dcs".
@@ -72,7 +72,7 @@ Partial Public Class MainForm
                 Next
             End If
             ' then - copy new schemes into the PCB\Config directory.
-            For Each file In schemeFiles
+            For Each file As FileInfo In schemeFiles
                 file_name = file.Name.ToString()
                 If file_name <> "bottom_layer.dcs" Then
                     System.IO.File.Copy(s_schemes_path & file_name, files_directory & file_name, True)
@@ -91,7 +91,7 @@ Partial Public Class MainForm
                 Next
             End If
             ' then copy the ones from U:\schemes into the PCB\Fabrication\Config directory.
-            For Each file In schemeFiles
+            For Each file As FileInfo In schemeFiles
                 file_name = file.Name.ToString()
                 If file_name <> "bottom_layer.dcs" Then
                     System.IO.File.Copy(s_schemes_path & file_name, fdb_schemes_path & file_name, True)
@@ -200,6 +200,7 @@ Partial Public Class MainForm
 
 
             Dim result As DialogResult = MessageBox.Show(Me, msg, "Delete Variant?", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+            If result = DialogResult.Yes Then mod_Automation_Module.delete_variant(2, [variant])
         Next
 
     End Sub

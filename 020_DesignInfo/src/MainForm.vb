@@ -124,7 +124,7 @@ Partial Public Class MainForm
 
 		' The exclusion list is cleared and reloaded only when the file exists, so a missing file
 		' keeps the earlier list.
-		If File.Exists(field_label_exclusion_path) Then
+		If IO.File.Exists(field_label_exclusion_path) Then
 			temp_exclusion_list = read_file("", field_label_exclusion_path)
 			field_label_exclusion_list.Clear()
 			For i = 0 To temp_exclusion_list.Count - 1
@@ -156,7 +156,7 @@ Partial Public Class MainForm
 
 		' 2014.07.02 Load existing control information before over-wrighting it.
 		all_field_labels.Clear()
-		If File.Exists(all_field_labels_path) Then
+		If IO.File.Exists(all_field_labels_path) Then
 			temp_exclusion_list_read_from_file = read_file("", all_field_labels_path)
 			' This walks backwards so RemoveAt does not shift entries that have not been checked
 			' yet.
@@ -330,8 +330,8 @@ Partial Public Class MainForm
 				orig_copy.Refresh()
 				orig_copy.Invalidate()
 				' after the picture has been created, remove the copy of the label with the markings
-				If File.Exists(image_path) Then
-					File.Delete(image_path)
+				If IO.File.Exists(image_path) Then
+					IO.File.Delete(image_path)
 				End If
 				Debug.Print("image_path is " & image_path)
 				TakeScreenShot(orig_copy, f, window_titlebar_height, window_border_width).Save(image_path, Imaging.ImageFormat.Png)
@@ -364,7 +364,7 @@ Partial Public Class MainForm
 		Dim temp_line As New ArrayList
 		Dim err_msg As String
 
-		If Not File.Exists(prj_path) Then
+		If Not IO.File.Exists(prj_path) Then
 			err_msg = "The project file path: " & vbCrLf & vbCrLf
 			err_msg = err_msg & prj_path & vbCrLf & vbCrLf
 			err_msg = err_msg & "is not valid. Cloaing now."

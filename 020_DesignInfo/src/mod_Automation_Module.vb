@@ -482,10 +482,9 @@ L0:
             de_running = True
         End If
 
-        ' de_running is set from the document alone; a license failure clears dedoc but leaves
-        ' de_running as it was.
         If licenseDoc(dedoc) <> 1 Then
             dedoc = Nothing
+            de_running = False
         End If
 
         Exit Sub

@@ -51,7 +51,7 @@ Partial Public Class MainForm
 
         ' Works only on the current selection, so the input part, its capacitors and the
         ' inductor must be selected beforehand.
-        allsel_comps = PcbDocument(MGCPCB.EPcbSelectionType.epcbSelectSelected, MGCPCB.EPcbComponentType.epcbCompAll, MGCPCB.EPcbCelltype.epcbCelltypeAll, "*")
+        allsel_comps = PcbDocument.Components(MGCPCB.EPcbSelectionType.epcbSelectSelected, MGCPCB.EPcbComponentType.epcbCompAll, MGCPCB.EPcbCelltype.epcbCelltypeAll, "*")
         refdes_list.Clear()
 
         For Each comp In allsel_comps
@@ -78,7 +78,7 @@ Partial Public Class MainForm
             ' only on supply nets.
             If InStr(UCase(net_buf), "GND") > 0 Then Continue For
             pwr = PcbDocument.FindNet(net_buf)
-            pwr_net_pins = pwr(MGCPCB.EPcbSelectionType.epcbSelectAll)
+            pwr_net_pins = pwr.Pins(MGCPCB.EPcbSelectionType.epcbSelectAll)
             For Each pin In pwr_net_pins
                 comp = pin.Component
                 If refdes_list.Contains(comp.RefDes) Then
@@ -107,7 +107,7 @@ Partial Public Class MainForm
         Next
         Debug.Print("ic_net: " & ic_net.Name & ", gp_net: " & gnd.Name)
         caps_coming_from_input_part.Clear()
-        For Each pin In ic_net(MGCPCB.EPcbSelectionType.epcbSelectAll)
+        For Each pin In ic_net.Pins(MGCPCB.EPcbSelectionType.epcbSelectAll)
             comp = pin.Component
             If refdes_list.Contains(comp.RefDes) Then
                 If InStr(comp.RefDes, "C") > 0 Then
@@ -116,7 +116,7 @@ Partial Public Class MainForm
             End If
         Next
         caps_going_to_gp_part.Clear()
-        For Each pin In gnd(MGCPCB.EPcbSelectionType.epcbSelectAll)
+        For Each pin In gnd.Pins(MGCPCB.EPcbSelectionType.epcbSelectAll)
             comp = pin.Component
             If refdes_list.Contains(comp.RefDes) Then
                 If InStr(comp.RefDes, "C") > 0 Then
@@ -219,10 +219,10 @@ Partial Public Class MainForm
 
         ' pad_dx and pad_dy give the pad's offset from the input part's position. l runs from
         ' the part to the pad.
-        pad_dx = input_part_pwr_pad(MGCPCB.EPcbUnit.epcbUnitCurrent) - input_part(MGCPCB.EPcbUnit.epcbUnitCurrent)
+        pad_dx = input_part_pwr_pad.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent) - input_part.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent)
         pad_dy = input_part_pwr_pad.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent) - input_part.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent)
         Dim l As New mod_vector_operations.Line(0, 0, pad_dx, pad_dy)
-        l.set_vector()
+        l.update_vector()
 
         Dim px, py As Double 'x and y of width2half of first capacitor
 
@@ -234,23 +234,23 @@ Partial Public Class MainForm
             ' side.
             Case 0
                 'pwr pad is on the right, no need to rotate the vector
-                px = input_part_pwr_pad.Extrema.MaxX(MGCPCB.EPcbUnit.epcbUnitCurrent) - input_part_pwr_pad(MGCPCB.EPcbUnit.epcbUnitCurrent)
+                px = input_part_pwr_pad.Extrema.MaxX(MGCPCB.EPcbUnit.epcbUnitCurrent) - input_part_pwr_pad.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent)
                 py = input_part_pwr_pad.Extrema.MaxY(MGCPCB.EPcbUnit.epcbUnitCurrent) - input_part_pwr_pad.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent)
             Case 90
                 'pwr pad is on the top, rotate the vector by 90 to the left
                 l.rotate_vector_270()
                 px = input_part_pwr_pad.Extrema.MaxY(MGCPCB.EPcbUnit.epcbUnitCurrent) - input_part_pwr_pad.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent)
-                py = input_part_pwr_pad.Extrema.MaxX(MGCPCB.EPcbUnit.epcbUnitCurrent) - input_part_pwr_pad(MGCPCB.EPcbUnit.epcbUnitCurrent)
+                py = input_part_pwr_pad.Extrema.MaxX(MGCPCB.EPcbUnit.epcbUnitCurrent) - input_part_pwr_pad.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent)
             Case 180
                 'pwr pad is on the left, rotate the vector by 180.
                 l.rotate_vector_180()
-                px = input_part_pwr_pad(MGCPCB.EPcbUnit.epcbUnitCurrent) - input_part_pwr_pad.Extrema(MGCPCB.EPcbUnit.epcbUnitCurrent)
+                px = input_part_pwr_pad.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent) - input_part_pwr_pad.Extrema.MinX(MGCPCB.EPcbUnit.epcbUnitCurrent)
                 py = input_part_pwr_pad.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent) - input_part_pwr_pad.Extrema.MinY(MGCPCB.EPcbUnit.epcbUnitCurrent)
             Case 270
                 'pwr pad is on the bottom, rotate the vector by 270 to the left
                 l.rotate_vector_90()
                 px = input_part_pwr_pad.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent) - input_part_pwr_pad.Extrema.MinY(MGCPCB.EPcbUnit.epcbUnitCurrent)
-                py = input_part_pwr_pad(MGCPCB.EPcbUnit.epcbUnitCurrent) - input_part_pwr_pad.Extrema(MGCPCB.EPcbUnit.epcbUnitCurrent)
+                py = input_part_pwr_pad.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent) - input_part_pwr_pad.Extrema.MinX(MGCPCB.EPcbUnit.epcbUnitCurrent)
         End Select
         l.set_x2y2()
         Debug.Print("px: " & px & vbTab & "l.x2: " & l.EndX & vbTab & "l.y2: " & l.EndY)
@@ -324,7 +324,7 @@ Partial Public Class MainForm
             ' below the part's position.
             For Each pin In comp.Pins("*")
                 If pin.Net.Name = ic_net.Name Then
-                    Do While pin(MGCPCB.EPcbUnit.epcbUnitCurrent) >= comp(MGCPCB.EPcbUnit.epcbUnitCurrent)
+                    Do While pin.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent) >= comp.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent)
                         comp.Orientation(MGCPCB.EPcbAngleUnit.epcbAngleUnitDegrees) = comp.Orientation(MGCPCB.EPcbAngleUnit.epcbAngleUnitDegrees) + 90
                     Loop
                     ' Centers the inductor half its long side beyond px, and one clearance
@@ -343,7 +343,7 @@ Partial Public Class MainForm
         Dim pt As Double()
         ' Turns the local offset by side and makes it absolute from the input part's position.
         pt = get_rotated_coordinate(x, y, side)
-        x = pt(0) + ic(MGCPCB.EPcbUnit.epcbUnitCurrent)
+        x = pt(0) + ic.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent)
         y = pt(1) + ic.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent)
 
         Dim orientation As Integer
@@ -372,7 +372,7 @@ Partial Public Class MainForm
         For Each po In pol
             ex = po.Extrema
         Next
-        Dim width As Double = ex.MaxX(MGCPCB.EPcbUnit.epcbUnitCurrent) - ex(MGCPCB.EPcbUnit.epcbUnitCurrent)
+        Dim width As Double = ex.MaxX(MGCPCB.EPcbUnit.epcbUnitCurrent) - ex.MinX(MGCPCB.EPcbUnit.epcbUnitCurrent)
         Dim height As Double = ex.MaxY(MGCPCB.EPcbUnit.epcbUnitCurrent) - ex.MinY(MGCPCB.EPcbUnit.epcbUnitCurrent)
         Dim width2 As Double
 
@@ -396,7 +396,7 @@ Partial Public Class MainForm
         For Each po In pol
             ex = po.Extrema
         Next
-        Dim width As Double = ex.MaxX(MGCPCB.EPcbUnit.epcbUnitCurrent) - ex(MGCPCB.EPcbUnit.epcbUnitCurrent)
+        Dim width As Double = ex.MaxX(MGCPCB.EPcbUnit.epcbUnitCurrent) - ex.MinX(MGCPCB.EPcbUnit.epcbUnitCurrent)
         Dim height As Double = ex.MaxY(MGCPCB.EPcbUnit.epcbUnitCurrent) - ex.MinY(MGCPCB.EPcbUnit.epcbUnitCurrent)
         Dim width2 As Double
 
@@ -416,7 +416,7 @@ Partial Public Class MainForm
     ''' </summary>
     Public Function get_pin_side(ByVal pin As MGCPCB.Pin) As Integer
         Dim p As New pt_loc
-        p.x = pin(MGCPCB.EPcbUnit.epcbUnitCurrent)
+        p.x = pin.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent)
         p.y = pin.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent)
         Dim comp As MGCPCB.Component = pin.Component
         Dim side As Integer = 0
@@ -426,8 +426,8 @@ Partial Public Class MainForm
             dist = comp.Extrema.MaxY(MGCPCB.EPcbUnit.epcbUnitCurrent) - p.y
             side = 90
         End If
-        If p.x - comp.Extrema(MGCPCB.EPcbUnit.epcbUnitCurrent) < dist Then
-            dist = p.x - comp.Extrema(MGCPCB.EPcbUnit.epcbUnitCurrent)
+        If p.x - comp.Extrema.MinX(MGCPCB.EPcbUnit.epcbUnitCurrent) < dist Then
+            dist = p.x - comp.Extrema.MinX(MGCPCB.EPcbUnit.epcbUnitCurrent)
             side = 180
         End If
         If p.y - comp.Extrema.MinY(MGCPCB.EPcbUnit.epcbUnitCurrent) < dist Then

@@ -55,7 +55,7 @@ Partial Public Class MainForm
 
         'save all components on a dictionary for the search when looking for the component according to ref on the pick and place file
         dcomps.Clear()
-        comps = PcbDocument(EPcbSelectionType.epcbSelectAll, EPcbComponentType.epcbCompAll, EPcbCelltype.epcbCelltypeAll, "*")
+        comps = PcbDocument.Components(EPcbSelectionType.epcbSelectAll, EPcbComponentType.epcbCompAll, EPcbCelltype.epcbCelltypeAll, "*")
         For Each comp In comps
             ' Add throws if two components share a RefDes, which stops the run before anything is
             ' placed.
@@ -196,7 +196,7 @@ Partial Public Class MainForm
         clearance = 20   'distance between parts
 
         'get the components into a selection
-        ary_comps = PcbDocument(EPcbSelectionType.epcbSelectSelected, EPcbComponentType.epcbCompAll, EPcbCelltype.epcbCelltypeAll, pattern)
+        ary_comps = PcbDocument.Components(EPcbSelectionType.epcbSelectSelected, EPcbComponentType.epcbCompAll, EPcbCelltype.epcbCelltypeAll, pattern)
 
         'calculate number of parts on the long side of the grid
         r = Int(ary_comps.Count ^ 0.5)
@@ -223,8 +223,8 @@ Partial Public Class MainForm
         ' Extents come from part positions, not outlines, so cx and cy are the center of the
         ' positions.
         For Each comp In ary_comps
-            If comp(EPcbUnit.epcbUnitCurrent) < minx Then minx = comp(EPcbUnit.epcbUnitCurrent)
-            If comp(EPcbUnit.epcbUnitCurrent) > maxx Then maxx = comp(EPcbUnit.epcbUnitCurrent)
+            If comp.PositionX(EPcbUnit.epcbUnitCurrent) < minx Then minx = comp.PositionX(EPcbUnit.epcbUnitCurrent)
+            If comp.PositionX(EPcbUnit.epcbUnitCurrent) > maxx Then maxx = comp.PositionX(EPcbUnit.epcbUnitCurrent)
             If comp.PositionY(EPcbUnit.epcbUnitCurrent) < miny Then miny = comp.PositionY(EPcbUnit.epcbUnitCurrent)
             If comp.PositionY(EPcbUnit.epcbUnitCurrent) > maxy Then maxy = comp.PositionY(EPcbUnit.epcbUnitCurrent)
         Next
@@ -245,7 +245,7 @@ Partial Public Class MainForm
 
             ' Each area is truncated by Int before summing, and only the first placement outline
             ' is used.
-            comp_width = comp_width + Int((pol.Extrema.MaxX(EPcbUnit.epcbUnitCurrent) - pol.Extrema(EPcbUnit.epcbUnitCurrent)) * (pol.Extrema.MaxY(EPcbUnit.epcbUnitCurrent) - pol.Extrema.MinY(EPcbUnit.epcbUnitCurrent)))
+            comp_width = comp_width + Int((pol.Extrema.MaxX(EPcbUnit.epcbUnitCurrent) - pol.Extrema.MinX(EPcbUnit.epcbUnitCurrent)) * (pol.Extrema.MaxY(EPcbUnit.epcbUnitCurrent) - pol.Extrema.MinY(EPcbUnit.epcbUnitCurrent)))
         Next
         ' The square root of the summed outline areas gives the side of a square holding all parts
         ' without clearance; areas of 5000 and 1600 give Int(81.2) = 81.
@@ -296,7 +296,7 @@ Partial Public Class MainForm
 
                 extrema = pol.Extrema
                 ' ywidth holds half the outline's X span and xdim half its Y span.
-                ywidth = (extrema.MaxX(EPcbUnit.epcbUnitCurrent) - extrema(EPcbUnit.epcbUnitCurrent)) / 2.0
+                ywidth = (extrema.MaxX(EPcbUnit.epcbUnitCurrent) - extrema.MinX(EPcbUnit.epcbUnitCurrent)) / 2.0
                 xdim = (extrema.MaxY(EPcbUnit.epcbUnitCurrent) - extrema.MinY(EPcbUnit.epcbUnitCurrent)) / 2.0
 
 
@@ -351,7 +351,7 @@ Partial Public Class MainForm
         'collect only selected components
         prefix = "*"   'changing prefix to something not used will collect all components regardless of pattern
         ' Only selected package cells are collected.
-        t_comps = PcbDocument(EPcbSelectionType.epcbSelectSelected, EPcbComponentType.epcbCompAll, EPcbCelltype.epcbCelltypePackage, prefix)
+        t_comps = PcbDocument.Components(EPcbSelectionType.epcbSelectSelected, EPcbComponentType.epcbCompAll, EPcbCelltype.epcbCelltypePackage, prefix)
 
         Dim cnt As Integer = 1
         'Parameters LayerCompPad Layer of Component
@@ -363,13 +363,13 @@ Partial Public Class MainForm
             'get the first component
             If cnt = 1 Then
                 comp1 = t_comp
-                c1_x = comp1(EPcbUnit.epcbUnitCurrent)
+                c1_x = comp1.PositionX(EPcbUnit.epcbUnitCurrent)
                 c1_y = comp1.PositionY(EPcbUnit.epcbUnitCurrent)
                 c1_rot = comp1.Orientation(EPcbAngleUnit.epcbAngleUnitDegrees)
                 c1_side = comp1.Side
             Else
                 comp2 = t_comp
-                c2_x = comp2(EPcbUnit.epcbUnitCurrent)
+                c2_x = comp2.PositionX(EPcbUnit.epcbUnitCurrent)
                 c2_y = comp2.PositionY(EPcbUnit.epcbUnitCurrent)
                 c2_rot = comp2.Orientation(EPcbAngleUnit.epcbAngleUnitDegrees)
                 c2_side = comp2.Side

@@ -149,7 +149,7 @@ Partial Public Class MainForm
         maskJoints.BooleanOp(EMaskEngineBooleanOp.emeBooleanOpOR, maskJoints)
 
         For Each polyshape In maskJoints.Shapes
-            geo_ary = polyshape(EMaskEngineUnit.emeUnitCurrent)
+            geo_ary = polyshape.PointsArray(EMaskEngineUnit.emeUnitCurrent)
             pt_count = UBound(geo_ary, 2) + 1
             layerGfx = PcbDocument.PutUserLayerGfx(silk_layer, 0, pt_count, geo_ary, False, Nothing, PcbDocument.CurrentUnit)
         Next
@@ -196,7 +196,7 @@ Partial Public Class MainForm
         maskJoints.BooleanOp(EMaskEngineBooleanOp.emeBooleanOpOR, maskJoints)
 
         For Each polyshape In maskJoints.Shapes
-            geo_ary = polyshape(EMaskEngineUnit.emeUnitCurrent)
+            geo_ary = polyshape.PointsArray(EMaskEngineUnit.emeUnitCurrent)
             pt_count = UBound(geo_ary, 2) + 1
             layerGfx = PcbDocument.PutUserLayerGfx(silk_layer, 0, pt_count, geo_ary, False, Nothing, PcbDocument.CurrentUnit)
         Next
@@ -297,9 +297,9 @@ Partial Public Class MainForm
             End Try
         End If
         lbl_status.Text = "Analyzing all components for through-hole pins and adding drawn clearance areas around them. . ."
-        cmd_status.BackColor = Color.DarkRed
+        cmd_status.BackColor = System.Drawing.Color.DarkRed
         ' DoEvents lets the new status text and colour show before the long component loop starts.
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         ' This covers every part in the design, not only the selected ones.
         comp_list = PcbDocument.Components(EPcbSelectionType.epcbSelectAll, EPcbComponentType.epcbCompAll, EPcbCelltype.epcbCelltypePackage, "*")
         pb_status.Maximum = 100
@@ -322,7 +322,7 @@ Partial Public Class MainForm
                     For Each pad In pads
                         geoms = pad.Geometries
                         For Each geom In geoms
-                            geo_ary = geom(MGCPCB.EPcbUnit.epcbUnitCurrent)
+                            geo_ary = geom.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)
                             pt_count = UBound(geo_ary, 2) + 1
                             shapes.AddByPointsArray(pt_count, geo_ary, True, PcbDocument.CurrentUnit)
                         Next
@@ -370,7 +370,7 @@ Partial Public Class MainForm
 
         Try
             For Each polyshape In maskLayers.Shapes
-                geo_ary = polyshape(EMaskEngineUnit.emeUnitCurrent)
+                geo_ary = polyshape.PointsArray(EMaskEngineUnit.emeUnitCurrent)
                 pt_count = UBound(geo_ary, 2) + 1
                 layergfx = PcbDocument.PutUserLayerGfx(userlayer, 0, pt_count, geo_ary, False, Nothing, PcbDocument.CurrentUnit)
             Next
@@ -380,7 +380,7 @@ Partial Public Class MainForm
             Exit Sub
         End Try
         lbl_status.Text = "Drawn clearance areas for thru-hole pin selective soldering added to userlayer WAVE_SOLDER_CLEARANCE."
-        cmd_status.BackColor = Color.DarkGreen
+        cmd_status.BackColor = System.Drawing.Color.DarkGreen
         maskLayers = Nothing
         maskEngine1 = Nothing
     End Sub
@@ -414,9 +414,9 @@ Partial Public Class MainForm
                     If pin3.UniqueId = pin2.UniqueId Then
                         Continue For
                     End If
-                    dist1 = get_distance_between_points(pin2(MGCPCB.EPcbUnit.epcbUnitCurrent), _
+                    dist1 = get_distance_between_points(pin2.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent), _
                                                     pin2.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent), _
-                                                    pin3(MGCPCB.EPcbUnit.epcbUnitCurrent), _
+                                                    pin3.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent), _
                                                     pin3.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent))
                     If dist1 < dist2 Then
                         dist2 = dist1
@@ -427,7 +427,7 @@ Partial Public Class MainForm
             pin_pitch_orders.AppendLine(refdes1 + vbTab + Math.Round(dist2, 2).ToString + vbTab + single_comp.CellName)
             pb_status.PerformStep()
             ' DoEvents lets the label and progress bar repaint during the nested pin loops.
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
         Next
         pb_status.Value = 0
         lbl_status.Text = "Done with Pin Pitch Report"

@@ -43,7 +43,7 @@ Partial Public Class MainForm
         ' Every row below uses the same tab-separated column order as this header.
         comp_string.AppendLine("COMPONENT" & vbTab & "X" & vbTab & "Y" & vbTab & "Orientation" & vbTab & "Side")
 
-        comps = PcbDocument.DesignObjects(EPcbSelectionType.epcbSelectAll, EPcbComponentType.epcbCompGeneral, EPcbCelltype.epcbCelltypePackage, "*")
+        comps = PcbDocument.Components(EPcbSelectionType.epcbSelectAll, EPcbComponentType.epcbCompGeneral, EPcbCelltype.epcbCelltypePackage, "*")
 
         ' The bar advances one step per component, so it reaches its maximum when the loop ends.
         pb_status.Maximum = comps.Count
@@ -69,7 +69,7 @@ Partial Public Class MainForm
 
             pb_status.PerformStep()
             ' DoEvents lets the label and progress bar repaint while the loop runs.
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
         Next
 
@@ -185,7 +185,7 @@ Partial Public Class MainForm
         Dim delta_d As Double
 
 
-        comps = PcbDocument.DesignObjects(EPcbSelectionType.epcbSelectSelected, EPcbComponentType.epcbCompAll, EPcbCelltype.epcbCelltypePackage, "*")
+        comps = PcbDocument.Components(EPcbSelectionType.epcbSelectSelected, EPcbComponentType.epcbCompAll, EPcbCelltype.epcbCelltypePackage, "*")
         For Each comp As Component In comps
             compgrp.Add(comp)
             comp_refs.Add(comp.RefDes)
@@ -288,7 +288,7 @@ Partial Public Class MainForm
     Public Function cmd_OnMouseDown(button As EPcbMouseButton, _
                                      flags As EPcbKeyboardFlags, _
                                      x As Double, _
-                                     y As Double) As Boolean
+                                     y As Double) As Boolean Handles cmd.OnMouseDown
         ' True is returned only for the left button.
         If button = EPcbMouseButton.epcbMouseButtonLeft Then
             sel_bspt = New Point2D(x, y)
@@ -307,7 +307,7 @@ Partial Public Class MainForm
                                      x1 As Double, _
                                      y1 As Double, _
                                      x2 As Double, _
-                                     y2 As Double) As Boolean
+                                     y2 As Double) As Boolean Handles cmd.OnMouseDrag
 
         If button = EPcbMouseButton.epcbMouseButtonLeft Then
             If mouse_ctr = 1 Then
@@ -329,7 +329,7 @@ Partial Public Class MainForm
                                         x1 As Double, _
                                         y1 As Double, _
                                         x2 As Double, _
-                                        y2 As Double) As Boolean
+                                        y2 As Double) As Boolean Handles cmd.OnMouseEndDrag
         If button = EPcbMouseButton.epcbMouseButtonLeft Then
             sel_endpt = New Point2D(x2, y2)
             ' Resetting the flag stops later drags from drawing until the next left press.
@@ -344,7 +344,16 @@ Partial Public Class MainForm
         End If
     End Function
 
-    Public Function cmd_OnTerminate() As Boolean
+    ''' <summary>
+    ''' Starts the interactive window pick: each window dragged in the design becomes a group
+    ''' (cmd_OnMouseEndDrag), and ending the command saves them (cmd_OnTerminate).
+    ''' </summary>
+    Public Sub select_component_groups_starter()
+        mouse_ctr = 0
+        cmd = PcbGui.RegisterCommand("Select Component Groups")
+    End Sub
+
+    Public Function cmd_OnTerminate() As Boolean Handles cmd.OnTerminate
         ' Each group is refreshed, then added to the saved list only if no saved group has the
         ' same name. A saved group with the same name keeps its earlier version.
         If saved_comp_groups Is Nothing Then
@@ -511,9 +520,9 @@ Partial Public Class MainForm
 
 
         lbl_status.Text = "Group Align and Condense in progress . . ."
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
-        comps = PcbDocument.DesignObjects(EPcbSelectionType.epcbSelectSelected, EPcbComponentType.epcbCompAll, EPcbCelltype.epcbCelltypePackage, "*")
+        comps = PcbDocument.Components(EPcbSelectionType.epcbSelectSelected, EPcbComponentType.epcbCompAll, EPcbCelltype.epcbCelltypePackage, "*")
 
         'find the component group that is nearest to the origin.  That component 
         'group is going to be the datum location for the align and condense
@@ -626,12 +635,12 @@ Partial Public Class MainForm
                 ' afterwards.
                 update_component_group_location()
 
-                comps = PcbDocument.DesignObjects(EPcbSelectionType.epcbSelectSelected, EPcbComponentType.epcbCompAll, EPcbCelltype.epcbCelltypePackage, "*")
+                comps = PcbDocument.Components(EPcbSelectionType.epcbSelectSelected, EPcbComponentType.epcbCompAll, EPcbCelltype.epcbCelltypePackage, "*")
                 comps.Selected = 0
 
 
                 lbl_status.Text = "Done with Group Align and Condense"
-                Application.DoEvents()
+                System.Windows.Forms.Application.DoEvents()
 
         End Select
     End Sub
@@ -660,10 +669,10 @@ Partial Public Class MainForm
         Dim cur_comp_group_name, next_comp_group_name As String
 
         lbl_status.Text = "Swapping Component Groups . . ."
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
 
-        comps = PcbDocument.DesignObjects(EPcbSelectionType.epcbSelectSelected, EPcbComponentType.epcbCompAll, EPcbCelltype.epcbCelltypePackage, "*")
+        comps = PcbDocument.Components(EPcbSelectionType.epcbSelectSelected, EPcbComponentType.epcbCompAll, EPcbCelltype.epcbCelltypePackage, "*")
 
         For Each comp In comps
 
@@ -743,11 +752,11 @@ Partial Public Class MainForm
                 Next
 
                 update_component_group_location()
-                comps = PcbDocument.DesignObjects(EPcbSelectionType.epcbSelectSelected, EPcbComponentType.epcbCompAll, EPcbCelltype.epcbCelltypePackage, "*")
+                comps = PcbDocument.Components(EPcbSelectionType.epcbSelectSelected, EPcbComponentType.epcbCompAll, EPcbCelltype.epcbCelltypePackage, "*")
                 comps.Selected = 0
 
                 lbl_status.Text = "Done with Component Swap."
-                Application.DoEvents()
+                System.Windows.Forms.Application.DoEvents()
 
         End Select
 

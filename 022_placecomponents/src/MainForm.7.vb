@@ -15,7 +15,7 @@ Partial Public Class MainForm
 
         Dim group_refs As List(Of String)
 
-        Dim comps As MGCPCB.Components = PcbDocument(MGCPCB.EPcbSelectionType.epcbSelectSelected, MGCPCB.EPcbComponentType.epcbCompAll, MGCPCB.EPcbCelltype.epcbCelltypePackage, "*")
+        Dim comps As MGCPCB.Components = PcbDocument.Components(MGCPCB.EPcbSelectionType.epcbSelectSelected, MGCPCB.EPcbComponentType.epcbCompAll, MGCPCB.EPcbCelltype.epcbCelltypePackage, "*")
         For Each selected_comp As MGCPCB.Component In comps
             'add the component group of the selected component to the selected component groups
             comp_ref = selected_comp.RefDes
@@ -197,7 +197,7 @@ redo_line_compare:
             comps.Selected = True
         Next
         'and update again to include selected comp groups
-        comps = PcbDocument(MGCPCB.EPcbSelectionType.epcbSelectSelected, MGCPCB.EPcbComponentType.epcbCompAll, MGCPCB.EPcbCelltype.epcbCelltypePackage, "*")
+        comps = PcbDocument.Components(MGCPCB.EPcbSelectionType.epcbSelectSelected, MGCPCB.EPcbComponentType.epcbCompAll, MGCPCB.EPcbCelltype.epcbCelltypePackage, "*")
         'set location data for each comp_group
         update_component_group_location()
 
@@ -403,7 +403,7 @@ next_group1_comp_grp:
             comps.Selected = True
         Next
         'and update again to include selected comp groups
-        comps = PcbDocument(MGCPCB.EPcbSelectionType.epcbSelectSelected, MGCPCB.EPcbComponentType.epcbCompAll, MGCPCB.EPcbCelltype.epcbCelltypePackage, "*")
+        comps = PcbDocument.Components(MGCPCB.EPcbSelectionType.epcbSelectSelected, MGCPCB.EPcbComponentType.epcbCompAll, MGCPCB.EPcbCelltype.epcbCelltypePackage, "*")
         'set location data for each comp_group
         update_component_group_location()
 
@@ -466,7 +466,7 @@ next_group1_comp_grp:
 
         'get total count for each ref
         For Each net As MGCPCB.Net In nets
-            Dim pins = net(MGCPCB.EPcbSelectionType.epcbSelectAll)
+            Dim pins = net.Pins(MGCPCB.EPcbSelectionType.epcbSelectAll)
             For Each pin As MGCPCB.Pin In pins
                 Dim comp = pin.Component
 
@@ -570,7 +570,7 @@ next_group1_comp_grp:
                             on_bottom = -1
                         End If
 
-                        comp_posx = comp(MGCPCB.EPcbUnit.epcbUnitCurrent)
+                        comp_posx = comp.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent)
                         comp_posy = comp.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent)
                         comp_rot = mirror_angle_about_x_axis(comp.Orientation(MGCPCB.EPcbAngleUnit.epcbAngleUnitDegrees))
 
@@ -599,7 +599,7 @@ next_group1_comp_grp:
                     cg_comps = cg.comps
                     For Each comp As MGCPCB.Component In cg_comps
                         'find original center coordinates 
-                        comp_posx = comp(MGCPCB.EPcbUnit.epcbUnitCurrent)
+                        comp_posx = comp.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent)
                         comp_posy = comp.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent)
 
                         dx = comp_posx - cx
@@ -616,7 +616,7 @@ next_group1_comp_grp:
 
                         ' MoveRelative takes deltas, so the target is converted back into a delta
                         ' from the part's current position.
-                        dx = new_x - comp(MGCPCB.EPcbUnit.epcbUnitCurrent)
+                        dx = new_x - comp.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent)
                         dy = new_y - comp.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent)
                         comp.MoveRelative(dx, dy, PcbDocument.CurrentUnit)
 
@@ -664,7 +664,7 @@ next_group1_comp_grp:
         Next
     End Sub
 
-    Public Function cmd_OnMouseMove(button As MGCPCB.EPcbMouseButton, flags As MGCPCB.EPcbKeyboardFlags, x As Double, y As Double) As Boolean
+    Public Function cmd_OnMouseMove(button As MGCPCB.EPcbMouseButton, flags As MGCPCB.EPcbKeyboardFlags, x As Double, y As Double) As Boolean Handles cmd.OnMouseMove
     End Function
 
 End Class

@@ -26,7 +26,7 @@ Partial Public Class MainForm
         Dim currgroup As comp_group
         Dim refs As List(Of String)
         Dim groupnames_to_delete As New List(Of String)
-        selected_components = PcbDocument(MGCPCB.EPcbSelectionType.epcbSelectSelected, MGCPCB.EPcbComponentType.epcbCompAll, MGCPCB.EPcbCelltype.epcbCelltypePackage, "*")
+        selected_components = PcbDocument.Components(MGCPCB.EPcbSelectionType.epcbSelectSelected, MGCPCB.EPcbComponentType.epcbCompAll, MGCPCB.EPcbCelltype.epcbCelltypePackage, "*")
         For Each curr_comp In selected_components
             Dim currref As String = curr_comp.RefDes
             For Each currgroup In saved_comp_groups
@@ -57,7 +57,7 @@ Partial Public Class MainForm
         Dim list_of_center_coords As New List(Of Double())
         Dim listofrefs_to_reset As New List(Of String)
         lbl_status.Text = "Updating component group locations . . ."
-        selected_components = PcbDocument(MGCPCB.EPcbSelectionType.epcbSelectSelected, MGCPCB.EPcbComponentType.epcbCompAll, MGCPCB.EPcbCelltype.epcbCelltypePackage, "*")
+        selected_components = PcbDocument.Components(MGCPCB.EPcbSelectionType.epcbSelectSelected, MGCPCB.EPcbComponentType.epcbCompAll, MGCPCB.EPcbCelltype.epcbCelltypePackage, "*")
         For Each currcomp In selected_components
             firstref = currcomp.RefDes
             For Each currgroup In saved_comp_groups
@@ -202,7 +202,7 @@ Partial Public Class MainForm
                 new_SB.AppendLine(nettotest)
                 If nets_in_pcb.Contains(nettotest) Then
                     net = PcbDocument.FindNet(nettotest)
-                    pins = net(MGCPCB.EPcbSelectionType.epcbSelectAll)
+                    pins = net.Pins(MGCPCB.EPcbSelectionType.epcbSelectAll)
                     pins_list.Clear()
                     For Each pin In pins
                         pins_list.Add(pin.Component.RefDes & "-" & pin.Name)

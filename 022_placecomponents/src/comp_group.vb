@@ -232,7 +232,7 @@ Public Class comp_group
             ' DRAW LINE
             line = New mod_vector_operations.Line(first_pin.PositionX(EPcbUnit.epcbUnitCurrent), first_pin.PositionY(EPcbUnit.epcbUnitCurrent), last_pin.PositionX(EPcbUnit.epcbUnitCurrent), last_pin.PositionY(EPcbUnit.epcbUnitCurrent))
             ' The trace variant below does not make these two calls on its line.
-            line.set_vector()
+            line.update_vector()
             line.set_x2y2()
             pin_netlines.Add(line)
         End If

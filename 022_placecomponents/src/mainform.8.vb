@@ -18,9 +18,9 @@ Partial Public Class MainForm
         ClearMotionGraphics()
         ClearMotionGraphics0()
 
-        cmd_status.BackColor = Color.DarkRed
+        cmd_status.BackColor = System.Drawing.Color.DarkRed
         lbl_status.Text = "Ordering components by net connections . . ."
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         Dim str_net As String
 
@@ -233,7 +233,7 @@ Partial Public Class MainForm
             PcbDocument.TransactionEnd(False)
         End Try
 
-        cmd_status.BackColor = Color.DarkGreen
+        cmd_status.BackColor = System.Drawing.Color.DarkGreen
         lbl_status.Text = "Ordering components by net connections is complete."
 
     End Sub
@@ -326,7 +326,7 @@ Partial Public Class MainForm
         cbo_grp_clearance.Items.Clear()
 
         'Find two package components on the same layer to read the component to component clearance.
-        comps = PcbDocument(EPcbSelectionType.epcbSelectAll, EPcbComponentType.epcbCompAll, EPcbCelltype.epcbCelltypePackage, "*")
+        comps = PcbDocument.Components(EPcbSelectionType.epcbSelectAll, EPcbComponentType.epcbCompAll, EPcbCelltype.epcbCelltypePackage, "*")
         ii = 0
         ' comp1 is the first package component. The loop stops at the first later component on the
         ' same layer. If none shares the layer, comp2 is left as the last component seen.
@@ -432,7 +432,7 @@ Partial Public Class MainForm
     ''' </summary>
     Public Sub set_status(ByVal str As String)
         lbl_status.Text = str
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
     End Sub
 
     ''' <summary>

@@ -98,7 +98,7 @@ Module mod_Automation_Module
         version_set_path = ""
         prog_id = -1
         'Determines whether the Selected_Version.txt file exists and where
-        local_app_data = System.Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) + TS_Name
+        local_app_data = System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData) + TS_Name
         If IO.Directory.Exists(local_app_data) Then
             version_set_path = local_app_data + "\Selected_Version.txt"
         End If

@@ -309,10 +309,10 @@ Module mod_placement
         If lcomps.Count > 2000 Then
             iterations_per_column = Int(lcomps.Count / 1000)
             iterations_per_column = iterations_per_column * 3 + 1
-            end_x = extrema.X - (extrema.MaxX - extrema.X) / 4 * Int((iterations_per_column - 6) / 2)
+            end_x = extrema.MinX - (extrema.MaxX - extrema.MinX) / 4 * Int((iterations_per_column - 6) / 2)
         Else
             iterations_per_column = 6
-            end_x = extrema.X
+            end_x = extrema.MinX
         End If
         start_x1 = end_x
         ' Rows start 1000 units below the lowest edge of the board outline and grow downward.
@@ -444,13 +444,13 @@ Module mod_placement
         End If
         ' These are offsets from the part origin to the outline's left and top edges. The move
         ' therefore puts the outline's top-left corner, not the origin, at (x, y).
-        x1 = comp.X - extremabb.X
+        x1 = comp.PositionX - extremabb.MinX
         y1 = comp.PositionY - extremabb.MaxY
         If PcbDocument.TransactionStart(MGCPCB.EPcbDRCMode.epcbDRCModeNone) = True Then
             comp.Move(x + x1, y + y1, MGCPCB.EPcbUnit.epcbUnitCurrent)
             PcbDocument.TransactionEnd(True)
         End If
-        width = extremabb.MaxX - extremabb.X
+        width = extremabb.MaxX - extremabb.MinX
         ' This returns the next free x with a 100 unit gap: x of 0 and an outline 200 wide give
         ' 300.
         new_x = x + width + 100
@@ -500,7 +500,7 @@ Module mod_placement
         area = 0
         For Each placement_outline In placement_outlines
             extremabb = placement_outline.Extrema
-            xo = extremabb.MaxX - extremabb.X
+            xo = extremabb.MaxX - extremabb.MinX
             yo = extremabb.MaxY - extremabb.MinY
             ' The largest outline bounding-box area is kept, truncated. A part with no placement
             ' outline counts as 0 and adds nothing to its group's area.
@@ -529,7 +529,7 @@ Module mod_placement
             extremabb = placement_outline.Extrema
             Exit For
         Next
-        min_x = extremabb.X
+        min_x = extremabb.MinX
         max_x = extremabb.MaxX
         value = max_x - min_x
         Return value
@@ -638,7 +638,7 @@ Module mod_placement
             With example_comp
                 .PartNumber = comp.CellName
                 .Rotation = comp.Orientation(MGCPCB.EPcbAngleUnit.epcbAngleUnitDegrees)
-                .x = comp.X
+                .x = comp.PositionX
                 .y = comp.PositionY
                 .num_pins = comp.Pins("*").Count()
                 pins = comp.Pins("*")
@@ -792,7 +792,7 @@ Module mod_placement
             With match_comp
                 .PartNumber = comp.CellName
                 .Rotation = comp.Orientation(MGCPCB.EPcbAngleUnit.epcbAngleUnitDegrees)
-                .x = comp.X
+                .x = comp.PositionX
                 .y = comp.PositionY
                 .num_pins = comp.Pins("*").Count()
                 pins = comp.Pins("*")

@@ -611,6 +611,19 @@ Public Module mod_public_items
     End Sub
 
     ''' <summary>
+    ''' As 010_placedesignators has it: an existing layer is emptied rather than recreated, and the
+    ''' layer is made visible in either case.
+    ''' </summary>
+    Public Sub CreateUserLayer(ByVal UserLayerName As String, ByVal doc As MGCPCB.Document)
+        If doc.FindUserLayer(UserLayerName) Is Nothing Then
+            doc.SetupParameter.PutUserLayer(UserLayerName)
+        Else
+            clear_user_layer(UserLayerName, doc)
+        End If
+        doc.ActiveView.DisplayControl.UserLayer(UserLayerName) = True
+    End Sub
+
+    ''' <summary>
     ''' Needs a selection, and returns quietly without one. Heights are read in current document
     ''' units. The strict &gt; keeps the first component reached when heights tie. Afterwards only
     ''' the tallest component is left selected.
@@ -655,8 +668,8 @@ Public Module mod_public_items
             comps = part.Components
             For Each comp In comps
                 If comp.Selected = True Then
-                    If CType(part, MGCPCB.IMGCPCBPart)(MGCPCB.EPcbUnit.epcbUnitCurrent) > max_height Then
-                        max_height = CType(part, MGCPCB.IMGCPCBPart)(MGCPCB.EPcbUnit.epcbUnitCurrent)
+                    If CType(part, MGCPCB.IMGCPCBPart).Height(MGCPCB.EPcbUnit.epcbUnitCurrent) > max_height Then
+                        max_height = CType(part, MGCPCB.IMGCPCBPart).Height(MGCPCB.EPcbUnit.epcbUnitCurrent)
                         max_refdes = comp.RefDes
                     End If
                 End If
@@ -728,12 +741,12 @@ Public Module mod_public_items
                 If some_selected = True Then
                     If comp.Selected = True Then
                         ' The >= makes the threshold inclusive.
-                        If CType(part, MGCPCB.IMGCPCBPart)(MGCPCB.EPcbUnit.epcbUnitMils) >= height_threshold Then
+                        If CType(part, MGCPCB.IMGCPCBPart).Height(MGCPCB.EPcbUnit.epcbUnitMils) >= height_threshold Then
                             refdes_array.Add(comp.RefDes)
                         End If
                     End If
                 Else
-                    If CType(part, MGCPCB.IMGCPCBPart)(MGCPCB.EPcbUnit.epcbUnitMils) >= height_threshold Then
+                    If CType(part, MGCPCB.IMGCPCBPart).Height(MGCPCB.EPcbUnit.epcbUnitMils) >= height_threshold Then
                         refdes_array.Add(comp.RefDes)
                     End If
                 End If
@@ -1234,19 +1247,19 @@ Public Module mod_public_items
 
             cvia = kvp.Value
 
-            If CType(ft, MGCPCB.IMGCPCBFromTo).ToX(MGCPCB.EPcbUnit.epcbUnitCurrent) = CType(cvia, MGCPCB.IMGCPCBVia)(MGCPCB.EPcbUnit.epcbUnitCurrent) And CType(ft, MGCPCB.IMGCPCBFromTo).ToY(MGCPCB.EPcbUnit.epcbUnitCurrent) = CType(cvia, MGCPCB.IMGCPCBVia).PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent) Then
+            If CType(ft, MGCPCB.IMGCPCBFromTo).ToX(MGCPCB.EPcbUnit.epcbUnitCurrent) = CType(cvia, MGCPCB.IMGCPCBVia).PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent) And CType(ft, MGCPCB.IMGCPCBFromTo).ToY(MGCPCB.EPcbUnit.epcbUnitCurrent) = CType(cvia, MGCPCB.IMGCPCBVia).PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent) Then
 
                 ' The via sits at the To end, so the line runs From to To and always ends at the
                 ' end the routing touches.
-                p_line = New Line(CType(ft, MGCPCB.IMGCPCBFromTo)(MGCPCB.EPcbUnit.epcbUnitCurrent), CType(ft, MGCPCB.IMGCPCBFromTo).FromY(MGCPCB.EPcbUnit.epcbUnitCurrent), CType(ft, MGCPCB.IMGCPCBFromTo).ToX(MGCPCB.EPcbUnit.epcbUnitCurrent), CType(ft, MGCPCB.IMGCPCBFromTo).ToY(MGCPCB.EPcbUnit.epcbUnitCurrent))
+                p_line = New Line(CType(ft, MGCPCB.IMGCPCBFromTo).FromX(MGCPCB.EPcbUnit.epcbUnitCurrent), CType(ft, MGCPCB.IMGCPCBFromTo).FromY(MGCPCB.EPcbUnit.epcbUnitCurrent), CType(ft, MGCPCB.IMGCPCBFromTo).ToX(MGCPCB.EPcbUnit.epcbUnitCurrent), CType(ft, MGCPCB.IMGCPCBFromTo).ToY(MGCPCB.EPcbUnit.epcbUnitCurrent))
 
             End If
 
-            If CType(ft, MGCPCB.IMGCPCBFromTo)(MGCPCB.EPcbUnit.epcbUnitCurrent) = CType(cvia, MGCPCB.IMGCPCBVia)(MGCPCB.EPcbUnit.epcbUnitCurrent) And CType(ft, MGCPCB.IMGCPCBFromTo).FromY(MGCPCB.EPcbUnit.epcbUnitCurrent) = CType(cvia, MGCPCB.IMGCPCBVia).PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent) Then
+            If CType(ft, MGCPCB.IMGCPCBFromTo).FromX(MGCPCB.EPcbUnit.epcbUnitCurrent) = CType(cvia, MGCPCB.IMGCPCBVia).PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent) And CType(ft, MGCPCB.IMGCPCBFromTo).FromY(MGCPCB.EPcbUnit.epcbUnitCurrent) = CType(cvia, MGCPCB.IMGCPCBVia).PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent) Then
 
                 ' The via sits at the From end, so the line is reversed and again ends at the end
                 ' the routing touches.
-                p_line = New Line(CType(ft, MGCPCB.IMGCPCBFromTo).ToX(MGCPCB.EPcbUnit.epcbUnitCurrent), CType(ft, MGCPCB.IMGCPCBFromTo).ToY(MGCPCB.EPcbUnit.epcbUnitCurrent), CType(ft, MGCPCB.IMGCPCBFromTo)(MGCPCB.EPcbUnit.epcbUnitCurrent), CType(ft, MGCPCB.IMGCPCBFromTo).FromY(MGCPCB.EPcbUnit.epcbUnitCurrent))
+                p_line = New Line(CType(ft, MGCPCB.IMGCPCBFromTo).ToX(MGCPCB.EPcbUnit.epcbUnitCurrent), CType(ft, MGCPCB.IMGCPCBFromTo).ToY(MGCPCB.EPcbUnit.epcbUnitCurrent), CType(ft, MGCPCB.IMGCPCBFromTo).FromX(MGCPCB.EPcbUnit.epcbUnitCurrent), CType(ft, MGCPCB.IMGCPCBFromTo).FromY(MGCPCB.EPcbUnit.epcbUnitCurrent))
 
             End If
 
@@ -1261,29 +1274,29 @@ Public Module mod_public_items
 
             For Each trace_segment In trace_segments
 
-                If CType(trace_segment, MGCPCB.IMGCPCBTraceSegment)(MGCPCB.EPcbUnit.epcbUnitCurrent) = CType(ft, MGCPCB.IMGCPCBFromTo)(MGCPCB.EPcbUnit.epcbUnitCurrent) And CType(trace_segment, MGCPCB.IMGCPCBTraceSegment).Point1Y(MGCPCB.EPcbUnit.epcbUnitCurrent) = CType(ft, MGCPCB.IMGCPCBFromTo).FromY(MGCPCB.EPcbUnit.epcbUnitCurrent) Then
+                If CType(trace_segment, MGCPCB.IMGCPCBTraceSegment).Point1X(MGCPCB.EPcbUnit.epcbUnitCurrent) = CType(ft, MGCPCB.IMGCPCBFromTo).FromX(MGCPCB.EPcbUnit.epcbUnitCurrent) And CType(trace_segment, MGCPCB.IMGCPCBTraceSegment).Point1Y(MGCPCB.EPcbUnit.epcbUnitCurrent) = CType(ft, MGCPCB.IMGCPCBFromTo).FromY(MGCPCB.EPcbUnit.epcbUnitCurrent) Then
 
                     ' Same rule as for vias: when a segment end meets the From end, the line runs
                     ' To to From so it finishes at that end.
-                    p_line = New Line(CType(ft, MGCPCB.IMGCPCBFromTo).ToX(MGCPCB.EPcbUnit.epcbUnitCurrent), CType(ft, MGCPCB.IMGCPCBFromTo).ToY(MGCPCB.EPcbUnit.epcbUnitCurrent), CType(ft, MGCPCB.IMGCPCBFromTo)(MGCPCB.EPcbUnit.epcbUnitCurrent), CType(ft, MGCPCB.IMGCPCBFromTo).FromY(MGCPCB.EPcbUnit.epcbUnitCurrent))
+                    p_line = New Line(CType(ft, MGCPCB.IMGCPCBFromTo).ToX(MGCPCB.EPcbUnit.epcbUnitCurrent), CType(ft, MGCPCB.IMGCPCBFromTo).ToY(MGCPCB.EPcbUnit.epcbUnitCurrent), CType(ft, MGCPCB.IMGCPCBFromTo).FromX(MGCPCB.EPcbUnit.epcbUnitCurrent), CType(ft, MGCPCB.IMGCPCBFromTo).FromY(MGCPCB.EPcbUnit.epcbUnitCurrent))
 
                 End If
 
-                If CType(trace_segment, MGCPCB.IMGCPCBTraceSegment).Point2X(MGCPCB.EPcbUnit.epcbUnitCurrent) = CType(ft, MGCPCB.IMGCPCBFromTo)(MGCPCB.EPcbUnit.epcbUnitCurrent) And CType(trace_segment, MGCPCB.IMGCPCBTraceSegment).Point2Y(MGCPCB.EPcbUnit.epcbUnitCurrent) = CType(ft, MGCPCB.IMGCPCBFromTo).FromY(MGCPCB.EPcbUnit.epcbUnitCurrent) Then
+                If CType(trace_segment, MGCPCB.IMGCPCBTraceSegment).Point2X(MGCPCB.EPcbUnit.epcbUnitCurrent) = CType(ft, MGCPCB.IMGCPCBFromTo).FromX(MGCPCB.EPcbUnit.epcbUnitCurrent) And CType(trace_segment, MGCPCB.IMGCPCBTraceSegment).Point2Y(MGCPCB.EPcbUnit.epcbUnitCurrent) = CType(ft, MGCPCB.IMGCPCBFromTo).FromY(MGCPCB.EPcbUnit.epcbUnitCurrent) Then
 
-                    p_line = New Line(CType(ft, MGCPCB.IMGCPCBFromTo).ToX(MGCPCB.EPcbUnit.epcbUnitCurrent), CType(ft, MGCPCB.IMGCPCBFromTo).ToY(MGCPCB.EPcbUnit.epcbUnitCurrent), CType(ft, MGCPCB.IMGCPCBFromTo)(MGCPCB.EPcbUnit.epcbUnitCurrent), CType(ft, MGCPCB.IMGCPCBFromTo).FromY(MGCPCB.EPcbUnit.epcbUnitCurrent))
+                    p_line = New Line(CType(ft, MGCPCB.IMGCPCBFromTo).ToX(MGCPCB.EPcbUnit.epcbUnitCurrent), CType(ft, MGCPCB.IMGCPCBFromTo).ToY(MGCPCB.EPcbUnit.epcbUnitCurrent), CType(ft, MGCPCB.IMGCPCBFromTo).FromX(MGCPCB.EPcbUnit.epcbUnitCurrent), CType(ft, MGCPCB.IMGCPCBFromTo).FromY(MGCPCB.EPcbUnit.epcbUnitCurrent))
 
                 End If
 
-                If CType(trace_segment, MGCPCB.IMGCPCBTraceSegment)(MGCPCB.EPcbUnit.epcbUnitCurrent) = CType(ft, MGCPCB.IMGCPCBFromTo).ToX(MGCPCB.EPcbUnit.epcbUnitCurrent) And CType(trace_segment, MGCPCB.IMGCPCBTraceSegment).Point1Y(MGCPCB.EPcbUnit.epcbUnitCurrent) = CType(ft, MGCPCB.IMGCPCBFromTo).ToY(MGCPCB.EPcbUnit.epcbUnitCurrent) Then
+                If CType(trace_segment, MGCPCB.IMGCPCBTraceSegment).Point1X(MGCPCB.EPcbUnit.epcbUnitCurrent) = CType(ft, MGCPCB.IMGCPCBFromTo).ToX(MGCPCB.EPcbUnit.epcbUnitCurrent) And CType(trace_segment, MGCPCB.IMGCPCBTraceSegment).Point1Y(MGCPCB.EPcbUnit.epcbUnitCurrent) = CType(ft, MGCPCB.IMGCPCBFromTo).ToY(MGCPCB.EPcbUnit.epcbUnitCurrent) Then
 
                     ' A segment end at the To end gives a line running From to To.
-                    p_line = New Line(CType(ft, MGCPCB.IMGCPCBFromTo)(MGCPCB.EPcbUnit.epcbUnitCurrent), CType(ft, MGCPCB.IMGCPCBFromTo).FromY(MGCPCB.EPcbUnit.epcbUnitCurrent), CType(ft, MGCPCB.IMGCPCBFromTo).ToX(MGCPCB.EPcbUnit.epcbUnitCurrent), CType(ft, MGCPCB.IMGCPCBFromTo).ToY(MGCPCB.EPcbUnit.epcbUnitCurrent))
+                    p_line = New Line(CType(ft, MGCPCB.IMGCPCBFromTo).FromX(MGCPCB.EPcbUnit.epcbUnitCurrent), CType(ft, MGCPCB.IMGCPCBFromTo).FromY(MGCPCB.EPcbUnit.epcbUnitCurrent), CType(ft, MGCPCB.IMGCPCBFromTo).ToX(MGCPCB.EPcbUnit.epcbUnitCurrent), CType(ft, MGCPCB.IMGCPCBFromTo).ToY(MGCPCB.EPcbUnit.epcbUnitCurrent))
                 End If
 
                 If CType(trace_segment, MGCPCB.IMGCPCBTraceSegment).Point2X(MGCPCB.EPcbUnit.epcbUnitCurrent) = CType(ft, MGCPCB.IMGCPCBFromTo).ToX(MGCPCB.EPcbUnit.epcbUnitCurrent) And CType(trace_segment, MGCPCB.IMGCPCBTraceSegment).Point2Y(MGCPCB.EPcbUnit.epcbUnitCurrent) = CType(ft, MGCPCB.IMGCPCBFromTo).ToY(MGCPCB.EPcbUnit.epcbUnitCurrent) Then
 
-                    p_line = New Line(CType(ft, MGCPCB.IMGCPCBFromTo)(MGCPCB.EPcbUnit.epcbUnitCurrent), CType(ft, MGCPCB.IMGCPCBFromTo).FromY(MGCPCB.EPcbUnit.epcbUnitCurrent), CType(ft, MGCPCB.IMGCPCBFromTo).ToX(MGCPCB.EPcbUnit.epcbUnitCurrent), CType(ft, MGCPCB.IMGCPCBFromTo).ToY(MGCPCB.EPcbUnit.epcbUnitCurrent))
+                    p_line = New Line(CType(ft, MGCPCB.IMGCPCBFromTo).FromX(MGCPCB.EPcbUnit.epcbUnitCurrent), CType(ft, MGCPCB.IMGCPCBFromTo).FromY(MGCPCB.EPcbUnit.epcbUnitCurrent), CType(ft, MGCPCB.IMGCPCBFromTo).ToX(MGCPCB.EPcbUnit.epcbUnitCurrent), CType(ft, MGCPCB.IMGCPCBFromTo).ToY(MGCPCB.EPcbUnit.epcbUnitCurrent))
                 End If
             Next
 
@@ -1372,7 +1385,7 @@ Public Module mod_public_items
                 ' Endpoints are keyed as x_y text from Double.ToString, so two points match only
                 ' when their printed values are identical. The "_" separator never occurs inside a
                 ' number, so Split can recover both parts.
-                pt_str = CType(trace_segment, MGCPCB.IMGCPCBTraceSegment)(MGCPCB.EPcbUnit.epcbUnitCurrent).ToString & "_" & CType(trace_segment, MGCPCB.IMGCPCBTraceSegment).Point1Y(MGCPCB.EPcbUnit.epcbUnitCurrent).ToString
+                pt_str = CType(trace_segment, MGCPCB.IMGCPCBTraceSegment).Point1X(MGCPCB.EPcbUnit.epcbUnitCurrent).ToString & "_" & CType(trace_segment, MGCPCB.IMGCPCBTraceSegment).Point1Y(MGCPCB.EPcbUnit.epcbUnitCurrent).ToString
 
                 'see if a point has already been entered into the list of trace_pts. This uses Dictionary which allows a key and vae pair.
                 If trace_pts.ContainsKey(pt_str) = False Then
@@ -1404,7 +1417,7 @@ Public Module mod_public_items
         Dim test_str As String
         Dim p As Point2D = Nothing
         ' The pin location is keyed the same way so it can be excluded from the dangling ends.
-        test_str = CType(pin, MGCPCB.IMGCPCBPin)(MGCPCB.EPcbUnit.epcbUnitCurrent).ToString & "_" & CType(pin, MGCPCB.IMGCPCBPin).PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent).ToString
+        test_str = CType(pin, MGCPCB.IMGCPCBPin).PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent).ToString & "_" & CType(pin, MGCPCB.IMGCPCBPin).PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent).ToString
 
         ' Dictionary order decides which single-use endpoint comes first when there are several.
         For Each kvp As KeyValuePair(Of String, Integer) In trace_pts
@@ -1438,14 +1451,14 @@ Public Module mod_public_items
         Dim toy As Double 'to Y end
         Dim px, py As Double
 
-        px = CType(pin, MGCPCB.IMGCPCBPin)(MGCPCB.EPcbUnit.epcbUnitCurrent)
+        px = CType(pin, MGCPCB.IMGCPCBPin).PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent)
         py = CType(pin, MGCPCB.IMGCPCBPin).PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent)
 
-        If CType(ft, MGCPCB.IMGCPCBFromTo)(MGCPCB.EPcbUnit.epcbUnitCurrent) = px And CType(ft, MGCPCB.IMGCPCBFromTo).FromY(MGCPCB.EPcbUnit.epcbUnitCurrent) = py Then
+        If CType(ft, MGCPCB.IMGCPCBFromTo).FromX(MGCPCB.EPcbUnit.epcbUnitCurrent) = px And CType(ft, MGCPCB.IMGCPCBFromTo).FromY(MGCPCB.EPcbUnit.epcbUnitCurrent) = py Then
             tox = CType(ft, MGCPCB.IMGCPCBFromTo).ToX(MGCPCB.EPcbUnit.epcbUnitCurrent)
             toy = CType(ft, MGCPCB.IMGCPCBFromTo).ToY(MGCPCB.EPcbUnit.epcbUnitCurrent)
         Else
-            tox = CType(ft, MGCPCB.IMGCPCBFromTo)(MGCPCB.EPcbUnit.epcbUnitCurrent)
+            tox = CType(ft, MGCPCB.IMGCPCBFromTo).FromX(MGCPCB.EPcbUnit.epcbUnitCurrent)
             toy = CType(ft, MGCPCB.IMGCPCBFromTo).FromY(MGCPCB.EPcbUnit.epcbUnitCurrent)
         End If
 

@@ -95,7 +95,7 @@ Public Module mod_vector_operations
     Public Class Line
 
         ''' <summary>
-        ''' Vector and length are refreshed only by set_vector. Setting the coordinates does not
+        ''' Vector and length are refreshed only by update_vector. Setting the coordinates does not
         ''' update them, and the rotate and scale methods here change Vector without moving the end
         ''' point; call set_x2y2 afterwards.
         ''' </summary>
@@ -162,7 +162,7 @@ Public Module mod_vector_operations
         ''' <summary>
         ''' Example: (0,0) to (3,4) gives the vector (3,4) and length 5.
         ''' </summary>
-        Public Sub set_vector()
+        Public Sub update_vector()
             Dim v As New vector2
             v.X = EndX - StartX
             v.Y = EndY - StartY
@@ -212,7 +212,7 @@ Public Module mod_vector_operations
         End Sub
 
         ''' <summary>
-        ''' Keeps the vector and shifts both ends, so set_vector must have run before this.
+        ''' Keeps the vector and shifts both ends, so update_vector must have run before this.
         ''' </summary>
         Public Sub move(ByVal x, ByVal y)
             x1_ = x
@@ -221,7 +221,7 @@ Public Module mod_vector_operations
         End Sub
 
         ''' <summary>
-        ''' Vector stays Nothing and length stays 0 until set_vector is called.
+        ''' Vector stays Nothing and length stays 0 until update_vector is called.
         ''' </summary>
         Public Sub New(ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double)
             x1_ = x1
@@ -251,7 +251,7 @@ Public Module mod_vector_operations
             dy = new_coordinates(1) + StartY
             EndX = dx
             EndY = dy
-            set_vector()
+            update_vector()
         End Sub
     End Class
     '#########################################
@@ -321,7 +321,7 @@ Public Module mod_vector_operations
             End Set
         End Property
 
-        Public Sub set_vector()
+        Public Sub update_vector()
             Dim v As New vector2
             v.X = EndX - StartX
             v.Y = EndY - StartY
@@ -391,7 +391,7 @@ Public Module mod_vector_operations
             dy = new_coordinates(1) + StartY
             EndX = dx
             EndY = dy
-            set_vector()
+            update_vector()
         End Sub
     End Class
 
@@ -569,10 +569,11 @@ Public Module mod_vector_operations
     Function line_intersection_with_arc(ByVal arc As Arc, ByVal line As Line) As Point2D()
         '#########################################################
         Dim hb, ht, dvec As vector2
-        ' line must have had set_vector called: Vector drives the projection and length scales the
+        ' line must have had update_vector called: Vector drives the projection and length scales the
         ' step.
         Dim proj_pt As Point2D
         Dim d, t, ratio As Double
+        Dim results() As Point2D
         Dim p1, p2 As Point2D
         Dim p1_flag, p2_flag As Boolean
 
@@ -646,24 +647,24 @@ Public Module mod_vector_operations
         ' first.
         If p1_flag And p2_flag Then
 
-            line_intersection_with_arc = New Point2D(1) {}
-            line_intersection_with_arc(0) = p1
-            line_intersection_with_arc(1) = p2
-            Return line_intersection_with_arc
+            results = New Point2D(1) {}
+            results(0) = p1
+            results(1) = p2
+            Return results
 
         ElseIf p1_flag = False And p2_flag = False Then
             Return Nothing
         End If
 
-        line_intersection_with_arc = New Point2D(0) {}
+        results = New Point2D(0) {}
         If p1_flag Then
-            line_intersection_with_arc(0) = p1
+            results(0) = p1
         End If
         If p2_flag Then
-            line_intersection_with_arc(0) = p2
+            results(0) = p2
         End If
 
-        Return line_intersection_with_arc
+        Return results
 
     End Function
     '#########################################################
@@ -682,7 +683,7 @@ Public Module mod_vector_operations
         A = ((d ^ 2) - (r2 ^ 2) + (r1 ^ 2)) / (d * 2)
         h = Math.Sqrt(r1 ^ 2 - A ^ 2)
         l1 = New Line(arc1.CenterX, arc1.CenterY, arc2.CenterX, arc2.CenterY)
-        l1.set_vector()
+        l1.update_vector()
         scale = A / d
         Dim l2 As New Line(0, 0, 0, 0)
         ' l2 shares l1's vector2 object, so this scaling changes l1.Vector too.
@@ -734,20 +735,20 @@ Public Module mod_vector_operations
             Return Nothing
         End If
         If pt1_on_both And pt2_on_both Then
-            arc_intersection_with_arc = New Point2D(1) {}
-            arc_intersection_with_arc(0) = p1
-            arc_intersection_with_arc(1) = p2
+            results = New Point2D(1) {}
+            results(0) = p1
+            results(1) = p2
         Else
-            arc_intersection_with_arc = New Point2D(0) {}
+            results = New Point2D(0) {}
             If pt1_on_both = True Then
-                arc_intersection_with_arc(0) = p1
+                results(0) = p1
             End If
             If pt2_on_both = True Then
-                arc_intersection_with_arc(0) = p2
+                results(0) = p2
             End If
         End If
 
-        Return arc_intersection_with_arc
+        Return results
 
     End Function
     '#################################################################

@@ -231,6 +231,7 @@ Module Automation_Module
                         If InStr(ary.Item(i), vbTab) > 0 Then
                             ptmp = Split(ary.Item(i), vbTab)
                             If ptmp(0) = "id" Then prog_id = ptmp(1)
+                            If ptmp(0) = "mglaunch_path" Then mglaunch_path = ptmp(1)
                         End If
                     Next i
                 End If
@@ -344,6 +345,21 @@ validateErr:
             End Using
         End If
         Return ary
+    End Function
+    ''' <summary>
+    ''' Rotates (x, y) counter-clockwise by r degrees about the origin.
+    ''' </summary>
+    Public Function get_rotated_coordinate(ByVal x As Double, ByVal y As Double, ByVal r As Double) As Double()
+        Dim d(1) As Double
+        If r = 0 Then
+            d(0) = x
+            d(1) = y
+            Return d
+        End If
+        Dim rads As Double = r * Math.PI / 180
+        d(0) = x * Math.Cos(rads) - y * Math.Sin(rads)
+        d(1) = x * Math.Sin(rads) + y * Math.Cos(rads)
+        Return d
     End Function
     Public Function save_file(ByVal tmp As String, ByVal title As String, ByVal filename As String) As Boolean
         If filename = "" Then

@@ -10,10 +10,11 @@ Public Enum layer_type As Integer
 	dielectric = 3
 	via = 4
 	RF_wall = 5
-	''' <summary>
-	''' Values are explicit and skip 6 to 8, so board is 9.
-	''' </summary>
+	component = 6
+	non_via_plated_hole = 7
+	non_plated_hole = 8
 	board = 9
+	board_with_cutouts_bottom = 10
 End Enum
 
 Public Enum start_condition As Integer
@@ -21,4 +22,9 @@ Public Enum start_condition As Integer
 	surface = 1
 	vertex = 2
 	offset = 3
+End Enum
+
+Public Enum units As Integer
+	horizontal = 0
+	vertical = 1
 End Enum

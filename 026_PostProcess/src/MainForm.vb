@@ -17,6 +17,7 @@ Public Class MainForm
         ' setup runs before the unit switch because the switch reads pcbdoc, which the connect
         ' calls inside setup provide.
         setup()
+        If pcbdoc Is Nothing Then Exit Sub
         ovs_factor = 0.25
         ' ovs_factor starts as 0.25 in mils and is rescaled to the document's current unit. A unit
         ' other than the four listed leaves it at 0.25 and leaves every unit radio button
@@ -325,7 +326,7 @@ Public Class MainForm
         ' 53.
         border_thickness = CInt((frm.Width - frm.ClientSize.Width) / 2)
         title_bar_height = frm.Height - frm.ClientSize.Height - 2 * border_thickness
-        red_pen = New Pen(Color.Red)
+        red_pen = New Pen(System.Drawing.Color.Red)
         red_pen.Width = 4
 
         ' The test matches the exact type. Classes derived from Label take the recursive branch
@@ -446,6 +447,7 @@ Public Class MainForm
 
     Public Sub setup()
         export_from_expedition = True
+        setup_field_labels_and_exclusion_list()
 
         ' Disconnects first so the connect calls that follow start from fresh handles.
         PCB_Disconnect()
@@ -479,6 +481,7 @@ Public Class MainForm
         setup_paths()
 
         ' read_design_info_file reads from design_info_path, so it is pointed at filename first.
+        find_design_info_file()
         design_info_path = filename
         read_design_info_file()
 
@@ -1048,20 +1051,20 @@ Public Class MainForm
         ' see if Expedition is running and if it's running on the PCB database
         If pcb_running = True Then
 
-            path = pcbdoc.FullName
+            design_path = pcbdoc.FullName
             ' path ends with the backslash before the last "\PCB\". Example: "C:\Proj\PCB\b.pcb"
             ' gives "C:\Proj\". Without "\PCB\", InStrRev returns 0 and path is empty.
-            path = path.Substring(0, InStrRev(path, "\PCB\", , CompareMethod.Binary))
+            design_path = design_path.Substring(0, InStrRev(design_path, "\PCB\", , CompareMethod.Binary))
         Else
             MsgBox("Expedition must be running on the PCB database for this tool to work.")
             Me.Close()
 
             If dxd_running = True Then
-                path = prj.GetProjectPath + "\"
+                design_path = prj.GetProjectPath + "\"
             Else
                 If fab_running = True Then
-                    path = fabdoc.FullName
-                    path = path.Substring(0, InStrRev(path, "\PCB\", , CompareMethod.Binary))
+                    design_path = fabdoc.FullName
+                    design_path = design_path.Substring(0, InStrRev(design_path, "\PCB\", , CompareMethod.Binary))
                 Else
                     MsgBox("Fablink must be running on the Fabricaion (.pnl) database for this tool to work.")
                     Me.Close()
@@ -1071,8 +1074,8 @@ Public Class MainForm
                 ' When Xpedition is not on the PCB, the DxDesigner project path comes first. A
                 ' running Fablink then overrides it, and a running DE document overrides that.
                 If de_running = True Then
-                    path = dedoc.FullName
-                    path = path.Substring(0, InStrRev(path, "\PCB\", , CompareMethod.Binary))
+                    design_path = dedoc.FullName
+                    design_path = design_path.Substring(0, InStrRev(design_path, "\PCB\", , CompareMethod.Binary))
 
 
                 Else
@@ -1082,31 +1085,31 @@ Public Class MainForm
 
 
         End If
-        Debug.Print("path is: " & path)
+        Debug.Print("path is: " & design_path)
 
         ' The support and upload folders are created when missing. Later outputs are written into
         ' them.
-        support_docs_path = path & "Support_Documents\"
+        support_docs_path = design_path & "Support_Documents\"
         ' check for the existence of support_docs path: "Support_Documents\"
         If System.IO.Directory.Exists(support_docs_path) = False Then
             Directory.CreateDirectory(support_docs_path)
         End If
         readme_special_instructions_path = support_docs_path & "readme_special_instructions.txt"
 
-        upload_path = path & "_DATA_FOR_UPLOAD\"
+        upload_path = design_path & "_DATA_FOR_UPLOAD\"
 
         If System.IO.Directory.Exists(upload_path) = False Then
             Directory.CreateDirectory(upload_path)
         End If
-        bin_path = Application.StartupPath & "\"
+        bin_path = System.Windows.Forms.Application.StartupPath & "\"
         setup_path = bin_path & "setup_files\"
 
         layer_contents_file_path = support_docs_path & "layer_contents.txt"
         characterization_setup_file_path = setup_path & "characterization_setup_data.txt"
         characterization_data_path = support_docs_path & "characterization_data.txt"
         'now use the path variable to set the output paths
-        pcb_config_path = path & "PCB\Config\"
-        pcb_output_path = path & "PCB\Output\"
+        pcb_config_path = design_path & "PCB\Config\"
+        pcb_output_path = design_path & "PCB\Output\"
 
 
         ' In simulation mode the Fablink config paths and the 3D save path are never set.
@@ -1205,7 +1208,7 @@ Public Class MainForm
         pb = fabdoc.PanelBorder
 
         extrema = pb.Extrema
-        min_x = extrema(EPcbUnit.epcbUnitCurrent)
+        min_x = extrema.MinX(EPcbUnit.epcbUnitCurrent)
         max_x = extrema.MaxX(EPcbUnit.epcbUnitCurrent)
 
         min_y = extrema.MinY(EPcbUnit.epcbUnitCurrent)
@@ -1237,7 +1240,7 @@ Public Class MainForm
     End Sub
     Public Sub test_old_2()
         Dim str As String
-        Dim c As Contour
+        Dim c As MGCPCB.Contour
         Dim cs As MGCPCB.Contours
         Dim ex As MGCPCB.Extrema
 
@@ -1246,7 +1249,7 @@ Public Class MainForm
         For Each c In cs
             ex = c.Extrema
             str = str & c.Hole(EPcbUnit.epcbUnitCurrent).ToString & vbCrLf
-            str = str & "minx: " & ex(EPcbUnit.epcbUnitCurrent) & vbTab & "maxx: " & ex.MaxX(EPcbUnit.epcbUnitCurrent) & vbCrLf
+            str = str & "minx: " & ex.MinX(EPcbUnit.epcbUnitCurrent) & vbTab & "maxx: " & ex.MaxX(EPcbUnit.epcbUnitCurrent) & vbCrLf
 
         Next
         MsgBox(str)
@@ -1261,7 +1264,7 @@ Public Class MainForm
 
         bo = pcbdoc.BoardOutline
         ex = bo.Extrema
-        MsgBox("Extrema: minx: " & ex(EPcbUnit.epcbUnitCurrent) & vbTab & "miny: " & ex.MinY(EPcbUnit.epcbUnitCurrent) & vbTab & "maxx: " & ex.MaxX(EPcbUnit.epcbUnitCurrent) & vbTab & "maxy: " & ex.MaxY(EPcbUnit.epcbUnitCurrent))
+        MsgBox("Extrema: minx: " & ex.MinX(EPcbUnit.epcbUnitCurrent) & vbTab & "miny: " & ex.MinY(EPcbUnit.epcbUnitCurrent) & vbTab & "maxx: " & ex.MaxX(EPcbUnit.epcbUnitCurrent) & vbTab & "maxy: " & ex.MaxY(EPcbUnit.epcbUnitCurrent))
 
     End Sub
     ''' <summary>

@@ -66,7 +66,7 @@ Partial Public Class frm_create_hot_net_data
 
         lbl_status.Text = $"Collecting pins for net {net.Name} on layer {layer}"
         ' Lets the status label repaint before the long pin loop starts.
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         pins = net.Pins(EPcbSelectionType.epcbSelectAll)
         slen = pins.Count
         item_counter = 0
@@ -117,7 +117,7 @@ Partial Public Class frm_create_hot_net_data
             ' Int truncates the percentage, e.g. 3 of 7 items gives 42; the bar is reset to 0
             ' after each stage.
             pb_status.Value = Int((item_counter / slen) * 100)
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
         Next
         pb_status.Value = 0
 
@@ -148,7 +148,7 @@ Partial Public Class frm_create_hot_net_data
 
             item_counter = item_counter + 1
             pb_status.Value = Int((item_counter / slen) * 100)
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
         Next
         pb_status.Value = 0
         ' looks like that's only necessary to deal with native AD files.
@@ -164,7 +164,7 @@ Partial Public Class frm_create_hot_net_data
 
         ' ******************** VIAS *********************
         lbl_status.Text = $"Collecting vias for net {net.Name} on layer {layer}"
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         vias = net.Vias(EPcbSelectionType.epcbSelectAll)
         slen = vias.Count
         item_counter = 0
@@ -199,14 +199,14 @@ Partial Public Class frm_create_hot_net_data
 
             item_counter = item_counter + 1
             pb_status.Value = Int((item_counter / slen) * 100)
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
         Next
         pb_status.Value = 0
         ' ********************** PLANES***********************************
 
         lbl_status.Text = $"Collecting Planes for net {net.Name} on layer {layer}"
 
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         planeshapes = net.PlaneShapes(EPcbSelectionType.epcbSelectAll, layer)
         slen = planeshapes.Count
@@ -246,7 +246,7 @@ Partial Public Class frm_create_hot_net_data
             Next
             item_counter = item_counter + 1
             pb_status.Value = Int((item_counter / slen) * 100)
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
         Next
         pb_status.Value = 0
 
@@ -279,7 +279,7 @@ Partial Public Class frm_create_hot_net_data
         End If
         'this function just generates shapes, not output layers
         lbl_status.Text = "Combining objects"
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         ' ORing the mask with itself merges overlapping pad, trace and plane shapes into combined
         ' outlines.
@@ -376,7 +376,7 @@ Partial Public Class frm_create_hot_net_data
             End If
             item_counter = item_counter + 1
             pb_status.Value = Int((item_counter / slen) * 100)
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
         Next
         pb_status.Value = 0
 
@@ -406,7 +406,7 @@ Partial Public Class frm_create_hot_net_data
             Next
             item_counter = item_counter + 1
             pb_status.Value = Int((item_counter / slen) * 100)
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
         Next
         pb_status.Value = 0
         msk.BooleanOp(EMaskEngineBooleanOp.emeBooleanOpOR, msk)

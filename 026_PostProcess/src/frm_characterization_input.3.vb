@@ -334,7 +334,7 @@ Partial Public Class frm_characterization_input
 
 
         If export_from_fablink Then
-            pcb_bd_xdim = fabdoc.PanelBorder.Extrema.MaxX(ePcbUnit.epcbUnitCurrent) - fabdoc.PanelBorder.Extrema(ePcbUnit.epcbUnitCurrent)
+            pcb_bd_xdim = fabdoc.PanelBorder.Extrema.MaxX(ePcbUnit.epcbUnitCurrent) - fabdoc.PanelBorder.Extrema.MinX(ePcbUnit.epcbUnitCurrent)
             ' Mils to inches at two decimals. Example: 4250 mils gives 4.25.
             pcb_bd_xdim = pcb_bd_xdim / 1000
             pcb_bd_xdim = Math.Round(pcb_bd_xdim, 2)
@@ -367,7 +367,7 @@ Partial Public Class frm_characterization_input
                 cbo_depanel_method.Items.Add(depanel_method_list(ix_outer))
             Next
 
-            pcb_bd_xdim = pcbdoc.BoardOutline.Extrema.MaxX(ePcbUnit.epcbUnitCurrent) - pcbdoc.BoardOutline.Extrema(ePcbUnit.epcbUnitCurrent)
+            pcb_bd_xdim = pcbdoc.BoardOutline.Extrema.MaxX(ePcbUnit.epcbUnitCurrent) - pcbdoc.BoardOutline.Extrema.MinX(ePcbUnit.epcbUnitCurrent)
             Debug.Print("x is " + CStr(pcb_bd_xdim))
             pcb_bd_xdim = pcb_bd_xdim / 1000
             pcb_bd_xdim = Math.Round(pcb_bd_xdim, 2)
@@ -383,7 +383,7 @@ Partial Public Class frm_characterization_input
         ' are disabled.
         If export_from_expedition Then
 
-            pcb_bd_xdim = pcbdoc.BoardOutline.Extrema.MaxX(ePcbUnit.epcbUnitCurrent) - pcbdoc.BoardOutline.Extrema(ePcbUnit.epcbUnitCurrent)
+            pcb_bd_xdim = pcbdoc.BoardOutline.Extrema.MaxX(ePcbUnit.epcbUnitCurrent) - pcbdoc.BoardOutline.Extrema.MinX(ePcbUnit.epcbUnitCurrent)
             pcb_bd_xdim = pcb_bd_xdim / 1000
             pcb_bd_xdim = Math.Round(pcb_bd_xdim, 2)
             nDecimals = pcb_bd_xdim

@@ -186,14 +186,14 @@ Partial Public Class frm_characterization_input
                     plated_hole = plated_hole + 1
                     ' The plated and non-plated lists hold sizes as text and are only added to
                     ' when new, so their counts give the number of distinct tools.
-                    If pth_drill_sizes.Contains(hole(MGCPCB.EPcbUnit.epcbUnitCurrent).ToString) = False Then : pth_drill_sizes.Add(hole(MGCPCB.EPcbUnit.epcbUnitCurrent).ToString) : End If
+                    If pth_drill_sizes.Contains(hole.Diameter(MGCPCB.EPcbUnit.epcbUnitCurrent).ToString) = False Then : pth_drill_sizes.Add(hole.Diameter(MGCPCB.EPcbUnit.epcbUnitCurrent).ToString) : End If
                 Else
                     non_pl_hole = non_pl_hole + 1
-                    If npth_drill_sizes.Contains(hole(MGCPCB.EPcbUnit.epcbUnitCurrent).ToString) = False Then : npth_drill_sizes.Add(hole(MGCPCB.EPcbUnit.epcbUnitCurrent).ToString) : End If
+                    If npth_drill_sizes.Contains(hole.Diameter(MGCPCB.EPcbUnit.epcbUnitCurrent).ToString) = False Then : npth_drill_sizes.Add(hole.Diameter(MGCPCB.EPcbUnit.epcbUnitCurrent).ToString) : End If
                 End If
                 ' drill_sizes holds the raw numeric sizes, not text, and is what the smallest hole
                 ' size is taken from.
-                If drill_sizes.Contains(hole(MGCPCB.EPcbUnit.epcbUnitCurrent)) = False Then : drill_sizes.Add(hole(MGCPCB.EPcbUnit.epcbUnitCurrent)) : End If
+                If drill_sizes.Contains(hole.Diameter(MGCPCB.EPcbUnit.epcbUnitCurrent)) = False Then : drill_sizes.Add(hole.Diameter(MGCPCB.EPcbUnit.epcbUnitCurrent)) : End If
             Else
                 If hole.Plated = False Then
                     non_pl_slot = non_pl_slot + 1
@@ -271,13 +271,13 @@ Partial Public Class frm_characterization_input
             hole = contour.Hole
             If hole.Plated = True Then
                 pl_slot = pl_slot + 1
-                temp = hole(MGCPCB.EPcbUnit.epcbUnitCurrent)
+                temp = hole.Diameter(MGCPCB.EPcbUnit.epcbUnitCurrent)
                 If temp > 1 Then temp = temp / 1000
                 pl_slot_string = temp & " Plated Mill path   "
                 pl_slot_string = pl_slot_string.Replace("0.", ".")
             Else
                 non_pl_slot = non_pl_slot + 1
-                temp = hole(MGCPCB.EPcbUnit.epcbUnitCurrent)
+                temp = hole.Diameter(MGCPCB.EPcbUnit.epcbUnitCurrent)
                 If temp > 1 Then temp = temp / 1000
                 non_pl_slot_string = temp & " Non-Plated Mill path  "
                 non_pl_slot_string = non_pl_slot_string.Replace("0.", ".")

@@ -208,8 +208,6 @@ Partial Public Class frm_characterization_input
     End Function
 
 
-    Private Declare Function ShowWindow Lib "user32" (ByVal handle As IntPtr, ByVal nCmdShow As Integer) As Integer
-    Public Declare Function SetFocusAPI Lib "user32.dll" Alias "SetFocus" (ByVal hWnd As Long) As Long
 
     ''' <summary>
     ''' Brings the first window whose title contains "KwickFit" to the front, maximized, and gives

@@ -168,7 +168,7 @@ Partial Public Class frm_create_hot_net_data
                                 For Each myPO In myPOs
 
                                     myGeom = myPO.Geometry
-                                    myShape = myGeom.Points(MGCPCB.EPcbUnit.epcbUnitCurrent)
+                                    myShape = myGeom.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)
                                     ' Points arrays hold one point per column, so the point count
                                     ' is the upper bound of the second dimension plus one.
                                     num_points = UBound(myShape, 2) + 1
@@ -209,7 +209,7 @@ Partial Public Class frm_create_hot_net_data
 
         For Each temp_shape In Mask_orig.Shapes
 
-            shape_before_collapse = temp_shape.Points(MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineUnit.emeUnitCurrent)
+            shape_before_collapse = temp_shape.PointsArray(MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineUnit.emeUnitCurrent)
 
             x_start = shape_before_collapse(0, 0)
 
@@ -250,7 +250,7 @@ Partial Public Class frm_create_hot_net_data
                         ' shape_after_collapse.
                         For Each mask_sandbox_shape In Mask_sandbox.Shapes
                             'Check validity of shape after oversizing (due to CAM300 defect
-                            shape_after_collapse = mask_sandbox_shape.Points(MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineUnit.emeUnitCurrent)
+                            shape_after_collapse = mask_sandbox_shape.PointsArray(MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineUnit.emeUnitCurrent)
                             num_points_after_collapse = UBound(shape_after_collapse, 2) + 1
                             retGfxDoc = pcbdoc.PutUserLayerGfx(layer_A22, 0, num_points_after_collapse, shape_after_collapse, False, Nothing, MGCPCB.EPcbUnit.epcbUnitCurrent)
 
@@ -328,7 +328,7 @@ Partial Public Class frm_create_hot_net_data
 
             For Each mask_sandbox_shape In Mask_sandbox.Shapes
 
-                shape_after_collapse_array = mask_sandbox_shape.Points(MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineUnit.emeUnitCurrent)
+                shape_after_collapse_array = mask_sandbox_shape.PointsArray(MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineUnit.emeUnitCurrent)
                 num_points = UBound(shape_after_collapse_array, 2) + 1
                 ' Each regrown shape is also drawn on ARX_SANDBOX. This drawing does not feed into
                 ' the returned DXF text.
@@ -419,7 +419,7 @@ Partial Public Class frm_create_hot_net_data
 
         For Each temp_shape In Mask_final_shell.Shapes
 
-            myShape = temp_shape.Points(MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineUnit.emeUnitCurrent)
+            myShape = temp_shape.PointsArray(MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineUnit.emeUnitCurrent)
 
             num_points = UBound(myShape, 2) + 1
 
@@ -455,7 +455,7 @@ Partial Public Class frm_create_hot_net_data
 
         For Each temp_shape In Mask_orig.Shapes
 
-            myShape = temp_shape.Points(MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineUnit.emeUnitCurrent)
+            myShape = temp_shape.PointsArray(MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineUnit.emeUnitCurrent)
 
             ' Every entity is written with part_range_name, the same name passed to start_dxf, so
             ' each size range produces its own named output.

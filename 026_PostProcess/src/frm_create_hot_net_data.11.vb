@@ -86,22 +86,22 @@ Partial Public Class frm_create_hot_net_data
                 holes = via.Holes
                 For Each hole In holes
                     holecount += 1
-                    holesize = hole(MGCPCB.EPcbUnit.epcbUnitCurrent)
+                    holesize = hole.Diameter(MGCPCB.EPcbUnit.epcbUnitCurrent)
                     ' The hole value is a diameter, so the circle radius is half of it.
-                    pts = pcbapp.Utility.CreateCircleXYR(CDbl(via(MGCPCB.EPcbUnit.epcbUnitCurrent)), CDbl(via.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent)), (CDbl(holesize) / 2))
+                    pts = pcbapp.Utility.CreateCircleXYR(CDbl(via.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent)), CDbl(via.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent)), (CDbl(holesize) / 2))
                     pts_ub = UBound(pts, 2) + 1
                     'the holes have been converted to shapes.
                     tshps.AddByPointsArray(pts_ub, pts, True, EMaskEngineUnit.emeUnitCurrent)
                     ' The "x,y" key marks this position so the all-holes pass below skips it
                     ' instead of cutting it again.
-                    viapositions.Add(via(MGCPCB.EPcbUnit.epcbUnitCurrent) & "," & via.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent))
+                    viapositions.Add(via.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent) & "," & via.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent))
                 Next
             End If
             processed += 1
             ' With 3 of 8 done the bar shows Int(37.5) = 37; an empty collection never enters the
             ' loop, so there is no division by zero.
             pb_status.Value = Int((processed / remaining) * 100)
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
         Next
         pb_status.Value = 0
 
@@ -118,18 +118,18 @@ Partial Public Class frm_create_hot_net_data
                     holes = pin.Holes
                     For Each hole In holes
                         holecount += 1
-                        holesize = hole(pcbdoc.CurrentUnit)
-                        pts = pcbapp.Utility.CreateCircleXYR(CDbl(pin(MGCPCB.EPcbUnit.epcbUnitCurrent)), CDbl(pin.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent)), (CDbl(holesize) / 2))
+                        holesize = hole.Diameter(pcbdoc.CurrentUnit)
+                        pts = pcbapp.Utility.CreateCircleXYR(CDbl(pin.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent)), CDbl(pin.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent)), (CDbl(holesize) / 2))
                         pts_ub = UBound(pts, 2) + 1
                         'the holes have been converted to shapes.
                         tshps.AddByPointsArray(pts_ub, pts, True, EMaskEngineUnit.emeUnitCurrent)
-                        holepositions.Add(pin(MGCPCB.EPcbUnit.epcbUnitCurrent) & "," & pin.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent))
+                        holepositions.Add(pin.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent) & "," & pin.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent))
                     Next
                 End If
             End If
             processed += 1
             pb_status.Value = Int((processed / remaining) * 100)
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
         Next
         pb_status.Value = 0
         '#11# Change to add all holes
@@ -146,7 +146,7 @@ Partial Public Class frm_create_hot_net_data
             If Not (viapositions.Contains(hole.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent) & "," & hole.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent))) Then
                 If Not (holepositions.Contains(hole.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent) & "," & hole.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent))) Then
                     holecount += 1
-                    holesize = hole(pcbdoc.CurrentUnit)
+                    holesize = hole.Diameter(pcbdoc.CurrentUnit)
 
                     pts = pcbapp.Utility.CreateCircleXYR(CDbl(hole.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent)), CDbl(hole.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent)), (CDbl(holesize) / 2))
 
@@ -217,7 +217,7 @@ next_c:
             sb.Append(convert_shape_to_dxf_entity(pts, layername))
             processed += 1
             pb_status.Value = Int((processed / remaining) * 100)
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
         Next
         pb_status.Value = 0
 
@@ -275,9 +275,9 @@ next_c:
             If via.StartLayer <= layer And via.EndLayer >= layer + 1 Then
                 holes = via.Holes
                 For Each hole In holes
-                    viapositions.Add(via(MGCPCB.EPcbUnit.epcbUnitCurrent) & "," & via.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent))
-                    holesize = hole(MGCPCB.EPcbUnit.epcbUnitCurrent)
-                    pts = pcbapp.Utility.CreateCircleXYR(CDbl(via(MGCPCB.EPcbUnit.epcbUnitCurrent)), CDbl(via.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent)), (CDbl(holesize) / 2))
+                    viapositions.Add(via.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent) & "," & via.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent))
+                    holesize = hole.Diameter(MGCPCB.EPcbUnit.epcbUnitCurrent)
+                    pts = pcbapp.Utility.CreateCircleXYR(CDbl(via.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent)), CDbl(via.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent)), (CDbl(holesize) / 2))
                     pts_ub = UBound(pts, 2) + 1
                     'the holes have been converted to shapes.
                     tshps.AddByPointsArray(pts_ub, pts, True, EMaskEngineUnit.emeUnitCurrent)
@@ -285,7 +285,7 @@ next_c:
             End If
             processed += 1
             pb_status.Value = Int((processed / remaining) * 100)
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
         Next
         pb_status.Value = 0
 
@@ -304,7 +304,7 @@ next_c:
             sb.Append(convert_shape_to_dxf_entity(pts, layername))
             processed += 1
             pb_status.Value = Int((processed / remaining) * 100)
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
         Next
         pb_status.Value = 0
 

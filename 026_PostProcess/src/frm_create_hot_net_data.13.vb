@@ -333,7 +333,7 @@ Partial Public Class frm_create_hot_net_data
             ' item gives 100. An empty collection never enters the loop, so there is no division
             ' by zero.
             pb_status.Value = Int(i / n_shps * 100)
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
 
         Next
@@ -359,7 +359,7 @@ Partial Public Class frm_create_hot_net_data
 
             i += 1
             pb_status.Value = Int(i / n_shps * 100)
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
         Next
 
@@ -549,7 +549,7 @@ Partial Public Class frm_create_hot_net_data
             Next
             i += 1
             pb_status.Value = Int(i / n_shps * 100)
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
         Next
 
         pb_status.Value = 0
@@ -586,7 +586,7 @@ Partial Public Class frm_create_hot_net_data
 
             i += 1
             pb_status.Value = Int(i / n_shps * 100)
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
         Next
 

@@ -13,7 +13,7 @@ Partial Public Class frm_create_hot_net_data
     Private WithEvents lbl_add_parts_to_sw_model As System.Windows.Forms.Label
     Private WithEvents lbl_chassis_net_cbobox_label_2 As System.Windows.Forms.Label
     Private WithEvents lbl_use_total_board_thickness As Label
-    Private WithEvents cmd_export_IDF As Button
+    Private WithEvents cmd_export_IDF As System.Windows.Forms.Button
     Private WithEvents lbl_export_IDF As Label
 
     Public Sub New()
@@ -182,7 +182,7 @@ Partial Public Class frm_create_hot_net_data
 
         If chk_bottom_copper_all_nets.Checked Then
             Dim my_outputlayer_mask As output_layer_mask = Nothing
-            my_outputlayer_mask = output_layer_masks("ac2")
+            my_outputlayer_mask = output_layer_masks("ac" & pcbdoc.LayerCount)
             Dim my_board_layer As board_layer = Nothing
             my_board_layer = get_board_layer(my_outputlayer_mask.name, pcbdoc.LayerCount)
             my_board_layer.mask = my_outputlayer_mask.mask

@@ -210,14 +210,14 @@ Partial Public Class frm_create_hot_net_data
 
         Debug.Print(vbCrLf & vbCrLf & "Collecting nets . . .")
 
-        hot_nets = pcbdoc.get_Nets(MGCPCB.EPcbSelectionType.epcbSelectAll, True, "*")
+        hot_nets = pcbdoc.Nets(MGCPCB.EPcbSelectionType.epcbSelectAll, True, "*")
         net = pcbdoc.FindNet(cbo_chassis_net.Text)
         ' Removing the chassis net keeps hot_nets and gnd_nets from sharing a net. all_nets is
         ' fetched by its own call below instead of reusing hot_nets, which no longer holds the
         ' chassis net.
         hot_nets.Remove(cbo_chassis_net.Text)
-        gnd_nets = pcbdoc.get_Nets(MGCPCB.EPcbSelectionType.epcbSelectAll, True, cbo_chassis_net.Text)
-        all_nets = pcbdoc.get_Nets(MGCPCB.EPcbSelectionType.epcbSelectAll, True, "*")
+        gnd_nets = pcbdoc.Nets(MGCPCB.EPcbSelectionType.epcbSelectAll, True, cbo_chassis_net.Text)
+        all_nets = pcbdoc.Nets(MGCPCB.EPcbSelectionType.epcbSelectAll, True, "*")
 
         Debug.Print("Done collecting nets . . ." & vbCrLf & vbCrLf)
 
@@ -318,7 +318,7 @@ Partial Public Class frm_create_hot_net_data
 
         ' net_teardrops was cleared above, so only teardrops in the current design are grouped by
         ' net name before the net layer masks are built below.
-        tdrps = pcbdoc.get_Teardrops(MGCPCB.EPcbSelectionType.epcbSelectAll, 0)
+        tdrps = pcbdoc.Teardrops(MGCPCB.EPcbSelectionType.epcbSelectAll, 0)
         For Each tdrp In tdrps
 
             net_name = tdrp.Net.Name
@@ -363,8 +363,8 @@ Partial Public Class frm_create_hot_net_data
     End Sub
 
     ''' <summary>
-    ''' Builds one output mask for each checked box, keyed "hc1", "gc1", "ac1", "hc2", "gc2", "ac2",
-    ''' "ac" plus the layer number, "sm1", "sm2", "rf1" and "rf2", then runs do_the_magic_2 on each.
+    ''' Builds one output mask for each checked box, keyed "hc1", "gc1", "ac1", "hc2", "gc2",
+    ''' "ac" plus the layer number (the bottom's too), "sm1", "sm2", "rf1" and "rf2", then runs do_the_magic_2 on each.
     ''' Dictionary.Add throws if a key is already present.
     ''' </summary>
     Public Sub populate_output_layer_masks()
@@ -436,8 +436,8 @@ Partial Public Class frm_create_hot_net_data
             nets = all_nets
             olm = Nothing
             olm = create_output_layer_mask_object(layer, nets)
-            olm.name = "ac2"
-            output_layer_masks.Add("ac2", olm)
+            olm.name = "ac" & pcbdoc.LayerCount
+            output_layer_masks.Add("ac" & pcbdoc.LayerCount, olm)
         End If
 
 

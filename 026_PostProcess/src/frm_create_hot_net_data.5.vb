@@ -234,7 +234,7 @@ Partial Public Class frm_create_hot_net_data
                     If pd.Layer = side Then
                         geos = pd.Geometries
                         For Each geo In geos
-                            ptarray = geo.point(EPcbUnit.epcbUnitCurrent)
+                            ptarray = geo.PointsArray(EPcbUnit.epcbUnitCurrent)
                             pt_count = UBound(ptarray, 2) + 1
                             If geo.IsClosed Then
                                 shps.AddByPointsArray(pt_count, ptarray)
@@ -264,7 +264,7 @@ Partial Public Class frm_create_hot_net_data
                     If pd.Layer = side Then
                         geos = pd.Geometries
                         For Each geo In geos
-                            ptarray = geo.point(EPcbUnit.epcbUnitCurrent)
+                            ptarray = geo.PointsArray(EPcbUnit.epcbUnitCurrent)
                             pt_count = UBound(ptarray, 2) + 1
                             If geo.IsClosed Then
                                 shps.AddByPointsArray(pt_count, ptarray)
@@ -286,7 +286,7 @@ Partial Public Class frm_create_hot_net_data
             For Each trc In trcs
                 If trc.Layer = side Then
                     geo = trc.Geometry
-                    ptarray = geo.point(EPcbUnit.epcbUnitCurrent)
+                    ptarray = geo.PointsArray(EPcbUnit.epcbUnitCurrent)
                     pt_count = UBound(ptarray, 2) + 1
                     If geo.IsClosed Then
                         shps.AddByPointsArray(pt_count, ptarray)
@@ -313,7 +313,7 @@ Partial Public Class frm_create_hot_net_data
                     tls = pshp.TieLegs
                     For Each tieleg In tls
                         geo = tieleg.Geometry
-                        ptarray = geo.point(EPcbUnit.epcbUnitCurrent)
+                        ptarray = geo.PointsArray(EPcbUnit.epcbUnitCurrent)
                         pt_count = UBound(ptarray, 2) + 1
                         If geo.IsClosed Then
                             shps.AddByPointsArray(pt_count, ptarray)
@@ -327,7 +327,7 @@ Partial Public Class frm_create_hot_net_data
                     floods = pshp.GeneratedPlaneOutlines
                     For Each flood In floods
                         geo = flood.Geometry
-                        ptarray = geo.point(EPcbUnit.epcbUnitCurrent)
+                        ptarray = geo.PointsArray(EPcbUnit.epcbUnitCurrent)
                         pt_count = UBound(ptarray, 2) + 1
                         If geo.IsClosed Then
                             shps.AddByPointsArray(pt_count, ptarray)
@@ -348,7 +348,7 @@ Partial Public Class frm_create_hot_net_data
             For Each ca In cas
 
                 geo = ca.Geometry
-                ptarray = geo.point(EPcbUnit.epcbUnitCurrent)
+                ptarray = geo.PointsArray(EPcbUnit.epcbUnitCurrent)
                 pt_count = UBound(ptarray, 2) + 1
                 If geo.IsClosed Then
                     shps.AddByPointsArray(pt_count, ptarray)
@@ -368,7 +368,7 @@ Partial Public Class frm_create_hot_net_data
 
 
         For Each shp In msk.Shapes
-            ptarray = shp.point(EMaskEngineUnit.emeUnitCurrent)
+            ptarray = shp.PointsArray(EMaskEngineUnit.emeUnitCurrent)
             ptarray = check_pointsarray(ptarray)
             pt_count = UBound(ptarray, 2) + 1
             ' Shapes with fewer than three points enclose no area and are dropped.

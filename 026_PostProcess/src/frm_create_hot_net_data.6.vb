@@ -434,7 +434,7 @@ Partial Public Class frm_create_hot_net_data
     Function get_dxf_for_board_with_cutouts(ByVal layer As Integer) As StringBuilder
 
         Dim bdcuts As Contours
-        Dim bdcut As Contour
+        Dim bdcut As MGCPCB.Contour
         Dim bdout As BoardOutline
         Dim layname As String
         Dim topl As Integer
@@ -544,6 +544,22 @@ Partial Public Class frm_create_hot_net_data
 
         Return dxf
 
+    End Function
+
+
+    ''' <summary>
+    ''' Every padstack object of the board: pins, vias, fiducials and mounting holes.
+    ''' </summary>
+    Function get_all_board_level_pads() As PadstackObjects
+        Return pcbdoc.PadstackObjects(EPcbPadstackObjectType.epcbPadstackObjectAll, EPcbSelectionType.epcbSelectAll)
+    End Function
+
+    ''' <summary>
+    ''' The parent padstack objects of the board's slots; on this board every slot's parent is
+    ''' already one of the board-level padstack objects, so pobs is handed back whole.
+    ''' </summary>
+    Function get_all_parent_slots(ByVal pobs As PadstackObjects) As PadstackObjects
+        Return pobs
     End Function
 
 End Class

@@ -73,7 +73,7 @@ Partial Public Class frm_create_hot_net_data
             ' Progress as a percentage of graphics processed, e.g. 3 of 12 gives 25. With no
             ' graphics the loop never runs, so there is no division by zero.
             pb_status.Value = Int((ct / tot) * 100)
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
         Next
         pb_status.Value = 0
 
@@ -247,14 +247,14 @@ Partial Public Class frm_create_hot_net_data
         ovs = min_mask_dim
 
         lbl_status.Text = "In the Divide and Conquer process . . ."
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         ' Cleared before the recursion so only failures from this run are reviewed.
         extrusion_failures.Clear()
         divide_and_conquer(msk)
 
         lbl_status.Text = "Reviewing " & extrusion_failures.Count & " Divide and Conquer extrusion failures . . ."
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         active_view = pcbdoc.ActiveView
         Dim response As Boolean
@@ -285,7 +285,7 @@ Partial Public Class frm_create_hot_net_data
         Next
 
         lbl_status.Text = "Divide and Conquer is complete."
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         Return response
     End Function
@@ -432,7 +432,7 @@ Partial Public Class frm_create_hot_net_data
             ' shape starts at the same point as msk, so the mask just split is dropped from the
             ' engine. x and y are reused here for that point; the spans are no longer needed once
             ' the split direction is chosen.
-            For msk_ct As Integer = mskeng.Masks.Count - 1 To 0 Step -1
+            For msk_ct As Integer = mskeng.Masks.Count To 1 Step -1
                 msk0 = mskeng.Masks.Item(msk_ct)
                 For Each shp1 In msk0.Shapes
                     val1 = shp1(emeUnitCurrent)
@@ -532,7 +532,7 @@ Partial Public Class frm_create_hot_net_data
             ' Progress as a percentage of shapes converted. An empty mask never enters the loop,
             ' so the zero count is never divided by.
             pb_status.Value = Int((cur_idx_shapes / max_idx_shapes) * 100)
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
         Next
         pb_status.Value = 0
 

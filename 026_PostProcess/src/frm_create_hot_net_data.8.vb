@@ -382,7 +382,7 @@ Partial Public Class frm_create_hot_net_data
 
                         For Each gm In gms
 
-                            pts = gm.Points(MGCPCB.EPcbUnit.epcbUnitCurrent)
+                            pts = gm.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)
                             ' Points arrays are zero-based with one column per vertex, so the
                             ' vertex count is the upper bound of dimension 2 plus one.
                             i = UBound(pts, 2) + 1
@@ -392,7 +392,7 @@ Partial Public Class frm_create_hot_net_data
                             Try
                                 shps.AddByPointsArray(i, pts, True, MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineUnit.emeUnitCurrent)
                             Catch ex As Exception
-                                MsgBox("Pin " & pn.Name & " on component with ref des: " & pn.Component.RefDes & vbCrLf & vbCrLf & "Part number: " & pn.Component.PartNumber & vbCrLf & vbCrLf & "located at " & pn.Component(MGCPCB.EPcbUnit.epcbUnitCurrent) & ", " & pn.Component.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent) & vbCrLf & vbCrLf & " has a bad pin geometry." & vbCrLf & vbCrLf & "It's being skipped, but you may want to see about fixing it.")
+                                MsgBox("Pin " & pn.Name & " on component with ref des: " & pn.Component.RefDes & vbCrLf & vbCrLf & "Part number: " & pn.Component.PartNumber & vbCrLf & vbCrLf & "located at " & pn.Component.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent) & ", " & pn.Component.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent) & vbCrLf & vbCrLf & " has a bad pin geometry." & vbCrLf & vbCrLf & "It's being skipped, but you may want to see about fixing it.")
                             End Try
                         Next
 
@@ -439,7 +439,7 @@ Partial Public Class frm_create_hot_net_data
 
                         For Each gm In gms
 
-                            pts = gm.Points(MGCPCB.EPcbUnit.epcbUnitCurrent)
+                            pts = gm.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)
                             i = UBound(pts, 2) + 1
 
                             shps.AddByPointsArray(i, pts, True, MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineUnit.emeUnitCurrent)
@@ -459,7 +459,7 @@ Partial Public Class frm_create_hot_net_data
 
                 gm = trc.Geometry
 
-                pts = gm.Points(MGCPCB.EPcbUnit.epcbUnitCurrent)
+                pts = gm.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)
                 i = UBound(pts, 2) + 1
 
 
@@ -505,7 +505,7 @@ Partial Public Class frm_create_hot_net_data
 
 
                     gm = gen_pln.Geometry
-                    pts = gm.Points(MGCPCB.EPcbUnit.epcbUnitCurrent)
+                    pts = gm.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)
                     i = UBound(pts, 2) + 1
 
                     shps.AddByPointsArray(i, pts, True, MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineUnit.emeUnitCurrent)
@@ -514,7 +514,7 @@ Partial Public Class frm_create_hot_net_data
 
                     For Each gm In gms
 
-                        pts = gm.Points(MGCPCB.EPcbUnit.epcbUnitCurrent)
+                        pts = gm.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)
                         i = UBound(pts, 2) + 1
 
                         ' Cutouts go in as non-solid shapes so they stay holes in the plane
@@ -531,7 +531,7 @@ Partial Public Class frm_create_hot_net_data
             For Each ca In cas
 
                 gm = ca.Geometry
-                pts = gm.Points(MGCPCB.EPcbUnit.epcbUnitCurrent)
+                pts = gm.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)
                 i = UBound(pts, 2) + 1
 
                 shps.AddByPointsArray(i, pts, True, MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineUnit.emeUnitCurrent)
@@ -543,7 +543,7 @@ Partial Public Class frm_create_hot_net_data
                 For Each tdp In tdp_list
 
                     gm = tdp.Geometry
-                    pts = gm.Points(MGCPCB.EPcbUnit.epcbUnitCurrent)
+                    pts = gm.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)
                     i = UBound(pts, 2) + 1
 
                     shps.AddByPointsArray(i, pts, True, MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineUnit.emeUnitCurrent)
@@ -605,7 +605,7 @@ Partial Public Class frm_create_hot_net_data
 
 
             For Each shp In msk4.Shapes
-                pts = shp.Points(pcbdoc.CurrentUnit)
+                pts = shp.PointsArray(pcbdoc.CurrentUnit)
                 layer_pts_list.Add(pts)
             Next
 
@@ -643,7 +643,7 @@ Partial Public Class frm_create_hot_net_data
                     gms = pd.Geometries
 
                     For Each gm In gms
-                        pts = gm.Points(MGCPCB.EPcbUnit.epcbUnitCurrent)
+                        pts = gm.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)
                         i = UBound(pts, 2) + 1
                         shps.AddByPointsArray(i, pts, True, MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineUnit.emeUnitCurrent)
 

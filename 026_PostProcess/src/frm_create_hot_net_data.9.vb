@@ -65,7 +65,7 @@ Partial Public Class frm_create_hot_net_data
             ' body runs only when there are nets, so the count is never zero here.
             pb_status.Value = Int(net_ctr / net_count * 100)
             ' Lets the status label and progress bar repaint during the long loop.
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
         Next
 
@@ -178,7 +178,7 @@ Partial Public Class frm_create_hot_net_data
                             geometries = pad.Geometries
                             For Each geometry In geometries
 
-                                points_array = geometry.Value()
+                                points_array = geometry.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)
                                 shape_count = UBound(points_array, 2) + 1
                                 select_shapes.AddByPointsArray(shape_count, points_array, True)
                             Next
@@ -216,7 +216,7 @@ Partial Public Class frm_create_hot_net_data
                             geometries = pad.Geometries
                             For Each geometry In geometries
 
-                                points_array = geometry.Value()
+                                points_array = geometry.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)
                                 shape_count = UBound(points_array, 2) + 1
                                 select_shapes.AddByPointsArray(shape_count, points_array, True)
                             Next
@@ -230,7 +230,7 @@ Partial Public Class frm_create_hot_net_data
             delete_traces.Clear()
             For Each trace In traces
                 geometry = trace.Geometry
-                points_array = geometry.Value
+                points_array = geometry.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)
                 shape_count = UBound(points_array, 2) + 1
 
                 If geometry.IsClosed Then
@@ -268,7 +268,7 @@ Partial Public Class frm_create_hot_net_data
                 For Each tieleg In tielegs
 
                     geometry = tieleg.Geometry
-                    points_array = geometry.Value
+                    points_array = geometry.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)
                     shape_count = UBound(points_array, 2) + 1
 
                     If geometry.IsClosed Then
@@ -289,7 +289,7 @@ Partial Public Class frm_create_hot_net_data
                 For Each generated_plane In generated_planes
 
                     geometry = generated_plane.Geometry
-                    points_array = geometry.Value
+                    points_array = geometry.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)
 
                     shape_count = UBound(points_array, 2) + 1
 
@@ -310,7 +310,7 @@ Partial Public Class frm_create_hot_net_data
             conducive_areas = net.ConductiveAreas(EPcbSelectionType.epcbSelectAll, layer)
             For Each conductive_area In conducive_areas
                 geometry = conductive_area.Geometry
-                points_array = geometry.Value
+                points_array = geometry.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)
                 shape_count = UBound(points_array, 2) + 1
 
                 If geometry.IsClosed Then
@@ -326,7 +326,7 @@ Partial Public Class frm_create_hot_net_data
             net_ctr = net_ctr + 1
 
             pb_status.Value = Int(net_ctr / net_count * 100)
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
         Next
 
@@ -342,7 +342,7 @@ Partial Public Class frm_create_hot_net_data
                 If Not teardrop.Layer = layer Then Continue For
 
                 geometry = teardrop.Geometry
-                points_array = geometry.Value
+                points_array = geometry.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)
                 shape_count = UBound(points_array, 2) + 1
 
                 If geometry.IsClosed Then
@@ -369,7 +369,7 @@ Partial Public Class frm_create_hot_net_data
                     geometries = pad.Geometries
                     For Each geometry In geometries
 
-                        points_array = geometry.Value()
+                        points_array = geometry.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)
 
                         shape_count = UBound(points_array, 2) + 1
                         select_shapes.AddByPointsArray(shape_count, points_array, True)
@@ -389,7 +389,7 @@ Partial Public Class frm_create_hot_net_data
 
             ' Merged shapes are read back in the current unit, so the DXF coordinates use the
             ' design's current unit.
-            points_array = shp.Value(EMaskEngineUnit.emeUnitCurrent)
+            points_array = shp.PointsArray(EMaskEngineUnit.emeUnitCurrent)
             rtn_points = check_pointsarray(points_array)
             points_array = rtn_points
 

@@ -59,7 +59,7 @@ Public Class frm_get_hole_name
 		LW = (parent_form_of_the_control.Width - parent_form_of_the_control.ClientSize.Width) / 2
 		LH = parent_form_of_the_control.Height - parent_form_of_the_control.ClientSize.Height - 2 * LW
 
-		pen1 = New Pen(Color.Red)
+		pen1 = New Pen(System.Drawing.Color.Red)
 		pen1.Width = 4.0F
 
 		' Exact type match, so a class derived from Label is not captured and only its children
@@ -225,7 +225,7 @@ Public Class frm_get_hole_name
 		' Units are in mils at this point, so hole_size is read in mils.
 		my_hole = pcbdoc.PutHole(cbo_holes.Text)
 
-		x = my_hole(EPcbUnit.epcbUnitCurrent)
+		x = my_hole.Diameter(EPcbUnit.epcbUnitCurrent)
 
 		hole_size = x
 

@@ -351,7 +351,7 @@ skip_processing:
         Dim Extrema As MGCPCB.Extrema = routeBorder.Extrema
         Dim array_count As Integer
         Dim i As Integer
-        Dim x As Double = Extrema(MGCPCB.EPcbUnit.epcbUnitCurrent)
+        Dim x As Double = Extrema.MinX(MGCPCB.EPcbUnit.epcbUnitCurrent)
         Dim y As Double = Extrema.MinY(MGCPCB.EPcbUnit.epcbUnitCurrent)
         Dim x1 As Double
         Dim y1 As Double

@@ -15,7 +15,7 @@ Partial Public Class frm_setup_panel
         If bo_ptarys Is Nothing Then Exit Sub
         Dim t_bmp As Bitmap, t_g As Graphics
         Try
-            t_bmp = New Bitmap(x_max, y_max)
+            t_bmp = New Bitmap(CInt(x_max), CInt(y_max))
         Catch ex As Exception
             Debug.Print("exception on create new icon.  x_max is " & x_max & " and y_max is: " & y_max)
             reset()
@@ -168,7 +168,7 @@ Partial Public Class frm_setup_panel
         pcbdoc.CurrentUnit = fabdoc.CurrentUnit
         Dim bo As MGCPCB.BoardOutline = pcbdoc.BoardOutline
         Dim geo As MGCPCB.Geometry = bo.Geometry
-        Dim ary As Object = geo.Value(MGCPCB.EPcbUnit.epcbUnitCurrent)
+        Dim ary As Object = geo.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)
         bo_ptarys = New List(Of Object)
         bo_ptarys.Add(ary)
         'bo drawing
@@ -251,7 +251,7 @@ Partial Public Class frm_setup_panel
         For Each cont In conts
             geo = cont.Geometry
             w = geo.LineWidth(MGCPCB.EPcbUnit.epcbUnitCurrent)
-            ary = geo.Value(MGCPCB.EPcbUnit.epcbUnitCurrent)
+            ary = geo.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)
             For count = 0 To UBound(ary, 2)
                 p1 = ary(0, count)
                 p2 = ary(1, count)

@@ -41,7 +41,7 @@ Partial Public Class frm_setup_panel
 
         ' The pen has to be created before w is reused, because w arrives as the pen width and is
         ' then overwritten with the hole size.
-        pen1 = New Pen(Color.Red, CSng(w))
+        pen1 = New Pen(System.Drawing.Color.Red, CSng(w))
         ' w and pts are the hole's width and height, so every hole is a circle. y is half the hole
         ' size and moves each bounding box from the hole centre to its corner. x is the spacing
         ' between holes.

@@ -51,10 +51,10 @@ Public Module mod_Automation_Module
     Public acadapp As AutoCAD.AcadApplication
 
     Public class_value As String
-    Public file As String
+    Public design_file As String
     Public filename As String
     Public ipc_filename As String
-    Public path As String
+    Public design_path As String
     Public support_docs_path As String
     Public readme_special_instructions_path As String
     Public panel_setup_file_path As String
@@ -518,6 +518,7 @@ L0:
 
             Case Else
                 pcbdoc = Nothing
+                pcb_running = False
         End Select
 
         Exit Sub
@@ -547,6 +548,7 @@ L0:
             Case 1
             Case Else
                 dedoc = Nothing
+                de_running = False
         End Select
 
         Exit Sub

@@ -3373,4 +3373,20 @@ Public Module mod_aux_functions
         Return Generator.Next(Min, Max)
     End Function
 
+    ''' <summary>
+    ''' The smallest and largest x and y of a points array (x in row 0, y in row 1), as get_extremas finds them.
+    ''' </summary>
+    Private Class extrema
+        Public ptary As Object
+        Public minx, miny, maxx, maxy As Double
+
+        Public Sub get_extremas()
+            minx = ptary(0, 0) : maxx = minx : miny = ptary(1, 0) : maxy = miny
+            For i As Integer = 1 To UBound(ptary, 2)
+                minx = Math.Min(minx, ptary(0, i)) : maxx = Math.Max(maxx, ptary(0, i))
+                miny = Math.Min(miny, ptary(1, i)) : maxy = Math.Max(maxy, ptary(1, i))
+            Next
+        End Sub
+    End Class
+
 End Module

@@ -504,7 +504,7 @@ Public Module mod_fab_aux
         ' If fab_config_path is still empty, the default folder under path is used. If that folder
         ' does not exist, nothing is copied.
         If fab_config_path = "" Then
-            fab_config_path = path & "PCB\Fabrication\Config\"
+            fab_config_path = design_path & "PCB\Fabrication\Config\"
             If Not Directory.Exists(fab_config_path) Then
                 Exit Sub
             End If
@@ -533,7 +533,7 @@ Public Module mod_fab_aux
         End If
 
         If fab_config_path = "" Then
-            fab_config_path = path & "PCB\Fabrication\Config\"
+            fab_config_path = design_path & "PCB\Fabrication\Config\"
             If Not Directory.Exists(fab_config_path) Then
                 Exit Sub
             End If
@@ -1169,10 +1169,10 @@ Public Module mod_fab_aux
 
 
         s_list.Clear()
-        s_list.Add(path + "PCB\Fabrication\Config\GerberPlot.egpf") '2023.02.22
-        s_list.Add(path + "PCB\Fabrication\Config\GerberPlot.gpf") '2023.02.22
-        s_list.Add(path + "PCB\Config\GerberPlot.egpf") '2023.02.22
-        s_list.Add(path + "PCB\Config\GerberPlot.gpf") '2023.02.22
+        s_list.Add(design_path + "PCB\Fabrication\Config\GerberPlot.egpf") '2023.02.22
+        s_list.Add(design_path + "PCB\Fabrication\Config\GerberPlot.gpf") '2023.02.22
+        s_list.Add(design_path + "PCB\Config\GerberPlot.egpf") '2023.02.22
+        s_list.Add(design_path + "PCB\Config\GerberPlot.gpf") '2023.02.22
 
         ' All four setup files are rewritten in place with the same root replacement: the
         ' Fabrication and PCB config folders, each with both .egpf and .gpf.
@@ -1199,7 +1199,7 @@ Public Module mod_fab_aux
                     ' _DATA_FOR_UPLOAD, because with no match InStr gives 0 and Substring(0, -1)
                     ' throws.
                     outstr_end = tmp1.Substring(0, InStr(1, tmp1, delimiter) - 1)
-                    tmp1 = tmp1.Replace(outstr_end, path) '2023.02.22
+                    tmp1 = tmp1.Replace(outstr_end, design_path) '2023.02.22
                     tmp1 = tmp1.Replace("\", "\\")
                     tmp1 = ".GerberOutputDir """ & tmp1 & """"
                     line_list(j) = tmp1
@@ -1219,7 +1219,7 @@ Public Module mod_fab_aux
                     ' earlier file. Each file must therefore give its GerberOutputDir line before
                     ' any GerberOutputPath line. Until a GerberOutputDir line has been seen,
                     ' outstr_end is Nothing and Replace throws.
-                    tmp1 = tmp1.Replace(outstr_end, path) '2023.02.22
+                    tmp1 = tmp1.Replace(outstr_end, design_path) '2023.02.22
                     tmp1 = tmp1.Replace("\", "\\")
                     tmp1 = " ..GerberOutputPath """ & tmp1 & """"
                     line_list(j) = tmp1
@@ -1948,7 +1948,7 @@ Public Module mod_fab_aux
 
         For Each comp In comps
             If InStr(comp.CellName, "VB_DRILL_DRAWING") <> 0 Then
-                xx = comp.Anchor1(EPcbUnit.epcbUnitCurrent)
+                xx = comp.PositionX(EPcbUnit.epcbUnitCurrent)
                 yy = comp.PositionY(EPcbUnit.epcbUnitCurrent)
                 If xx <> ext.MaxX(EPcbUnit.epcbUnitCurrent) + 300 Then
                     If yy <> Int((ext.MinY(EPcbUnit.epcbUnitCurrent) + ext.MaxY(EPcbUnit.epcbUnitCurrent)) / 2) Then
@@ -2267,4 +2267,69 @@ Public Module mod_fab_aux
         MainForm.lbl_status.Text = "Zip File creation is complete."
         MainForm.cmd_status_light.BackColor = System.Drawing.Color.Green
     End Sub
+
+    ''' <summary>
+    ''' Writes the fab package readme: the PCB material and revision, each Gerber and drill file
+    ''' with what it holds, then the special instructions when there are any. It is saved as
+    ''' matrev_FAB_README.txt in the FAB directory and turned into matrev_FAB_README.PDF there.
+    ''' </summary>
+    Public Sub create_readme_2()
+        Dim sb As New System.Text.StringBuilder
+        Dim file_list As ArrayList
+        Dim txt_path As String = fab_dir_path + matrev + "_FAB_README.txt"
+
+        file_list = get_gerber_drill_filenames_for_readme()
+        ' A single entry without a tab is one of the setup problem markers.
+        If file_list.Count = 1 AndAlso InStr(file_list(0), vbTab) = 0 Then Exit Sub
+
+        sb.AppendLine("PCB " + pcb_matl + " Rev " + pcb_matl_rev)
+        sb.AppendLine("")
+        For Each line As String In file_list
+            sb.AppendLine(line)
+        Next
+        If File.Exists(readme_special_instructions_path) Then
+            sb.AppendLine("")
+            sb.AppendLine("SPECIAL INSTRUCTIONS:")
+            For Each line As String In read_file(readme_special_instructions_path)
+                sb.AppendLine(line)
+            Next
+        End If
+        save_file(sb.ToString, "", txt_path)
+        Word2PDF(txt_path, fab_dir_path + matrev + "_FAB_README.PDF")
+    End Sub
+
+    ''' <summary>
+    ''' Hands the engine the drill symbol scheme that setup_drill_config_files wrote for the drill
+    ''' chart.
+    ''' </summary>
+    Public Sub setup_drill_chart(de As MGCPCBEngines.NCDrill)
+        If export_from_fablink = True Then
+            de.SymbolSchemeFileName = fab_config_path + "GALROZA_NCDRILL_OUTPUT.dsf"
+        Else
+            de.SymbolSchemeFileName = pcb_config_path + "GALROZA_NCDRILL_OUTPUT.dsf"
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Opens the Silkscreen Generator of the PCB layout.
+    ''' </summary>
+    Public Sub exp_silkscreen_generator_engine()
+        If pcbdoc Is Nothing Then
+            MsgBox("Expedition needs to be running on the PCB database for the Silkscreen Generator.")
+            Exit Sub
+        End If
+        pcbapp.Gui.ProcessCommand("Silkscreen Generator")
+    End Sub
+
+    ''' <summary>
+    ''' Opens the Silkscreen Generator of the Fablink panel.
+    ''' </summary>
+    Public Sub fab_silkscreen_generator()
+        If fabdoc Is Nothing Then
+            MsgBox("Fablink needs to be running for the Silkscreen Generator.")
+            Exit Sub
+        End If
+        fabapp.Gui.ProcessCommand("Silkscreen Generator")
+    End Sub
+
 End Module

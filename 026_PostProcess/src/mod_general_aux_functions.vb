@@ -136,6 +136,18 @@ Public Module mod_general_aux_functions
         End If
     End Function
 
+    ''' <summary>
+    ''' An existing layer is emptied rather than recreated, and the layer is made visible in either case.
+    ''' </summary>
+    Public Sub CreateUserLayer(ByVal UserLayerName As String, ByVal doc As Document)
+        If doc.FindUserLayer(UserLayerName) Is Nothing Then
+            doc.SetupParameter.PutUserLayer(UserLayerName)
+        Else
+            clear_user_layer(UserLayerName, doc)
+        End If
+        doc.ActiveView.DisplayControl.UserLayer(UserLayerName) = True
+    End Sub
+
     Sub clear_user_layer(ByVal userlayername As String, ByVal doc As Document)
 
         '================================================================
@@ -604,7 +616,7 @@ Public Module mod_general_aux_functions
     Public Function quicksort_arrlist_alphanumeric(ByVal alist As ArrayList, ByVal first As Long, _
               ByVal last As Long, ByVal dir As Integer) As ArrayList
         ' Runs once per recursive call so the form stays responsive during long sorts.
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         Dim tmp As String
         ' This checks the whole list, not the first..last range; a single-element range still
         ' partitions and ends at once.
@@ -888,6 +900,8 @@ Public Module mod_general_aux_functions
         Return al
 
     End Function
+
+    Public close_window_name_list As New ArrayList
 
     Public Sub load_close_window_name_list()
 
@@ -1194,7 +1208,7 @@ Public Module mod_general_aux_functions
 
         MainForm.lbl_status.Text = "Zip All Design Files in progress . . . "
         MainForm.cmd_status_light.BackColor = Drawing.Color.Red
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         create_verify_directories()
 
@@ -1343,14 +1357,14 @@ startover:
             If Not go Then GoTo startover
         End If
 
-        Dim startup_path As String = Application.StartupPath + "\"
+        Dim startup_path As String = System.Windows.Forms.Application.StartupPath + "\"
 
         Dim cmd As String = startup_path + "7za"
         ' Runs 7za from the executable's folder: "a" adds to archive s, and -r includes subfolders
         ' of path.
-        Dim args As String = cmd & " a " & Chr(34) & s & Chr(34) & " -r " & Chr(34) + path + "*.*" + Chr(34)
+        Dim args As String = cmd & " a " & Chr(34) & s & Chr(34) & " -r " & Chr(34) + design_path + "*.*" + Chr(34)
         Debug.Print("cmd is: " + args)
-        Debug.Print("path is: " + path)
+        Debug.Print("path is: " + design_path)
 
         '=============================================
         'zip all files in ASSY DWG
@@ -1369,7 +1383,7 @@ startover:
         End While
         MainForm.lbl_status.Text = "Zip All Design Files is complete."
         MainForm.cmd_status_light.BackColor = Drawing.Color.Green
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
     End Sub
 
     ''' <summary>
@@ -1459,6 +1473,25 @@ startover:
             Dim hor As Integer = ug.Format.HorizontalJust
             Dim ver As Integer = ug.Format.VerticalJust
             Dim ctg As FabricationLayerText = pcbdoc.PutFabricationLayerText(s, x, y, EPcbFabricationType.epcbFabSoldermask, side, height, orientation, linewidth, font, 0, hor, ver)
+        Next
+    End Sub
+
+
+    ''' <summary>
+    ''' Asks every window named in close_window_name_list to close.
+    ''' </summary>
+    Public Sub close_pcb_windows()
+        For Each window_name As String In close_window_name_list
+            close_window(window_name)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Asks each desktop window whose title contains window_name to close.
+    ''' </summary>
+    Public Sub close_window(ByVal window_name As String)
+        For Each p As Process In Process.GetProcesses()
+            If p.MainWindowTitle <> "" AndAlso InStr(p.MainWindowTitle, window_name) > 0 Then p.CloseMainWindow()
         Next
     End Sub
 

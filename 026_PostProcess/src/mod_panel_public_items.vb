@@ -168,7 +168,7 @@ Public Module mod_panel_public_items
         Dim j As Integer
         Dim test_list As New ArrayList
         test_list.Clear()
-        thispen = New Pen(Color.Green, w)
+        thispen = New Pen(System.Drawing.Color.Green, w)
         thispen.DashPattern = dashValues
         ' A checked "_f" box runs the line across the full array width. Otherwise the line stops
         ' at the borders and overhangs.
@@ -206,7 +206,7 @@ Public Module mod_panel_public_items
         Dim j As Integer
         Dim test_list As New ArrayList
         test_list.Clear()
-        thispen = New Pen(Color.Green, w)
+        thispen = New Pen(System.Drawing.Color.Green, w)
         thispen.DashPattern = dashValues
         If frm_setup_panel_options.chk_vscore_b_f.Checked Then
             xs = 0
@@ -238,7 +238,7 @@ Public Module mod_panel_public_items
         Dim j As Integer
         Dim test_list As New ArrayList
         test_list.Clear()
-        thispen = New Pen(Color.Green, w)
+        thispen = New Pen(System.Drawing.Color.Green, w)
         thispen.DashPattern = dashValues
         If frm_setup_panel_options.chk_vscore_l_f.Checked Then
             xs = array_border_l + overhang_l_width
@@ -269,7 +269,7 @@ Public Module mod_panel_public_items
         Dim j As Integer
         Dim test_list As New ArrayList
         test_list.Clear()
-        thispen = New Pen(Color.Green, w)
+        thispen = New Pen(System.Drawing.Color.Green, w)
         thispen.DashPattern = dashValues
         If frm_setup_panel_options.chk_vscore_r_f.Checked Then
             xs = array_border_l + overhang_l_width + all_x
@@ -299,7 +299,7 @@ Public Module mod_panel_public_items
         Dim thispen As Pen
         Dim i As Integer
         Dim test_list As New ArrayList
-        thispen = New Pen(Color.Green, w)
+        thispen = New Pen(System.Drawing.Color.Green, w)
         thispen.DashPattern = dashValues
         If frm_setup_panel_options.chk_vscore_array_t_f.Checked Then
             xs = 0
@@ -324,7 +324,7 @@ Public Module mod_panel_public_items
         Dim i As Integer
         Dim test_list As New ArrayList
 
-        thispen = New Pen(Color.Green, w)
+        thispen = New Pen(System.Drawing.Color.Green, w)
         thispen.DashPattern = dashValues
         If frm_setup_panel_options.chk_vscore_array_b_f.Checked Then
             xs = 0
@@ -349,7 +349,7 @@ Public Module mod_panel_public_items
         Dim i As Integer
         Dim test_list As New ArrayList
 
-        thispen = New Pen(Color.Green, w)
+        thispen = New Pen(System.Drawing.Color.Green, w)
         thispen.DashPattern = dashValues
         If frm_setup_panel_options.chk_vscore_array_l_f.Checked Then
             xs = array_border_l + overhang_l_width
@@ -374,7 +374,7 @@ Public Module mod_panel_public_items
         Dim i As Integer
         Dim test_list As New ArrayList
 
-        thispen = New Pen(Color.Green, w)
+        thispen = New Pen(System.Drawing.Color.Green, w)
         thispen.DashPattern = dashValues
         If frm_setup_panel_options.chk_vscore_array_r_f.Checked Then
             xs = array_width - array_border_r - overhang_r_width
@@ -399,7 +399,7 @@ Public Module mod_panel_public_items
         Dim bd_exts As Extrema
         Dim thispen As Pen
         ' With the Graphics scaled by f, 3 / f keeps the stroke 3 units wide on screen.
-        thispen = New Pen(Color.Green, 3 / f)
+        thispen = New Pen(System.Drawing.Color.Green, 3 / f)
         thispen.DashPattern = dashValues
         bd_ots = pcbdoc.BoardOutline
         bd_exts = bd_ots.Extrema
@@ -413,7 +413,7 @@ Public Module mod_panel_public_items
         Dim bd_ots As BoardOutline
         Dim bd_exts As Extrema
         Dim thispen As Pen
-        thispen = New Pen(Color.Green, 3 / f)
+        thispen = New Pen(System.Drawing.Color.Green, 3 / f)
         thispen.DashPattern = dashValues
         bd_ots = pcbdoc.BoardOutline
         bd_exts = bd_ots.Extrema
@@ -427,7 +427,7 @@ Public Module mod_panel_public_items
         Dim bd_ots As BoardOutline
         Dim bd_exts As Extrema
         Dim thispen As Pen
-        thispen = New Pen(Color.Green, 3 / f)
+        thispen = New Pen(System.Drawing.Color.Green, 3 / f)
         thispen.DashPattern = dashValues
         bd_ots = pcbdoc.BoardOutline
         bd_exts = bd_ots.Extrema
@@ -443,7 +443,7 @@ Public Module mod_panel_public_items
         Dim bd_ots As BoardOutline
         Dim bd_exts As Extrema
         Dim thispen As Pen
-        thispen = New Pen(Color.Green, 3 / f)
+        thispen = New Pen(System.Drawing.Color.Green, 3 / f)
         thispen.DashPattern = dashValues
         bd_ots = pcbdoc.BoardOutline
         bd_exts = bd_ots.Extrema
@@ -469,7 +469,7 @@ Public Module mod_panel_public_items
         Round_Anchor = &H12
         Square_Anchor = &H11
     End Enum
-    Public Sub draw_path_from_pointsarray_1(ptary As Object, color As Color, wi As Single, sf As Double, g As Graphics)
+    Public Sub draw_path_from_pointsarray_1(ptary As Object, color As System.Drawing.Color, wi As Single, sf As Double, g As Graphics)
         Dim gp As New Drawing2D.GraphicsPath
         Dim sx, sy, ex, ey, cix, ciy As Double
         Dim x, y, width, height As Integer
@@ -548,7 +548,7 @@ Public Module mod_panel_public_items
         g.DrawPath(thispen, gp)
         thispen = Nothing
     End Sub
-    Public Sub draw_path_from_pointsarray_2(ptary As Object, color As Color, wi As Single, g As Graphics, line_end As line_end_condtion)
+    Public Sub draw_path_from_pointsarray_2(ptary As Object, color As System.Drawing.Color, wi As Single, g As Graphics, line_end As line_end_condtion)
         If ptary Is Nothing Then
             Debug.Print("ptary is nothing, so we're exiting draw_path_from_pointsarray.")
             Exit Sub
@@ -560,7 +560,7 @@ Public Module mod_panel_public_items
         Dim bounds As Rectangle
         Dim thispen As Pen = New Pen(color, wi)
         ' DarkGreen paths are drawn dashed and all other colours solid.
-        If color = Color.DarkGreen Then thispen.DashPattern = dashValues
+        If color = System.Drawing.Color.DarkGreen Then thispen.DashPattern = dashValues
         ' An exception while building the path ends the loop. Segments added before it are still
         ' drawn.
         Try
@@ -636,7 +636,7 @@ Public Module mod_panel_public_items
         g.ScaleTransform(f, f)
         thispen = Nothing
     End Sub
-    Public Sub draw_path_from_pointsarray_3(ptary As Object, color As Color, wi As Single, sf As Double, g As Graphics)
+    Public Sub draw_path_from_pointsarray_3(ptary As Object, color As System.Drawing.Color, wi As Single, sf As Double, g As Graphics)
         Dim gp As New Drawing2D.GraphicsPath
         Dim sx, sy, ex, ey, cix, ciy As Decimal
         Dim x, y, width, height As Integer
@@ -707,7 +707,7 @@ Public Module mod_panel_public_items
     ''' Builds the same path as the other variants in unscaled Integer coordinates and leaves
     ''' drawing to the caller. ptary must not be Nothing.
     ''' </summary>
-    Public Function draw_path_from_pointsarray_4(ptary As Object, color As Color, wi As Single, sf As Double, g As Graphics) As Drawing2D.GraphicsPath
+    Public Function draw_path_from_pointsarray_4(ptary As Object, color As System.Drawing.Color, wi As Single, sf As Double, g As Graphics) As Drawing2D.GraphicsPath
         Dim gp As New Drawing2D.GraphicsPath
         Dim sx, sy, ex, ey, cix, ciy As Decimal
         Dim x, y, width, height As Integer

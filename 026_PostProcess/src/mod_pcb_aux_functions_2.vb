@@ -551,7 +551,7 @@ Public Module mod_pcb_aux_functions_2
         Dim batpath As String
 
         ' path must end with a path separator.
-        fname = path + "PCB\vbreport\output\VBPCBP.mdc"
+        fname = design_path + "PCB\vbreport\output\VBPCBP.mdc"
         If System.IO.File.Exists(fname) Then
             IO.File.Delete(fname)
         End If
@@ -575,7 +575,7 @@ Public Module mod_pcb_aux_functions_2
         End While
 
         cmd = bin + "ipc356.exe -DB=""" + fname + """ -pcb=""" + pcbdoc.FullName + """"
-        batpath = path + "PCB\vbreport\output\"
+        batpath = design_path + "PCB\vbreport\output\"
         bat = batpath + "ipc.bat"
 
         save_file(cmd, "", bat)

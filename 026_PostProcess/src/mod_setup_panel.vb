@@ -51,9 +51,9 @@ Module mod_setup_panel
 
         With fabdoc.EditorControl
             fabdoc.CurrentUnit = EPcbUnit.epcbUnitMils
-            .set_Grid(EPcbGridType.epcbGridComponentPrimary, EPcbUnit.epcbUnitMils, 25)
-            .set_Grid(EPcbGridType.epcbGridComponentSecondary, EPcbUnit.epcbUnitMils, 25)
-            .set_Grid(EPcbGridType.epcbGridDrawing, EPcbUnit.epcbUnitMils, 25)
+            .Grid(EPcbGridType.epcbGridComponentPrimary, EPcbUnit.epcbUnitMils) = 25
+            .Grid(EPcbGridType.epcbGridComponentSecondary, EPcbUnit.epcbUnitMils) = 25
+            .Grid(EPcbGridType.epcbGridDrawing, EPcbUnit.epcbUnitMils) = 25
         End With
 
         Dim pan_x, pan_y As Double
@@ -215,9 +215,9 @@ Module mod_setup_panel
         ' Using the information stored in the design_info_data dictionary, place the needed texts into the BB drawing area.
         With pcbdoc.EditorControl
             pcbdoc.CurrentUnit = EPcbUnit.epcbUnitMils
-            .set_Grid(EPcbGridType.epcbGridComponentPrimary, EPcbUnit.epcbUnitMils, 25)
-            .set_Grid(EPcbGridType.epcbGridComponentSecondary, EPcbUnit.epcbUnitMils, 25)
-            .set_Grid(EPcbGridType.epcbGridDrawing, EPcbUnit.epcbUnitMils, 25)
+            .Grid(EPcbGridType.epcbGridComponentPrimary, EPcbUnit.epcbUnitMils) = 25
+            .Grid(EPcbGridType.epcbGridComponentSecondary, EPcbUnit.epcbUnitMils) = 25
+            .Grid(EPcbGridType.epcbGridDrawing, EPcbUnit.epcbUnitMils) = 25
         End With
 
         Dim pan_x, pan_y As Double
@@ -580,7 +580,7 @@ Module mod_setup_panel
                         Exit Sub
                     Else
                         stopCount = stopCount + 1
-                        Threading.Thread.Sleep(100)
+                        System.Threading.Thread.Sleep(100)
                     End If
                 End If
             Loop
@@ -620,7 +620,7 @@ Module mod_setup_panel
                 ' SendKeys types into whatever has focus, so focus and a short pause must come
                 ' before each send.
                 gs_box.SetFocus()
-                Threading.Thread.Sleep(100)
+                System.Threading.Thread.Sleep(100)
                 ' send a signal to grow if where minus one to shrink
                 ' sending the minus 1 to shrink requires the ^ to pass the complete thing before
                 ' being successful!!!!
@@ -629,7 +629,7 @@ Module mod_setup_panel
 
                 gs_box.SetFocus()
                 Debug.Print("We have the properties window and the Line Width box and are about to send the rest of the sendkeys")
-                Threading.Thread.Sleep(100)
+                System.Threading.Thread.Sleep(100)
 
                 ' then disable the grow and shrink
                 SendKeys.SendWait("1")

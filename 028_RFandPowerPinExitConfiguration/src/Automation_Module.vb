@@ -318,16 +318,16 @@ Module Automation_Module
             ' pin.
             If mouse_ctr = 0 Then
                 'Save pin location to check if the next pick is within the same pin.
-                pin_loc = CType(padstackObject, MGCPCB.IMGCPCBPadstackObject)(MGCPCB.EPcbUnit.epcbUnitCurrent) & CType(padstackObject, MGCPCB.IMGCPCBPadstackObject).PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent)
+                pin_loc = CType(padstackObject, MGCPCB.IMGCPCBPadstackObject).PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent) & CType(padstackObject, MGCPCB.IMGCPCBPadstackObject).PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent)
             Else
                 'check if the 2nd pick is within the same pin as the first pick
-                If CType(padstackObject, MGCPCB.IMGCPCBPadstackObject)(MGCPCB.EPcbUnit.epcbUnitCurrent) & CType(padstackObject, MGCPCB.IMGCPCBPadstackObject).PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent) = pin_loc Then
+                If CType(padstackObject, MGCPCB.IMGCPCBPadstackObject).PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent) & CType(padstackObject, MGCPCB.IMGCPCBPadstackObject).PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent) = pin_loc Then
                 Else
                     Continue For
                 End If
             End If
 
-            pt_x = CType(padstackObject, MGCPCB.PadstackObject)(MGCPCB.EPcbUnit.epcbUnitCurrent)
+            pt_x = CType(padstackObject, MGCPCB.PadstackObject).PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent)
             pt_y = CType(padstackObject, MGCPCB.PadstackObject).PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent)
 
             last_pstack_pt = New pt2
@@ -507,7 +507,7 @@ Module Automation_Module
         ' result.
         closest_d = 1000000
 
-        ptary = geom(MGCPCB.EPcbUnit.epcbUnitCurrent)
+        ptary = geom.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)
 
         ' For a circle, entry 1 holds the center with its width in row 2. The array is replaced by
         ' the center plus four points offset by that width along each axis, so the candidates are
@@ -972,7 +972,7 @@ GetAngle_End:
         o_c = pin0.Component
         orient = o_c.Orientation(MGCPCB.EPcbAngleUnit.epcbAngleUnitDegrees)
         rot_adj = -orient
-        comp_x = o_c(MGCPCB.EPcbUnit.epcbUnitCurrent)
+        comp_x = o_c.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent)
         comp_y = o_c.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent)
 
         d_ls.Clear()
@@ -987,7 +987,7 @@ GetAngle_End:
         For Each o_pin In o_pins
 
             pt = New pt2
-            pt.x = o_pin(MGCPCB.EPcbUnit.epcbUnitCurrent) - comp_x
+            pt.x = o_pin.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent) - comp_x
             pt.y = o_pin.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent) - comp_y
 
             d_ls.Add(pt)
@@ -1020,7 +1020,7 @@ GetAngle_End:
 
         Next
 
-        comp_x = pin0(MGCPCB.EPcbUnit.epcbUnitCurrent) - o_c(MGCPCB.EPcbUnit.epcbUnitCurrent)
+        comp_x = pin0.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent) - o_c.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent)
         comp_y = pin0.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent) - o_c.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent)
 
         m_ary = get_rotated_coordinate(comp_x, comp_y, rot_adj)
@@ -1057,7 +1057,7 @@ GetAngle_End:
 
         comp = pin1.Component
 
-        new_orientation = get_angle_in_degrees(comp(MGCPCB.EPcbUnit.epcbUnitCurrent), comp.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent), pin1(MGCPCB.EPcbUnit.epcbUnitCurrent), pin1.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent))
+        new_orientation = get_angle_in_degrees(comp.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent), comp.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent), pin1.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent), pin1.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent))
         ' Rounds to whole degrees, so 359.6 becomes 360. A pin at the component center gives 0.
         get_2_pin_dir = CInt(Math.Round(new_orientation, 0))
 
@@ -1108,9 +1108,9 @@ GetAngle_End:
         Next
 
         ch_geom = po.Geometry
-        va = ch_geom(MGCPCB.EPcbUnit.epcbUnitCurrent)
+        va = ch_geom.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)
         For i = 0 To UBound(va, 2)
-            va(0, i) = va(0, i) - o_c(MGCPCB.EPcbUnit.epcbUnitCurrent)
+            va(0, i) = va(0, i) - o_c.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent)
             va(1, i) = va(1, i) - o_c.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent)
         Next
 
@@ -1144,9 +1144,9 @@ GetAngle_End:
         top_y_tolerance = Math.Abs((right_y - left_y) / 10)
         right_x_tolerance = Math.Abs((right_x - left_x) / 10)
 
-        pt = New d_pt(pin(MGCPCB.EPcbUnit.epcbUnitCurrent), pin.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent))
+        pt = New d_pt(pin.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent), pin.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent))
 
-        pt.x = pt.x - o_c(MGCPCB.EPcbUnit.epcbUnitCurrent)
+        pt.x = pt.x - o_c.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent)
         pt.y = pt.y - o_c.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent)
         xyw = get_rotated_coordinate(pt.x, pt.y, rot_adj)
         pt.x = xyw(0)

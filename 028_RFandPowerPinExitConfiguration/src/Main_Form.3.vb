@@ -59,6 +59,12 @@ Partial Public Class Main_Form
                 ln_L = Split(parameters_L.Item(index_L), vbTab)
                 extension = CDbl(ln_L(1))
             End If
+            If InStr(parameters_L.Item(index_L), "end_cap") = 1 Then
+                end_cap = (CDbl(Split(parameters_L.Item(index_L), vbTab)(1)) = 1)
+            End If
+            If InStr(parameters_L.Item(index_L), "taper_down") = 1 Then
+                taper_down = (CDbl(Split(parameters_L.Item(index_L), vbTab)(1)) = 1)
+            End If
             If InStr(parameters_L.Item(index_L), "Side Exit") = 1 Then
                 ln_L = Split(parameters_L.Item(index_L), vbTab)
                 side_exit_dir = CInt(ln_L(1))
@@ -99,11 +105,11 @@ Partial Public Class Main_Form
 
 
         Dim s_L As MGCPCB.Pins
-        s_L = doc(MGCPCB.EPcbSelectionType.epcbSelectSelected)
+        s_L = doc.Pins(MGCPCB.EPcbSelectionType.epcbSelectSelected)
 
 
     End Sub
-    Public Function cmd_OnMouseMove(ByVal button As MGCPCB.EPcbMouseButton, ByVal flags As MGCPCB.EPcbKeyboardFlags, ByVal x As Double, ByVal y As Double) As Boolean
+    Public Function cmd_OnMouseMove(ByVal button As MGCPCB.EPcbMouseButton, ByVal flags As MGCPCB.EPcbKeyboardFlags, ByVal x As Double, ByVal y As Double) As Boolean Handles cmd.OnMouseMove
 
         ClearMotionGraphics()
         ClearMotionGraphics0()
@@ -130,7 +136,7 @@ Partial Public Class Main_Form
     Public Function cmd_OnMouseMove_test(ByVal button As MGCPCB.EPcbMouseButton, ByVal flags As MGCPCB.EPcbKeyboardFlags, ByVal x As Double, ByVal y As Double) As Boolean
 
     End Function
-    Public Function cmd_OnMouseClk(ByVal button As MGCPCB.EPcbMouseButton, ByVal flags As MGCPCB.EPcbKeyboardFlags, ByVal x As Double, ByVal y As Double) As Boolean
+    Public Function cmd_OnMouseClk(ByVal button As MGCPCB.EPcbMouseButton, ByVal flags As MGCPCB.EPcbKeyboardFlags, ByVal x As Double, ByVal y As Double) As Boolean Handles cmd.OnMouseClk
 
         ' This check runs before either click state, so an empty or non-numeric bend angle makes
         ' every click do nothing.
@@ -180,9 +186,9 @@ Partial Public Class Main_Form
 
                 ' Invoke runs each setter on the thread that owns the text box, because this
                 ' handler is raised by the editor's automation.
-                txt_bend_radius.Invoke(New set_bend_radius_value(AddressOf set_bend_radius), bend_radius_value)
-                txt_extension.Invoke(New set_extension_value(AddressOf set_extension), extension_value)
-                txt_base_extension.Invoke(New set_base_extension_value(AddressOf set_base_extension), base_extension_value)
+                txt_bend_radius.Invoke(New set_bend_radius_value(AddressOf set_bend_radius), CStr(bend_radius))
+                txt_extension.Invoke(New set_extension_value(AddressOf set_extension), CStr(extension))
+                txt_base_extension.Invoke(New set_base_extension_value(AddressOf set_base_extension), CStr(base_extension))
                 gui.StatusBarText("", MGCPCB.EPcbStatusField.epcbStatusFieldPrompt)
 
                 gui.TerminateCommand()
@@ -197,7 +203,7 @@ Partial Public Class Main_Form
 
     Sub add_the_conductive_shape()
         'adds the last conductive shape to the pcb
-        If draw_ctr > 0 Then
+        If draw_ctr > 0 Or start_pin Is Nothing Then
             Exit Sub
         End If
 
@@ -228,7 +234,7 @@ Partial Public Class Main_Form
         End Try
 
     End Sub
-    Public Sub cmd_onterminate()
+    Public Sub cmd_onterminate() Handles cmd.OnTerminate
 
         Debug.Print("in cmd_onterminate")
 

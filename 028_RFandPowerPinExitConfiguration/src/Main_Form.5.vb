@@ -28,9 +28,8 @@ Partial Public Class Main_Form
             Next
             include_sm_pad = True
         End If
-        ' Overwrites the shared extension field with 2 * r times its current value, so each call
-        ' scales it again.
-        extension = r * 2 * extension
+        ' The extension is entered as a multiple of the trace width.
+        Dim ext As Double = r * 2 * extension
 
         ao = max_x - min_x 'trace length
         bo = max_y - min_y 'trace width
@@ -40,10 +39,7 @@ Partial Public Class Main_Form
         ' gives 0.3. It is negative when the trace is wider than 2 * r.
         toff_length = (((2 * r) - bo) / 2)
         If mode = 0 Then
-            ' Converts the shared set_angle field itself, so set_angle holds radians after this
-            ' call.
-            set_angle = convert_degrees_to_radians(set_angle)
-            tan_bend_radius_radians = Math.Tan(set_angle)
+            tan_bend_radius_radians = Math.Tan(convert_degrees_to_radians(set_angle))
             ' Taper length along x, e.g. 0.3 / tan(45°) = 0.3. A zero angle gives an infinite tx
             ' under Double division.
             tx = toff_length / tan_bend_radius_radians
@@ -96,11 +92,11 @@ Partial Public Class Main_Form
             pt_ary(1, 2) = r
             pt_ary(2, 2) = 0
 
-            pt_ary(0, 3) = max_x + tx + extension
+            pt_ary(0, 3) = max_x + tx + ext
             pt_ary(1, 3) = r
             pt_ary(2, 3) = 0
 
-            pt_ary(0, 4) = max_x + tx + extension
+            pt_ary(0, 4) = max_x + tx + ext
             pt_ary(1, 4) = -r
             pt_ary(2, 4) = 0
 

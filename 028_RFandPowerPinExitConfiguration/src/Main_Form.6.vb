@@ -756,11 +756,11 @@ Partial Public Class Main_Form
         apply_setting()
     End Sub
 
-    Private Sub rb_side_exit_left_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub rb_side_exit_left_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rb_side_exit_left.CheckedChanged
         set_side_exit_dir()
     End Sub
 
-    Private Sub rb_side_exit_right_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub rb_side_exit_right_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rb_side_exit_right.CheckedChanged
         set_side_exit_dir()
     End Sub
 

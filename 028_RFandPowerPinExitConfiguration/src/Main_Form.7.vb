@@ -36,14 +36,14 @@ Partial Public Class Main_Form
         apply_setting()
     End Sub
 
-    Private Sub Cmd_compute_radius_Click(sender As Object, e As EventArgs)
+    Private Sub Cmd_compute_radius_Click(sender As Object, e As EventArgs) Handles cmd_compute_radius.Click
         compute_radius()
     End Sub
 
-    Private Sub Txt_base_extension_TextChanged(sender As Object, e As EventArgs)
+    Private Sub Txt_base_extension_TextChanged(sender As Object, e As EventArgs) Handles txt_base_extension.TextChanged
     End Sub
 
-    Private Sub Chk_draw_on_2nd_click_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub Chk_draw_on_2nd_click_CheckedChanged(sender As Object, e As EventArgs) Handles chk_draw_on_2nd_click.CheckedChanged
         If chk_draw_on_2nd_click.Checked Then
             draw_shape = True
             Exit Sub
@@ -56,18 +56,18 @@ Partial Public Class Main_Form
         evaluate_end_cap()
     End Sub
 
-    Private Sub cmd_test_Click(sender As Object, e As EventArgs)
+    Private Sub cmd_test_Click(sender As Object, e As EventArgs) Handles cmd_test.Click
     End Sub
 
-    Private Sub chk_add_end_cap_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chk_add_end_cap_CheckedChanged(sender As Object, e As EventArgs) Handles chk_add_end_cap.CheckedChanged
         evaluate_end_cap()
     End Sub
 
-    Private Sub cmd_exit_Click(sender As Object, e As EventArgs)
+    Private Sub cmd_exit_Click(sender As Object, e As EventArgs) Handles cmd_exit.Click
         Me.Close()
     End Sub
 
-    Private Sub Main_Form_FormClosing(sender As Object, e As FormClosingEventArgs)
+    Private Sub Main_Form_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         ' Drops the references to the automation objects so they are not held after the form
         ' closes.
         mskeng = Nothing
@@ -75,7 +75,7 @@ Partial Public Class Main_Form
         app = Nothing
     End Sub
 
-    Private Sub chk_keep_on_top_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chk_keep_on_top_CheckedChanged(sender As Object, e As EventArgs) Handles chk_keep_on_top.CheckedChanged
         If chk_keep_on_top.Checked Then
             Me.TopMost = True
             Exit Sub
@@ -84,7 +84,7 @@ Partial Public Class Main_Form
         Me.TopMost = False
     End Sub
 
-    Private Sub chk_taper_down_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chk_taper_down_CheckedChanged(sender As Object, e As EventArgs) Handles chk_taper_down.CheckedChanged
         If chk_taper_down.Checked Then
             taper_down = True
             apply_setting()
@@ -95,7 +95,7 @@ Partial Public Class Main_Form
         apply_setting()
     End Sub
 
-    Private Sub chk_miter_corners_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chk_miter_corners_CheckedChanged(sender As Object, e As EventArgs) Handles chk_miter_corners.CheckedChanged
         If chk_miter_corners.Checked Then
             miter_corners = True
             apply_setting()
@@ -106,7 +106,7 @@ Partial Public Class Main_Form
         apply_setting()
     End Sub
 
-    Private Sub chk_use_sm_pad_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chk_use_sm_pad_CheckedChanged(sender As Object, e As EventArgs) Handles chk_use_sm_pad.CheckedChanged
         If chk_use_sm_pad.Checked Then
             include_sm_pad = True
             apply_setting()

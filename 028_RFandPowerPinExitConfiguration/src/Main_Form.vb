@@ -18,12 +18,12 @@ Partial Public Class Main_Form
     Public dlg_open As OpenFileDialog
     Public dlg_save As SaveFileDialog
     Friend WithEvents rb_side_exit_right As RadioButton
-    Friend WithEvents cmd_compute_radius As Button
+    Friend WithEvents cmd_compute_radius As System.Windows.Forms.Button
     Friend WithEvents lbl_compute_radius As Label
     Friend WithEvents lbl_base_extension As Label
-    Friend WithEvents cmd_test As Button
+    Friend WithEvents cmd_test As System.Windows.Forms.Button
     Friend WithEvents lbl_test As Label
-    Friend WithEvents cmd_exit As Button
+    Friend WithEvents cmd_exit As System.Windows.Forms.Button
     ''' <summary>
     ''' Declaring it WithEvents lets Handles clauses on this form attach to its events.
     ''' </summary>

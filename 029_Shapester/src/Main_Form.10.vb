@@ -69,7 +69,7 @@ Partial Public Class Main_Form
         mask_p = mskeng.Masks.Add()
 
         RB = doc.RouteBorder
-        cx = RB.Extrema.Value(EPcbUnit.epcbUnitCurrent)
+        cx = RB.Extrema.MinX(EPcbUnit.epcbUnitCurrent)
         cy = RB.Extrema.MinY(EPcbUnit.epcbUnitCurrent)
         dx = RB.Extrema.MaxX(EPcbUnit.epcbUnitCurrent)
         dy = RB.Extrema.MaxY(EPcbUnit.epcbUnitCurrent)
@@ -105,7 +105,7 @@ Partial Public Class Main_Form
 
         'get core-clearance body
         gm = RB.Geometry
-        ary = gm.Value(EPcbUnit.epcbUnitCurrent)
+        ary = gm.PointsArray(EPcbUnit.epcbUnitCurrent)
         n = UBound(ary, 2) + 1
         mask_t = mskeng.Masks.Add()
         mask_t.Shapes.AddByPointsArray(n, ary, True, doc.CurrentUnit)
@@ -137,7 +137,7 @@ Partial Public Class Main_Form
         For Each p In ps
             'get geometry
             gm = p.Geometry
-            ary = gm.Value(EPcbUnit.epcbUnitCurrent)
+            ary = gm.PointsArray(EPcbUnit.epcbUnitCurrent)
             n = UBound(ary, 2) + 1
             mask_cutout.Shapes.AddByPointsArray(n, ary, True, EMaskEngineUnit.emeUnitCurrent)
         Next

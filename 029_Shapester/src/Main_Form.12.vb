@@ -18,7 +18,7 @@ Partial Public Class Main_Form
         app.Gui.ProcessCommand("Edit->Unhighlight All", True)
         lbl_status.Text = "Working on Make Plane Clearance . . ."
         Cursor = Cursors.WaitCursor
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         If True Then
 
@@ -191,7 +191,7 @@ Partial Public Class Main_Form
                 End Try
                 lbl_status.Text = "Make Plane Obstruct is done."
                 Cursor = Cursors.Default
-                Application.DoEvents()
+                System.Windows.Forms.Application.DoEvents()
                 Exit Sub
 
 ' This label is the last statement of the Else branch, so an empty selection falls through the End
@@ -216,7 +216,7 @@ handle_failure:
             MessageBox.Show(Me, Message, "Create Plane Obstruct Failed", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             lbl_status.Text = "Make Plane Obstruct failed."
             Cursor = Cursors.Default
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
         End If
 
     End Sub
@@ -235,7 +235,7 @@ handle_failure:
         app.Gui.ProcessCommand("Edit->Unhighlight All", True)
         lbl_status.Text = "Working on Make Plane Clearance . . ."
         Cursor = Cursors.WaitCursor
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         If True Then
             Dim sh_ary
@@ -408,7 +408,7 @@ handle_failure:
         End If
         lbl_status.Text = "Make Plane Obstruct is done."
         Cursor = Cursors.Default
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         Exit Sub
 
 handle_failure:
@@ -417,7 +417,7 @@ handle_failure:
                "current parameters. Please adjust and try again.")
         lbl_status.Text = "Make Plane Obstruct failed."
         Cursor = Cursors.Default
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
     End Sub
 

@@ -43,11 +43,10 @@ Partial Public Class Main_Form
 
         Dim plane_layer As Integer = 0
 
-        'Layer assignments are REVERSED in MgcPCB Automation verus Expedition
-        'Bottom Layer  is 1
-        'Top Layer is doc.LayerCount
+        'Top Layer is 1
+        'Bottom Layer is doc.LayerCount
         Select Case pin.Component.Side
-            Case MGCPCB.EPcbSide.epcbSideBack
+            Case MGCPCB.EPcbSide.epcbSideTop
                 plane_layer = 1
             Case Else
                 plane_layer = doc.LayerCount
@@ -324,7 +323,7 @@ Partial Public Class Main_Form
         doc.CurrentUnit = EPcbUnit.epcbUnitMils
 
         lbl_status.Text = "Status: Zero Width Trace Deletion in progress . . ."
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         Dim trace As MGCPCB.Trace
         Dim traces As MGCPCB.Traces
@@ -358,7 +357,7 @@ Partial Public Class Main_Form
 #Region "=== REPORT AREA OF SELECTED OBJECTS ==="
     Public Sub report_area_of_selected_objects()
         lbl_status.Text = "Getting area of selected objects . . . "
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         Dim area As Double
 
         mskeng.Masks.Delete()
@@ -384,7 +383,7 @@ Partial Public Class Main_Form
         End If
 
         lbl_status.Text = "Done reporting area. "
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         mod_public_items.Mask = Nothing
         mod_public_items.Shapes = Nothing
         msk = Nothing

@@ -37,7 +37,7 @@ Partial Public Class Main_Form
 
             v = .Geometry(EPcbUnit.epcbUnitCurrent)
 
-            Dim x1 As Double = .Extrema(EPcbUnit.epcbUnitCurrent)
+            Dim x1 As Double = .Extrema.MinX(EPcbUnit.epcbUnitCurrent)
             Dim x2 As Double
             Dim y1 As Double
             Dim y2 As Double
@@ -60,7 +60,7 @@ Partial Public Class Main_Form
                     If pd.Layer = layer Then
                         gms = pd.Geometries
                         For Each gm In gms
-                            v = gm.Geometry(EPcbUnit.epcbUnitCurrent)
+                            v = gm.PointsArray(EPcbUnit.epcbUnitCurrent)
                             ' Geometry arrays hold one point per column, so UBound of dimension 2
                             ' plus one is the point count; five columns (UBound 4) give 5 points.
                             ubound_v = UBound(v, 2) + 1
@@ -80,7 +80,7 @@ Partial Public Class Main_Form
                         tearD = clg
                         If tearD.Net.Name <> net.Name And tearD.Layer = layer Then
                             gm = tearD.Geometry
-                            v = gm.Geometry(EPcbUnit.epcbUnitCurrent)
+                            v = gm.PointsArray(EPcbUnit.epcbUnitCurrent)
                             ubound_v = UBound(v, 2) + 1
                             msk.Shapes.AddByPointsArray(ubound_v, v)
                         End If
@@ -90,7 +90,7 @@ Partial Public Class Main_Form
                         If trc.Net.Name <> net.Name And trc.Layer = layer Then
                             gm = trc.Geometry
                             dist = gm.LineWidth(EPcbUnit.epcbUnitCurrent)
-                            v = gm.Geometry(EPcbUnit.epcbUnitCurrent)
+                            v = gm.PointsArray(EPcbUnit.epcbUnitCurrent)
                             ubound_v = UBound(v, 2) + 1
                             ' Traces are added as a path of their line width, so the mask covers
                             ' the copper width and not just the centerline.
@@ -101,7 +101,7 @@ Partial Public Class Main_Form
                         pls = clg
                         If pls.Net.Name <> net.Name And pls.Layer = layer Then
                             gm = pls.Geometry
-                            v = gm.Geometry(EPcbUnit.epcbUnitCurrent)
+                            v = gm.PointsArray(EPcbUnit.epcbUnitCurrent)
                             ubound_v = UBound(v, 2) + 1
                             msk.Shapes.AddByPointsArray(ubound_v, v)
                         End If
@@ -110,7 +110,7 @@ Partial Public Class Main_Form
                         ca = clg
                         If ca.Net.Name <> net.Name And ca.Layer = layer Then
                             gm = ca.Geometry
-                            v = gm.Geometry(EPcbUnit.epcbUnitCurrent)
+                            v = gm.PointsArray(EPcbUnit.epcbUnitCurrent)
                             ubound_v = UBound(v, 2) + 1
                             msk.Shapes.AddByPointsArray(ubound_v, v)
                         End If
@@ -127,7 +127,7 @@ Partial Public Class Main_Form
                     obst = clg
                     If obst.Layer = layer Then
                         gm = obst.Geometry
-                        v = gm.Geometry(EPcbUnit.epcbUnitCurrent)
+                        v = gm.PointsArray(EPcbUnit.epcbUnitCurrent)
                         ubound_v = UBound(v, 2) + 1
                         msk.Shapes.AddByPointsArray(ubound_v, v)
                     End If
@@ -142,7 +142,7 @@ Partial Public Class Main_Form
             objects_bound_list.Clear()
             ' Each entry is the point array of one merged shape, in current units.
             For Each CurrentShape In msk.Shapes
-                v = CurrentShape.Shape(EMaskEngineUnit.emeUnitCurrent)
+                v = CurrentShape(EMaskEngineUnit.emeUnitCurrent)
                 objects_bound_list.Add(v)
             Next
 
@@ -196,8 +196,8 @@ Partial Public Class Main_Form
             For Each net In nets
                 If excluded_nets.Contains(net.Name) Then Continue For
                 ' The net's item count from the select-all collection decides which net is used.
-                If net(EPcbSelectionType.epcbSelectAll).Count > ic Then
-                    ic = net(EPcbSelectionType.epcbSelectAll).Count
+                If net.Pins(EPcbSelectionType.epcbSelectAll).Count > ic Then
+                    ic = net.Pins(EPcbSelectionType.epcbSelectAll).Count
                     nname = net.Name
                 End If
             Next net
@@ -382,7 +382,7 @@ Partial Public Class Main_Form
                 If LastConductorLayerGfx IsNot Nothing Then gm = LastConductorLayerGfx.Geometry : is_lw = 2
 
 
-                pts = gm.Geometry(EPcbUnit.epcbUnitCurrent)
+                pts = gm.PointsArray(EPcbUnit.epcbUnitCurrent)
 
                 ' The corner point is replaced by three points (tangent, arc center, tangent), so
                 ' the new array has two more columns; 5 points become 7.
@@ -429,10 +429,10 @@ rp:
                 lb_ = New line2(lb.EndX, lb.EndY, lb.StartX, lb.StartY)
 
 
-                lb_.set_vector()
+                lb_.compute_vector()
                 vector_bc = lb_.Vector
 
-                la.set_vector()
+                la.compute_vector()
                 vector_ab = la.Vector
 
                 If is_v2_angle_greater_than_v1_angle(vector_ab, vector_bc) Then
@@ -441,7 +441,7 @@ rp:
                     is_v2_angle_greater = 0
                 End If
 
-                lb.set_vector()
+                lb.compute_vector()
                 ' The arc radius is the chamfer distance, so the rounded corner has that radius.
                 center_w = get_center_of_radius(la, lb, gnd_plane_clearance_rule)
 
@@ -541,7 +541,7 @@ rp:
                         Case EPcbConductorLayerGfxType.epcbGfxPlaneShape
                             Dim clg_pls As PlaneShape
                             clg_pls = LastConductorLayerGfx
-                            clgfx2 = doc.PutPlaneShape(clg_pls.Layer, ubound_pts, new_pts, clg_pls.Net, clg_pls.RouteObstructed, clg_pls.HatchPattern, clg_pls(EPcbUnit.epcbUnitCurrent), clg_pls.HatchDistance(EPcbUnit.epcbUnitCurrent), clg_pls.Component, doc.CurrentUnit)
+                            clgfx2 = doc.PutPlaneShape(clg_pls.Layer, ubound_pts, new_pts, clg_pls.Net, clg_pls.RouteObstructed, clg_pls.HatchPattern, clg_pls.HatchWidth(EPcbUnit.epcbUnitCurrent), clg_pls.HatchDistance(EPcbUnit.epcbUnitCurrent), clg_pls.Component, doc.CurrentUnit)
                             ' PlaneClass is copied separately after the plane shape is created.
                             clgfx2.PlaneClass = clg_pls.PlaneClass
                         Case EPcbConductorLayerGfxType.epcbGfxRouteBorder

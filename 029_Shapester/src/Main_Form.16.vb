@@ -102,8 +102,8 @@ Partial Public Class Main_Form
             Dim l2a, l3a As line2
             l2a = New line2(pt2.X, pt2.Y, pt3.X, pt3.Y)
             l3a = New line2(pt1.X, pt1.Y, pt3.X, pt3.Y)
-            l2a.set_vector()
-            l3a.set_vector()
+            l2a.compute_vector()
+            l3a.compute_vector()
             ' The distance is clamped to the shorter adjacent edge, so a chamfer point can reach
             ' the neighbouring vertex but never pass it. Example: edges of 30 and 50 with a
             ' chamfer of 40 give dist = 30.
@@ -216,7 +216,7 @@ Partial Public Class Main_Form
                                 Dim ps As MGCPCB.PlaneShape
                                 ps = CType(LastConductorLayerGfx, MGCPCB.PlaneShape)
                                 Dim new_gfx As MGCPCB.PlaneShape = doc.PutPlaneShape(ps.Layer, num_points, new_pointsarray, ps.Net,
-                                                                                     ps.RouteObstructed, ps.HatchPattern, ps(EPcbUnit.epcbUnitCurrent),
+                                                                                     ps.RouteObstructed, ps.HatchPattern, ps.HatchWidth(EPcbUnit.epcbUnitCurrent),
                                                                                      ps.HatchDistance, ps.Component, doc.CurrentUnit)
                                 ' PutPlaneShape takes no plane class, so it is copied onto the new
                                 ' shape afterwards.
@@ -268,11 +268,11 @@ skip_transaction:
 
 
         Dim l2flip As line2 = New line2(l2.EndX, l2.EndY, l2.StartX, l2.StartY)
-        l2flip.set_vector()
+        l2flip.compute_vector()
 
 
         Dim ref_v As vector2 = l2flip.Vector
-        l1.set_vector()
+        l1.compute_vector()
 
         Dim arc_v As vector2 = l1.Vector
         Dim cw_l1_to_l2 As Integer = 0
@@ -284,8 +284,8 @@ skip_transaction:
         Dim l3, l4 As line2
         l3 = New line2(l1.StartX, l1.StartY, l1.EndX, l1.EndY)
         l4 = New line2(l2.StartX, l2.StartY, l2.EndX, l2.EndY)
-        l3.set_vector()
-        l4.set_vector()
+        l3.compute_vector()
+        l4.compute_vector()
         Dim angle1, angle2 As Double
         angle1 = get_angle_in_degrees(l3.StartX, l3.StartY, l3.EndX, l3.EndY)
         angle2 = get_angle_in_degrees(l4.StartX, l4.StartY, l4.EndX, l4.EndY)

@@ -94,7 +94,7 @@ Partial Public Class Main_Form
             Dim pin As MGCPCB.Pin
             ' selected_pins is given this same collection, so it holds the post-undo selection for
             ' later use.
-            Dim pins_2 As MGCPCB.Pins = doc.get_Pins(MGCPCB.EPcbSelectionType.epcbSelectSelected)
+            Dim pins_2 As MGCPCB.Pins = doc.Pins(MGCPCB.EPcbSelectionType.epcbSelectSelected)
             selected_pins = pins_2
             ' All pins are deselected first. The selection then grows by one pin per pass as each
             ' pin is relieved and command 33672 runs.
@@ -236,7 +236,7 @@ Partial Public Class Main_Form
     End Sub
 
     Private Sub cmd_get_neighbors_Click(sender As System.Object, e As System.EventArgs)
-        Dim pins As MGCPCB.Pins = doc.get_Pins(MGCPCB.EPcbSelectionType.epcbSelectSelected)
+        Dim pins As MGCPCB.Pins = doc.Pins(MGCPCB.EPcbSelectionType.epcbSelectSelected)
         Dim gnd_pin As MGCPCB.Pin
         Dim pin_ID As Integer
         Dim idx As Integer
@@ -395,10 +395,10 @@ Partial Public Class Main_Form
         Dim ulg As MGCPCB.UserLayerGfx
         Dim points As Object
         Dim ul As MGCPCB.UserLayer = doc.FindUserLayer("a22")
-        Dim ulgs As MGCPCB.UserLayerGfxs = doc.get_UserLayerGfxs(MGCPCB.EPcbSelectionType.epcbSelectSelected, "*", True)
+        Dim ulgs As MGCPCB.UserLayerGfxs = doc.UserLayerGfxs(MGCPCB.EPcbSelectionType.epcbSelectSelected, "*", True)
         For Each ulg In ulgs
             Dim geom As MGCPCB.Geometry = ulg.Geometry
-            points = geom.CurData(MGCPCB.EPcbUnit.epcbUnitCurrent)
+            points = geom.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)
         Next ulg
         ' points comes from the last selected gfx in the loop. Row 0 holds X and row 1 holds Y,
         ' with one column per vertex.

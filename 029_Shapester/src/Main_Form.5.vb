@@ -77,7 +77,7 @@ Partial Public Class Main_Form
             ' returns to its caller. Without it, the code would go on to use the missing document.
             proceed = False
             MsgBox("doc is nothing, quitting.")
-            Application.Exit()
+            System.Windows.Forms.Application.Exit()
             Exit Function
         End If
 
@@ -87,13 +87,13 @@ Partial Public Class Main_Form
             If doc.IsValid() = False Then
                 proceed = False
                 MsgBox("doc invalid, quitting.")
-                Application.Exit()
+                System.Windows.Forms.Application.Exit()
                 Exit Function
             End If
         Catch e As Exception
             proceed = False
             MsgBox("PCB Document appears to be closed.  Quitting now.")
-            Application.Exit()
+            System.Windows.Forms.Application.Exit()
             Exit Function
         End Try
 
@@ -114,7 +114,7 @@ Partial Public Class Main_Form
         Catch e As Exception
             proceed = False
             MsgBox("PCB Document appears to be closed.  Quitting now.")
-            Application.Exit()
+            System.Windows.Forms.Application.Exit()
             Exit Function
         End Try
 
@@ -417,7 +417,7 @@ after_obstructs:
         Catch e As Exception
             proceed = False
             MsgBox("PCB Document appears to be closed.  Quitting now.")
-            Application.Exit()
+            System.Windows.Forms.Application.Exit()
             Exit Function
         End Try
 

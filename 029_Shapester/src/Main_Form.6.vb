@@ -192,7 +192,7 @@ Partial Public Class Main_Form
 
                             Try
                                 pobs_new = doc.PutPlacementObstruct(i, var_line_width, num_of_points, points,
-                                                                pobs.PlacementObstructType(EPcbUnit.epcbUnitCurrent),
+                                                                pobs.Height(EPcbUnit.epcbUnitCurrent),
                                                                 Nothing, EPcbUnit.epcbUnitCurrent)
                             Catch ex As Exception
 
@@ -233,12 +233,12 @@ Partial Public Class Main_Form
                                     ' source shape.
                                     If shapes_routing_keepouts Then
                                         plane_new = doc.PutPlaneShape(i, num_of_points, points, p_plane.Net, True,
-                              p_plane.HatchPattern, p_plane.LineWidth(EPcbUnit.epcbUnitCurrent), p_plane.HatchDistance(EPcbUnit.epcbUnitCurrent), Nothing, EPcbUnit.epcbUnitCurrent)
+                              p_plane.HatchPattern, p_plane.HatchWidth(EPcbUnit.epcbUnitCurrent), p_plane.HatchDistance(EPcbUnit.epcbUnitCurrent), Nothing, EPcbUnit.epcbUnitCurrent)
                                     Else
 
 
                                         plane_new = doc.PutPlaneShape(i, num_of_points, points, p_plane.Net, False,
-                              p_plane.HatchPattern, p_plane.LineWidth(EPcbUnit.epcbUnitCurrent), p_plane.HatchDistance(EPcbUnit.epcbUnitCurrent), Nothing, EPcbUnit.epcbUnitCurrent)
+                              p_plane.HatchPattern, p_plane.HatchWidth(EPcbUnit.epcbUnitCurrent), p_plane.HatchDistance(EPcbUnit.epcbUnitCurrent), Nothing, EPcbUnit.epcbUnitCurrent)
 
                                     End If
 

@@ -93,7 +93,7 @@ Partial Public Class Main_Form
 
         lbl_status.Text = "Working on Make Plane Shape . . ."
         Me.Cursor = Cursors.WaitCursor
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         If chk_use_layers.Checked = True Then
             list_of_dest_layers = parse_destination_layer_string(txt_destination_layers.Text)
@@ -203,7 +203,7 @@ Partial Public Class Main_Form
             MsgBox(error_message)
             lbl_status.Text = "Make Plane Shape failed."
             Me.Cursor = Cursors.Default
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
             Exit Sub
         End If
 
@@ -358,14 +358,14 @@ Partial Public Class Main_Form
 
         lbl_status.Text = "Make Plane Shape is done."
         Me.Cursor = Cursors.Default
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         Exit Sub
 
     bad_messages:
         MsgBox("Failed to create plane shape with the selected objects and current parameters. Please adjust and try again.")
         lbl_status.Text = "Make Plane Shape failed."
         Me.Cursor = Cursors.Default
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         Exit Sub
 
     End Sub
@@ -379,13 +379,13 @@ Partial Public Class Main_Form
         End If
 
         Dim comps As MGCPCB.Components
-        comps = doc(MGCPCB.EPcbSelectionType.epcbSelectSelected, MGCPCB.EPcbComponentType.epcbCompAll, MGCPCB.EPcbCelltype.epcbCelltypePackage, "*")
+        comps = doc.Components(MGCPCB.EPcbSelectionType.epcbSelectSelected, MGCPCB.EPcbComponentType.epcbCompAll, MGCPCB.EPcbCelltype.epcbCelltypePackage, "*")
 
         ' The component list is taken once up front. Each component gets its own plane shape from
         ' its pins on the chosen net.
         For Each cm As MGCPCB.Component In comps
             cm.Selected = False
-            Dim pins As MGCPCB.Pins = cm("*")
+            Dim pins As MGCPCB.Pins = cm.Pins("*")
             For Each item As MGCPCB.Pin In pins
                 If item.Net.Name = net.Name Then
                     item.Selected = True
@@ -418,7 +418,7 @@ Partial Public Class Main_Form
 
         lbl_status.Text = "Working on Make Plane Obstruct . . ."
         Me.Cursor = Cursors.WaitCursor
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         If chk_use_layers.Checked = True Then
             Dim list_of_dest_layers = parse_destination_layer_string(txt_destination_layers.Text)
@@ -501,14 +501,14 @@ Partial Public Class Main_Form
 
         lbl_status.Text = "Make Plane Obstruct is done."
         Me.Cursor = Cursors.Default
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         Exit Sub
 
     bad_messages:
         MsgBox("Failed to create plane obstruct with the selected objects and current parameters. Please adjust and try again.")
         lbl_status.Text = "Make Plane Obstruct failed."
         Me.Cursor = Cursors.Default
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         Exit Sub
 
     End Sub
@@ -528,7 +528,7 @@ Partial Public Class Main_Form
 
         lbl_status.Text = "Working on Make Solder Mask Clearance . . ."
         Me.Cursor = Cursors.WaitCursor
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         area1 = 0
         area2 = 0
@@ -597,14 +597,14 @@ Partial Public Class Main_Form
 
         lbl_status.Text = "Make Solder Mask Clearance is done."
         Me.Cursor = Cursors.Default
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         Exit Sub
 
     bad_messages:
         MsgBox("Failed to create solder mask clearance with the selected objects and current parameters. Please adjust and try again.")
         lbl_status.Text = "Make Solder Mask Clearance failed."
         Me.Cursor = Cursors.Default
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         Exit Sub
 
     End Sub

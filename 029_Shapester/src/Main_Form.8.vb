@@ -280,7 +280,7 @@ skip_msg:
             ts = ctt.TextString
             Debug.Print("text string is " & ts)
 
-            px = ctt(EPcbUnit.epcbUnitCurrent)
+            px = ctt.PositionX(EPcbUnit.epcbUnitCurrent)
             py = ctt.PositionY(EPcbUnit.epcbUnitCurrent)
             layer = ctt.Layer
             ' Any layer other than 1, including inner layers, is mapped to side 512.
@@ -290,7 +290,7 @@ skip_msg:
             End If
             ht = ctt.Format.Height(EPcbUnit.epcbUnitCurrent)
             ang = ctt.Format.Orientation(EPcbAngleUnit.epcbAngleUnitDegrees)
-            pen_width = ctt.Format(EPcbUnit.epcbUnitCurrent)
+            pen_width = ctt.Format.StrokeWidth(EPcbUnit.epcbUnitCurrent)
             font = ctt.Format.Font
             hjust = ctt.Format.HorizontalJust
             vjust = ctt.Format.VerticalJust

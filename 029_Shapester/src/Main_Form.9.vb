@@ -154,7 +154,7 @@ Partial Public Class Main_Form
         Dim existing_list_of_open_objects As New List(Of Geometry)
 
         lbl_status.Text = "Getting clearance rule . . ."
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         plane_clearance = get_gnd_plane_clearance_rule()
 
@@ -191,7 +191,7 @@ Partial Public Class Main_Form
 
 
         lbl_status.Text = "Working on Conductive Shape creation . . ."
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
 
         Dim layer As Integer
@@ -334,7 +334,7 @@ Partial Public Class Main_Form
         Next
 
         lbl_status.Text = "Done adding net zero conductive shape to pin."
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         msk_ul = Nothing
         msk_cls = Nothing
@@ -394,7 +394,7 @@ Partial Public Class Main_Form
     ''' Mode 1 fills the space at the click, mode 2 chamfers and mode 3 rounds corners. Any other
     ''' mode does nothing. Each click is one transaction.
     ''' </summary>
-    Public Function cmd_OnMouseClk(ByVal button As EPcbMouseButton, ByVal flags As EPcbKeyboardFlags, ByVal x As Double, ByVal y As Double) As Boolean
+    Public Function cmd_OnMouseClk(ByVal button As EPcbMouseButton, ByVal flags As EPcbKeyboardFlags, ByVal x As Double, ByVal y As Double) As Boolean Handles cmd.OnMouseClk
 
         Dim pt As MutablePoint2D
         Dim geo As Geometry
@@ -515,7 +515,7 @@ Partial Public Class Main_Form
 
     End Function
 
-    Public Function cmd_OnMouseMove(ByVal button As EPcbMouseButton, ByVal flags As EPcbKeyboardFlags, ByVal x As Double, ByVal y As Double)
+    Public Function cmd_OnMouseMove(ByVal button As EPcbMouseButton, ByVal flags As EPcbKeyboardFlags, ByVal x As Double, ByVal y As Double) Handles cmd.OnMouseMove
 
         Dim pt As MutablePoint2D
 
@@ -528,7 +528,7 @@ Partial Public Class Main_Form
 
     End Function
 
-    Public Sub cmd_OnTerminate()
+    Public Sub cmd_OnTerminate() Handles cmd.OnTerminate
         ClearMotionGraphics0()
     End Sub
 

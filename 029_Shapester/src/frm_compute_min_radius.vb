@@ -94,7 +94,7 @@ Public Class frm_compute_min_radius
                         txt_oversize_factor.Text = i
                         txt_minimum_slider_value.Text = SliderValue
                         ' The main slider holds the step times 100, so step 3 becomes 300.
-                        Main_Form.tb_1.Value = SliderValue * 100
+                        Main_Form.PadHugTrackBar.Value = SliderValue * 100
                     End If
                     ' Leaves on the first exact match whether or not it was accepted, so the
                     ' closest-match prompt only appears when nothing matched exactly.
@@ -111,7 +111,7 @@ Public Class frm_compute_min_radius
             ovs_factor = local_ovs_factor
             txt_oversize_factor.Text = local_ovs_factor
             txt_minimum_slider_value.Text = local_slider_value
-            Main_Form.tb_1.Value = local_slider_value * 100
+            Main_Form.PadHugTrackBar.Value = local_slider_value * 100
         End If
     End Sub
 
@@ -119,7 +119,7 @@ Public Class frm_compute_min_radius
         ' this function sets the slider value to the value displayed in the text box.
         Dim s1 As Integer = txt_minimum_slider_value.Text
         ' The box holds a whole step count, and the main slider's scale is that step times 100.
-        Main_Form.tb_1.Value = s1 * 100
+        Main_Form.PadHugTrackBar.Value = s1 * 100
     End Sub
 
     Private Sub cmd_get_slider_value_Click(sender As Object, e As EventArgs) Handles cmd_get_slider_value.Click

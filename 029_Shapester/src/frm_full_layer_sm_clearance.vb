@@ -83,8 +83,8 @@ Public Class frm_full_layer_sm_clearance
 
         ' The main form's trackbar is pushed to its maximum for this run. Its earlier value is put
         ' back at the end.
-        resetted_progbar_val = Main_Form.tb_1.Value
-        Main_Form.tb_1.Value = Main_Form.tb_1.Maximum
+        resetted_progbar_val = Main_Form.PadHugTrackBar.Value
+        Main_Form.PadHugTrackBar.Value = Main_Form.PadHugTrackBar.Maximum
 
         sw.Start()
         ' Clear all masks in Mask Engine before we begin.
@@ -163,7 +163,7 @@ Public Class frm_full_layer_sm_clearance
                     pinids.Add(pin1.UniqueId, pin1)
                     geoms = pad.Geometries
                     For Each geom In geoms
-                        g = geom.Circle(MGCPCB.EPcbUnit.epcbUnitCurrent)
+                        g = geom.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)
                         ' The points array is 2-D with points along the second dimension, so
                         ' UBound 35 means 36 points.
                         ptcount = UBound(g, 2) + 1
@@ -492,7 +492,7 @@ next_new_group:
 
         geom = bo.Geometry()
 
-        g = geom.Polygon(MGCPCB.EPcbUnit.epcbUnitCurrent)
+        g = geom.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)
         ptcount = UBound(g, 2) + 1
 
         Dim sm_layer As MGCPCB.FabricationLayerGfx
@@ -545,7 +545,7 @@ next_new_group:
         mask3 = Nothing
         ' The value was read with CDbl at the start, so it is written back in CStr's format.
         Main_Form.txt_oversize_value.Text = CStr(orig_oversize_val)
-        Main_Form.tb_1.Value = resetted_progbar_val
+        Main_Form.PadHugTrackBar.Value = resetted_progbar_val
 
         lbl_status.Text = "Done with Auto Full Layer SM clearance."
 

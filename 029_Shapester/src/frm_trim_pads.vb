@@ -93,9 +93,9 @@ Public Class frm_trim_pads
             For Each new_shape In trim_object_mask.Shapes
                 'de-translate shape to origin
                 tr_geomx2 = move_geom_to_origin(new_shape(EMaskEngineUnit.emeUnitCurrent),
-                                                One_pin(EPcbUnit.epcbUnitCurrent), One_pin.PositionY(EPcbUnit.epcbUnitCurrent))
+                                                One_pin.PositionX(EPcbUnit.epcbUnitCurrent), One_pin.PositionY(EPcbUnit.epcbUnitCurrent))
                 ' re-translate shape to pin position
-                tr_geomx2 = move_geom_to_pin(tr_geomx2, One_pin(EPcbUnit.epcbUnitCurrent), One_pin.PositionY(EPcbUnit.epcbUnitCurrent))
+                tr_geomx2 = move_geom_to_pin(tr_geomx2, One_pin.PositionX(EPcbUnit.epcbUnitCurrent), One_pin.PositionY(EPcbUnit.epcbUnitCurrent))
                 ' add shape to pad on the active layer
 
                 one_pad.AddGeometry(tr_geomx2, True, EPcbUnit.epcbUnitCurrent)
@@ -143,12 +143,12 @@ Public Class frm_trim_pads
 
         padstacks = doc.Padstacks("*")
         For Each one_padstack In padstacks
-            pads = one_padstack(0)
+            pads = one_padstack.Pads(0)
             For Each one_pad In pads
 
                 ' Every match resets the view, so the last matching pad is the one shown.
                 If one_pad.Name = name Then
-                    v.SetExtentsEx(one_pad.Extrema(EPcbUnit.epcbUnitCurrent), one_pad.Extrema.MinY(EPcbUnit.epcbUnitCurrent), one_pad.Extrema.MaxX(EPcbUnit.epcbUnitCurrent), one_pad.Extrema.MaxY(EPcbUnit.epcbUnitCurrent), True, EPcbUnit.epcbUnitCurrent)
+                    v.SetExtentsEx(one_pad.Extrema.MinX(EPcbUnit.epcbUnitCurrent), one_pad.Extrema.MinY(EPcbUnit.epcbUnitCurrent), one_pad.Extrema.MaxX(EPcbUnit.epcbUnitCurrent), one_pad.Extrema.MaxY(EPcbUnit.epcbUnitCurrent), True, EPcbUnit.epcbUnitCurrent)
 
                 End If
 
@@ -158,7 +158,7 @@ Public Class frm_trim_pads
     End Sub
     Sub delete_existing_pad(name As String, ps_db As PadstackEditorLib.PadstackDB, psed As PadstackEditorLib.PadstackEditorDlg)
         Dim Pads As PadstackEditorLib.Pads, one_padstack As PadstackEditorLib.Padstack, p As PadstackEditorLib.Pad
-        Pads = ps_db(PadstackEditorLib.EPsDBPadShape.epsdbPadShapeAll, False, "*")
+        Pads = ps_db.Pads(PadstackEditorLib.EPsDBPadShape.epsdbPadShapeAll, False, "*")
         Dim success As Boolean
         For Each p In Pads
             ' Every pad with this name is deleted, and the database is saved after each deletion.

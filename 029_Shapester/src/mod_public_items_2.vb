@@ -49,7 +49,7 @@ Partial Module mod_public_items
     Public pin_idx As New Dictionary(Of Long, Long)
     Public pinids As New Dictionary(Of Long, Pin)
     Public pin_ptarys As New Dictionary(Of Long, Object)
-    Public pin_groups As New Dictionary(Of Integer, mod_public_items.pin_group)
+    Public pin_groups As New Dictionary(Of Integer, pin_group)
     Public parts_to_exclude As New List(Of String)
     Public bury_pins As Boolean
     Public tagMotion As Integer = -1
@@ -364,6 +364,10 @@ CHECK_DISTANCE:
     ''' Deletes all graphics and texts on the named user layer in one transaction with DRC off. If
     ''' the transaction cannot start, nothing is deleted.
     ''' </summary>
+    Public Sub CreateUserLayer(UserLayerName As String)
+        If doc.FindUserLayer(UserLayerName) Is Nothing Then doc.SetupParameter.PutUserLayer(UserLayerName)
+    End Sub
+
     Public Sub clear_user_layer(userlayername As String)
         Dim ugfxs As UserLayerGfxs
         ugfxs = doc.UserLayerGfxs(EPcbSelectionType.epcbSelectAll, userlayername, True)
@@ -401,7 +405,7 @@ CHECK_DISTANCE:
         comp = pin.Component
         orig_angle = comp.Orientation(EPcbAngleUnit.epcbAngleUnitDegrees)
 
-        pin_x = pin(EPcbUnit.epcbUnitCurrent)
+        pin_x = pin.PositionX(EPcbUnit.epcbUnitCurrent)
         pin_y = pin.PositionY(EPcbUnit.epcbUnitCurrent)
 
         ppads = pin.Pads(0, False)
@@ -700,7 +704,7 @@ CHECK_DISTANCE:
         End If
 
         Dim line1 As New LineSegment(p1x, p1y, px, py)
-        line1.set_vector()
+        line1.compute_vector()
         Dim vectA As New vector2
         vectA.X = line1.Vector.X
         vectA.Y = line1.Vector.Y
@@ -726,7 +730,7 @@ CHECK_DISTANCE:
         'now rotate the end point toward the interior of the angle by 90 degrees to place a projection tangent to the arc
         'determine sense of angle
         Dim line2 As New LineSegment(px, py, p2x, p2y)
-        line2.set_vector()
+        line2.compute_vector()
         Dim vectB As vector2 = line2.Vector
 
         ' The sign of the cross product shows which way the corner turns. The 90° turn then goes
@@ -749,7 +753,7 @@ CHECK_DISTANCE:
         'do another line to get the last point
         line1 = Nothing
         line1 = New LineSegment(px, py, p2x, p2y)
-        line1.set_vector()
+        line1.compute_vector()
         line1.scale_vector((minor_a / ab))
         line1.set_x2y2()
         pb.X = line1.EndX
@@ -1032,7 +1036,7 @@ CHECK_DISTANCE:
             Case EPcbUnit.epcbUnitMM
                 units_offset = 0.025
             Case EPcbUnit.epcbUnitUM
-                units_offset = 2500
+                units_offset = 25
         End Select
 
         pins = doc.Pins(EPcbSelectionType.epcbSelectSelected)
@@ -1102,7 +1106,7 @@ CHECK_DISTANCE:
 
         z = 1
         For Each via In vias
-            ppads = via(0, False)
+            ppads = via.Pads(0, False)
             j = 1
             For Each ppad In ppads
                 If ppad.Layer = pin_layer Then
@@ -1185,7 +1189,7 @@ CHECK_DISTANCE:
         For Each ct As ConductorLayerText In ctexts
             ext = ct.Extrema
             ' Texts contribute their extrema rectangle, not their glyph outlines.
-            ptary = Automation_Module.app.Utility.CreateRectXYR(ext(EPcbUnit.epcbUnitCurrent), ext.MinY(EPcbUnit.epcbUnitCurrent), ext.MaxX(EPcbUnit.epcbUnitCurrent), ext.MaxY(EPcbUnit.epcbUnitCurrent))
+            ptary = Automation_Module.app.Utility.CreateRectXYR(ext.MinX(EPcbUnit.epcbUnitCurrent), ext.MinY(EPcbUnit.epcbUnitCurrent), ext.MaxX(EPcbUnit.epcbUnitCurrent), ext.MaxY(EPcbUnit.epcbUnitCurrent))
             total_pts = UBound(ptary, 2) + 1
             shps.AddByPointsArray(total_pts, ptary, True)
         Next
@@ -1196,7 +1200,7 @@ CHECK_DISTANCE:
 
         For Each ft As FabricationLayerText In ftexts
             ext = ft.Extrema
-            ptary = Automation_Module.app.Utility.CreateRectXYR(ext(EPcbUnit.epcbUnitCurrent), ext.MinY(EPcbUnit.epcbUnitCurrent), ext.MaxX(EPcbUnit.epcbUnitCurrent), ext.MaxY(EPcbUnit.epcbUnitCurrent))
+            ptary = Automation_Module.app.Utility.CreateRectXYR(ext.MinX(EPcbUnit.epcbUnitCurrent), ext.MinY(EPcbUnit.epcbUnitCurrent), ext.MaxX(EPcbUnit.epcbUnitCurrent), ext.MaxY(EPcbUnit.epcbUnitCurrent))
             total_pts = UBound(ptary, 2) + 1
             shps.AddByPointsArray(total_pts, ptary, True)
         Next
@@ -1786,7 +1790,7 @@ CHECK_DISTANCE:
         Dim shp As Shape
         ' Int floors the slider value divided by 100, so 250 gives 2. A value below 100 gives 0:
         ' no growth steps run, and the final step still shrinks the mask by ovs_factor.
-        pad_hug_coefficient = Int(Main_Form.tb_1.Value / 100)
+        pad_hug_coefficient = Int(Main_Form.PadHugTrackBar.Value / 100)
         evaluate_corner_mode()
 
 

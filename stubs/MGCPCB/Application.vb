@@ -5,10 +5,22 @@ Namespace MGCPCB
     Public Class Application
         Public Property ActiveDocument As Document
         Public Property Gui As Gui
+        Public ReadOnly Property Addins As New Addins()
 
         Public Sub New()
             ActiveDocument = New Document()
             Gui = New Gui()
+            Gui.App = Me
         End Sub
+
+        Public ReadOnly Property Utility As New Utility()
+
+        ' Keeps the program running while the automation client holds it; nothing to do here.
+        Public Function UnlockServer(Optional ByVal unlock As Boolean = True) As Boolean
+            Return True
+        End Function
+        Public Function LockServer(Optional ByVal lock As Boolean = True) As Boolean
+            Return True
+        End Function
     End Class
 End Namespace

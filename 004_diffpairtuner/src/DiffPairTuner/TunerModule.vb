@@ -381,7 +381,7 @@ Module TunerModule
         'Reset Globals
         app = Nothing
         doc = Nothing
-        gui = Nothing
+        mod_Automation_Module.gui = Nothing
         go_run = Nothing
         set_filename = Nothing
 

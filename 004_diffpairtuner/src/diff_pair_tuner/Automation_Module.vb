@@ -100,7 +100,7 @@ Namespace diff_pair_tuner
             prog_id = -1
             mglaunch_path = ""
 
-            local_app_data = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\Mentor_Graphics_DxDesigner_Software"
+            local_app_data = System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData) & "\Mentor_Graphics_DxDesigner_Software"
 
             ' Without this folder no settings file is read, and both values come from the
             ' registry.

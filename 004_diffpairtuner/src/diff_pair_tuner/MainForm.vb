@@ -103,7 +103,7 @@ Partial Public Class MainForm
 
         'listview setup
         Dim col As ColumnHeader
-        lst_name.View = View.Details
+        lst_name.View = System.Windows.Forms.View.Details
         lst_name.GridLines = True
         lst_name.FullRowSelect = True
         lst_name.HideSelection = False
@@ -186,7 +186,7 @@ Partial Public Class MainForm
         ' The key comes from tuneDiffPair.txt in a folder under the user's local application data.
         ' A line starting with LICENSE_KEY supplies the key as its second space-separated word; if
         ' several lines match, the last one is used.
-        lic_dir = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\Contoso EDA"
+        lic_dir = System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData) & "\Contoso EDA"
         If System.IO.Directory.Exists(lic_dir) Then
             filename = lic_dir & "\tuneDiffPair.txt"
             If System.IO.File.Exists(filename) Then
@@ -219,7 +219,7 @@ Partial Public Class MainForm
 
             res_str = license_tokens.token1
             ' Convert the input string to a byte[], then hash it
-            hostnm = Environment.UserName
+            hostnm = System.Environment.UserName
             ' The hash is SHA-512 of Environment.UserName in ASCII, written as 128 lowercase hex
             ' digits. The comparison is case-sensitive, and any non-ASCII character in the name is
             ' encoded as "?" before hashing.
@@ -341,7 +341,7 @@ Partial Public Class MainForm
                 Exit Sub
             Else
 
-                lst_name.View = View.Details
+                lst_name.View = System.Windows.Forms.View.Details
                 lst_name.GridLines = True
                 lst_name.FullRowSelect = True
                 lst_name.HideSelection = False
@@ -483,14 +483,14 @@ Partial Public Class MainForm
                 If TunerModule.ClearanceMils < eps Then
 
                     For Each lvi In lst_name.Items
-                        lvi.BackColor = Color.Green
+                        lvi.BackColor = System.Drawing.Color.Green
 
                     Next
 
                     txt_length_to_add.Text = ""
                 Else
                     For Each lvi In lst_name.Items
-                        lvi.BackColor = Color.White
+                        lvi.BackColor = System.Drawing.Color.White
 
                     Next
                     txt_length_to_add.Text = Math.Round(TunerModule.ClearanceMils, 3).ToString
@@ -515,7 +515,7 @@ Partial Public Class MainForm
 
         Debug.Print("coming here")
         Dim sel_nets As Nets
-        sel_nets = doc(EPcbSelectionType.epcbSelectSelected, False, StringTable.DecodeString(3863))
+        sel_nets = doc.Nets(EPcbSelectionType.epcbSelectSelected, False, StringTable.DecodeString(3863))
         Debug.Print("coming here 2")
 
 
@@ -627,14 +627,15 @@ Partial Public Class MainForm
 
         Dim d0 As Double = TunerModule.Distance(pt1, pt2)
 
-        ' cur_delta_l is the run the meander takes along the segment. Loops are dropped one at a
+        ' cur_delta_l is the run the meander takes along the segment: 2*OffsetX + 2*OffsetY per
+        ' loop and 2*remainder_l*OffsetX + OffsetY for the partial loop. Loops are dropped one at a
         ' time until it fits in the segment length d0. Example with OffsetX 60, OffsetY 20, 2
-        ' loops and remainder 0.414: the first value is 240 + 40 + 0.83 + 20 = 300.83. On a 250
-        ' long segment the next pass, with 1 loop, gives 120 + 40 + 0.83 + 20 = 180.83 and stops.
-        Dim cur_delta_l As Double = num_loops * TunerModule.OffsetX * 2 + num_loops * TunerModule.OffsetY + 2 * remainder_l + TunerModule.OffsetY
+        ' loops and remainder 0.414: the first value is 240 + 80 + 49.68 + 20 = 389.68. On a 250
+        ' long segment the next pass, with 1 loop, gives 120 + 40 + 49.68 + 20 = 229.68 and stops.
+        Dim cur_delta_l As Double = num_loops * TunerModule.OffsetX * 2 + num_loops * TunerModule.OffsetY * 2 + 2 * remainder_l * TunerModule.OffsetX + TunerModule.OffsetY
         While cur_delta_l > d0 And num_loops >= 0
             num_loops = num_loops - 1
-            cur_delta_l = num_loops * TunerModule.OffsetX * 2 + num_loops * TunerModule.OffsetY * 2 + 2 * remainder_l + TunerModule.OffsetY
+            cur_delta_l = num_loops * TunerModule.OffsetX * 2 + num_loops * TunerModule.OffsetY * 2 + 2 * remainder_l * TunerModule.OffsetX + TunerModule.OffsetY
         End While
 
             If num_loops = 0 And cur_delta_l > d0 Then
@@ -776,6 +777,15 @@ Partial Public Class MainForm
     End Sub
 
 
+    ''' <summary>
+    ''' Starts the interactive command in the editor: its clicks (cmd_OnMouseClk) pick the trace,
+    ''' the baseline point and the point on the side the serpentines go to.
+    ''' </summary>
+    Sub add_serpentines()
+        TunerModule.RowCount = 0
+        MgcpCommand = gui.RegisterCommand("Add serpentines")
+    End Sub
+
     Private Sub txt_settext( ByVal ctrl As Control, ByVal txt As String) 
     End Sub
 
@@ -796,7 +806,7 @@ Partial Public Class MainForm
     End Sub
 
     Function cmd_OnMouseClk(ByVal button As EPcbMouseButton, ByVal flags As EPcbKeyboardFlags, _
-                      ByVal x As Double, ByVal y As Double) As Boolean
+                      ByVal x As Double, ByVal y As Double) As Boolean Handles MgcpCommand.OnMouseClk
         Dim eps As Double
         ' The pick box reaches eps on each side of the click, about 1 mil in every unit (1 mil =
         ' 0.001 in, about 0.025 mm, about 25 µm), so the box is about 2 mils square.
@@ -1080,7 +1090,7 @@ Partial Public Class MainForm
     ''' </summary>
     Function compare_strings(ByVal s1 As String, ByVal s2 As String, ByVal up_down As String) As Boolean
         'check arguments
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         If s1 = s2 Then
             If up_down = ">" Then
@@ -1202,7 +1212,7 @@ Partial Public Class MainForm
     Sub set_status(ByVal str As String)
         lbl_status.Text = str
 
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
     End Sub
 
     Function set_focus_Expedition() As Collection(Of IntPtr)
@@ -1233,7 +1243,7 @@ Partial Public Class MainForm
         go_run = False
         TunerModule.IsRunning = True
 
-		Application.Exit()
+		System.Windows.Forms.Application.Exit()
 
         Me.Close()
     End Sub

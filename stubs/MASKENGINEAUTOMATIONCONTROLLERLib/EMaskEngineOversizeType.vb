@@ -1,0 +1,7 @@
+' Stand-in for the CAD program's mask engine library EMaskEngineOversizeType enumeration (plain sequential values; only the members the parts name).
+Namespace MASKENGINEAUTOMATIONCONTROLLERLib
+    Public Enum EMaskEngineOversizeType
+        emeOversizeTypeRound = 0
+        emeOversizeTypeSquare = 1
+    End Enum
+End Namespace

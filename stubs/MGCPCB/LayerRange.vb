@@ -1,0 +1,7 @@
+' Stand-in for the CAD program's LayerRange object.
+Namespace MGCPCB
+    Public Class LayerRange
+        Public Property StartLayer As Integer
+        Public Property EndLayer As Integer
+    End Class
+End Namespace

@@ -1,0 +1,11 @@
+' Stand-in for the CAD program's RuleArea object.
+Namespace MGCPCB
+    Public Class RuleArea
+        Inherits ConductorLayerGfx
+        Public Property Name As String
+
+        Public Sub New()
+            Type2 = EPcbConductorLayerGfxType.epcbGfxRuleArea
+        End Sub
+    End Class
+End Namespace

@@ -1,0 +1,10 @@
+' Stand-in for the CAD program's UserLayer object.
+Namespace MGCPCB
+    Public Class UserLayer
+        Public Property Name As String
+        Friend Doc As Document
+        Public Sub Delete()
+            If Doc IsNot Nothing Then Doc.RemoveUserLayer(Me)
+        End Sub
+    End Class
+End Namespace

@@ -1,0 +1,6 @@
+' Stand-in for PadstackEditorLib EPsDBPadstackType enumeration (plain sequential values; only the members the parts name).
+Namespace PadstackEditorLib
+    Public Enum EPsDBPadstackType
+        epsdbPadstackTypeAll = 0
+    End Enum
+End Namespace

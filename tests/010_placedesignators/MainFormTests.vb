@@ -1,0 +1,125 @@
+Public Class MainFormTests
+    <Fact>
+    Public Sub AssyAutoPlaceCentresAndSizesEachAssemblyRefdesInItsPart()
+        Using f = Design.Open()
+            f.Cmd_place_assy_refdesClick(Nothing, Nothing)
+            Design.WaitFor(f, "total failures this pass")
+            Design.WaitFor(f, "total failures this pass")
+            Dim t = Design.Text("R1", EPcbFabricationType.epcbFabAssembly)
+            Assert.Equal(1000.0, t.PositionX, 0)
+            Assert.Equal(1000.0, t.PositionY, 0)
+            Assert.True(t.Format.Height < 50, $"height {t.Format.Height}")
+            Assert.Equal(Design.Ctl(Of ComboBox)(f, "lst_assy_fonts").Text, t.Format.Font)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StopAssyEndsTheRunBeforeAnyPart()
+        Using f = Design.Open()
+            order_comps_by_size(doc.Components())
+            Design.Fire(f, "cmd_stop_assy_Click")
+            f.process_assy_designators()
+            Assert.Equal("Assy Auto Place has been terminated.", Design.Ctl(Of Label)(f, "lbl_status").Text)
+            Assert.Equal(50.0, Design.Text("R1", EPcbFabricationType.epcbFabAssembly).Format.Height)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SetupLayersForAssyShowsTopAssemblyOnLayerOne()
+        Using f = Design.Open()
+            app.Gui.ActiveRouteLayer = 4
+            f.Cmd_setup_assyClick(Nothing, Nothing)
+            Assert.Equal(EPcbGraphicsItemState.epcbGraphicsItemStateOnEnabled, dsp.Visible("Fabrication.Assembly.Part.Text.RefDes.Top"))
+            Assert.Equal(EPcbGraphicsItemState.epcbGraphicsItemStateOffEnabled, dsp.Option("Option.Fabrication.SilkscreenItems.Top"))
+            Assert.Equal(1, app.Gui.ActiveRouteLayer)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AssyScopeAndFactorsReachTheModule()
+        Using f = Design.Open()
+            Design.Ctl(Of RadioButton)(f, "rb_selected_designators").Checked = True
+            Assert.Equal(1, comp_selected)
+            Design.Ctl(Of TextBox)(f, "txt_assyplace_h_factor").Text = "1.5"
+            Design.Ctl(Of TextBox)(f, "txt_assylfactor").Text = "q"
+            Assert.Equal(1.5, assyplace_h_factor)
+            Assert.Equal("", Design.Ctl(Of TextBox)(f, "txt_assylfactor").Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub InteractiveButtonsOpenThePlacementFormForTheirTextType()
+        Using f = Design.Open()
+            f.Cmd_interactive_silkClick(Nothing, Nothing)
+            Dim i = place_designators.My.MyProject.Forms.assyref_interactive
+            Assert.True(i.Visible)
+            Assert.True(Design.Ctl(Of RadioButton)(i, "rb_silk").Checked)
+            i.Close()
+            f.Cmd_interactiveClick(Nothing, Nothing)
+            Assert.Equal(1, txt_type)
+            place_designators.My.MyProject.Forms.assyref_interactive.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ErrorListZoomsMarksFixedSavesAndLoads()
+        Using f = Design.Open()
+            f.add_list_item("R2")
+            f.add_list_item("TP1")
+            f.lst_need_to_fix.Items(0).Selected = True
+            Assert.Equal({1940.0, 970.0, 2060.0, 1030.0}, doc.ActiveView.Extents)
+            Design.Fire(f, "cmd_mark_as_fixed_Click")
+            Assert.Equal(1, f.lst_need_to_fix.Items.Count)
+            Design.Fire(f, "cmd_save_error_list_Click")
+            f.lst_need_to_fix.Items.Clear()
+            Design.Fire(f, "cmd_load_error_list_Click")
+            Assert.Equal("TP1", f.lst_need_to_fix.Items(0).Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RetrySelectedPartPlacesOnlyThatRefdes()
+        Using f = Design.Open()
+            txt_type = 2
+            f.add_list_item("R2")
+            f.lst_need_to_fix.Items(0).Selected = True
+            Design.Fire(f, "cmd_try_placing_selected_part_Click")
+            Design.WaitFor(f, "Done with Try Select Comp Again")
+            Assert.NotNull(Design.Text("R2", EPcbFabricationType.epcbFabSilkscreen).FindProperty("LOCK"))
+            Assert.Null(Design.Text("R1", EPcbFabricationType.epcbFabSilkscreen).FindProperty("LOCK"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SelectComponentsOfSelectedDesignators()
+        Using f = Design.Open()
+            Design.Text("R2", EPcbFabricationType.epcbFabSilkscreen).Selected = True
+            Design.Fire(f, "cmd_select_comps_from_designators_Click")
+            Assert.Equal({"R2"}, doc.Components(EPcbSelectionType.epcbSelectSelected).Cast(Of Component)().Select(Function(c) c.RefDes))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TestPointReportAndUserLayer()
+        Using f = Design.Open()
+            Design.Fire(f, "cmd_rpt_tp_refs_and_nets_Click")
+            Assert.Equal("Done with report of TP RefDes and Net Names", Design.Ctl(Of Label)(f, "lbl_status").Text)
+            Design.Fire(f, "cmd_put_tp_and_net_names_on_userlayer_Click")
+            Assert.NotNull(doc.FindUserLayer("TP_NETS"))
+            Assert.True(doc.ActiveView.DisplayControl.UserLayer("TP_NETS"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SavePcbWritesTheDesignKeepOnTopAndExit()
+        Using f = Design.Open()
+            Design.Fire(f, "Button1_Click")
+            Assert.True(IO.File.Exists(doc.FullName))
+            Design.Ctl(Of CheckBox)(f, "chk_keep_on_top").Checked = True
+            Assert.True(f.TopMost)
+            f.Show()
+            f.Cmd_quitClick(Nothing, Nothing)
+            Assert.False(f.Visible)
+        End Using
+    End Sub
+End Class

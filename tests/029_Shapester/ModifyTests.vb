@@ -1,0 +1,99 @@
+Public Class ModifyTests
+    <Fact>
+    Public Sub ConvertTurnsSelectedPlanesIntoAreasAndAreasIntoPlanes()
+        Dim d As New Design()
+        Dim gnd = d.Net("GND")
+        Dim p = d.Doc.PutPlaneShape(2, 5, Design.Rect(0, 0, 10, 10), gnd) : p.Selected = True
+        Dim a = d.Doc.PutConductiveArea(3, gnd, 5, Design.Rect(20, 0, 30, 10)) : a.Selected = True
+        d.Click("cmd_toggle_convert_plane_area_Click")
+        Assert.Equal(1, d.Doc.ConductiveAreas().Count)
+        Assert.Equal(2, d.Doc.ConductiveAreas()(1).Layer)
+        Assert.Equal(1, d.Doc.PlaneShapes().Count)
+        Assert.Equal(3, d.Doc.PlaneShapes()(1).Layer)
+        Assert.Same(gnd, d.Doc.PlaneShapes()(1).Net)
+    End Sub
+
+    <Fact>
+    Public Sub TrimToRouteBorderCutsTheSelectedPlaneAtTheBorder()
+        Dim d As New Design()
+        d.Doc.PutRouteBorder(5, Design.Rect(0, 0, 100, 50))
+        Dim p = d.Doc.PutPlaneShape(1, 5, Design.Rect(-20, 10, 150, 30), d.Net("GND")) : p.Selected = True
+        d.Click("cmd_trim_planes_to_route_border_Click")
+        Dim planes = d.Doc.PlaneShapes()
+        Assert.Equal(1, planes.Count)
+        Dim e = planes(1).Geometry.Extrema
+        Assert.Equal(0, e.MinX, 3) : Assert.Equal(100, e.MaxX, 3)
+        Assert.Equal(10, e.MinY, 3) : Assert.Equal(30, e.MaxY, 3)
+    End Sub
+
+    <Fact>
+    Public Sub TrimOnePlaneWithAnotherCutsTheToolGrownByTheClearance()
+        Dim d As New Design()
+        Dim big = d.Doc.PutPlaneShape(1, 5, Design.Rect(0, 0, 100, 100), d.Net("GND"))
+        Dim tool = d.Doc.PutPlaneShape(1, 5, Design.Rect(40, 40, 60, 60), d.Net("VCC"))
+        d.Ctl(Of TextBox)("txt_conductive_shape_clearance").Text = "5"
+        d.AnswerAfter(Sub() big.Selected = True)
+        d.AnswerAfter(Sub() tool.Selected = True)
+        d.Click("cmd_trim_plane_with_another_plane_Click")
+        Assert.Equal(1, big.Geometry.Cutouts.Count)
+        Dim e = big.Geometry.Cutouts(1).Extrema
+        Assert.Equal(35, e.MinX, 1) : Assert.Equal(65, e.MaxX, 1)
+        Assert.Equal(0, tool.Geometry.Cutouts.Count)
+    End Sub
+
+    <Fact>
+    Public Sub BuryThenThermalTieTheSelectedPins()
+        Dim d As New Design()
+        Dim smd = d.Pin(0, 0, 5)
+        Dim tht = d.Pin(20, 0, 5) : tht.IsSMD = False
+        d.Click("cmd_bury_pins_Click")
+        Assert.Equal(EPcbTieLegType.epcbTieLegBuried, smd.TieLegType(1))
+        Assert.Equal(EPcbTieLegType.epcbTieLegDefault, smd.TieLegType(2))
+        Assert.Equal(EPcbTieLegType.epcbTieLegBuried, tht.TieLegType(3))
+        d.Click("cmd_unbury_pins_Click")
+        Assert.Equal(EPcbTieLegType.epcbTieLegDefault, smd.TieLegType(1))
+        Assert.True(tht.ThermallyRelieved)
+    End Sub
+
+    <Fact>
+    Public Sub SetDiameterOfSelectedUserLayerCircles()
+        Dim d As New Design()
+        Dim ul = d.Doc.SetupParameter.PutUserLayer("notes")
+        Dim c = d.Doc.PutUserLayerGfx(ul, 1, 3, New Object(,) {{15.0, 10.0, 15.0}, {20.0, 20.0, 20.0}, {0.0, 5.0, 0.0}}, False)
+        c.Selected = True
+        d.Answer("30")
+        d.Click("cmd_set_diameter_of_userlayer_circles_Click")
+        Dim gfx = d.Doc.UserLayerGfxs()
+        Assert.Equal(1, gfx.Count)
+        Assert.Equal(15, gfx(1).Geometry.CircleR, 3)
+        Assert.Equal(10, gfx(1).Geometry.CircleX, 3)
+        Assert.Same(ul, gfx(1).UserLayer)
+    End Sub
+End Class
+
+Public Class FormJobTests
+    <Fact>
+    Public Sub DeleteZeroWidthTracesKeepsTheOthers()
+        Dim d As New Design()
+        Dim t0 = d.Doc.Add(New MGCPCB.Trace() With {.Layer = 1, .Geometry = New Geometry(New Object(,) {{0.0, 10.0}, {0.0, 0.0}, {0.0, 0.0}}, 0, False)})
+        Dim t5 = d.Doc.Add(New MGCPCB.Trace() With {.Layer = 1, .Geometry = New Geometry(New Object(,) {{0.0, 10.0}, {5.0, 5.0}, {0.0, 0.0}}, 5, False)})
+        d.Click("Cmd_delete_zero_width_tracesClick")
+        Assert.Equal(1, d.Doc.Traces().Count)
+        Assert.Same(t5, d.Doc.Traces()(1))
+        Assert.Contains(d.Shown, Function(s) s.StartsWith("1 traces were deleted"))
+    End Sub
+
+    <Fact>
+    Public Sub UndoPutsTheDesignBackAndRestoresThermalTies()
+        Dim d As New Design()
+        Dim p = d.Pin(0, 0, 10) : d.Pin(25, 0, 10)
+        d.Form.PadHugTrackBar.Value = 300 : d.Click("Tb_1Scroll")
+        d.Ctl(Of CheckBox)("chk_bury_pins").Checked = True
+        d.Click("Cmd_make_plane_shape_from_padsClick")
+        Assert.Equal(1, d.Doc.PlaneShapes().Count)
+        Assert.Equal(EPcbTieLegType.epcbTieLegBuried, p.TieLegType(1))
+        d.Click("cmd_undo_Click")
+        Assert.Equal(0, d.Doc.PlaneShapes().Count)
+        Assert.Equal(EPcbTieLegType.epcbTieLegDefault, p.TieLegType(1))
+    End Sub
+End Class
