@@ -6,6 +6,13 @@ Public Class LicenseInfo
     Public ReadOnly Property status_code As LicenseStatus = LicenseStatus.guid_no_match
     Public ReadOnly Property record_match As Boolean() = New Boolean(1) {}
     Public ReadOnly Property expdate As Date
+    Public ReadOnly Property license_key As String = ""
+    Public ReadOnly Property result As LicenseStatus = LicenseStatus.guid_no_match
+    Public ReadOnly Property end_date As Date
+
+    Public Function check_feature(ByVal feature As Integer) As Boolean
+        Return False
+    End Function
 
     Public Sub New(ByVal licenseKey As String, ByVal appName As String)
     End Sub

@@ -3,4 +3,6 @@
 Public Enum LicenseStatus
     guid_no_match = 0
     RecordMatch = 1
+    success = 2
+    expired = 3
 End Enum

@@ -82,10 +82,10 @@ Partial Public Class Main_Form
         ' LeaderLength * ScaleFactor left of the cursor, and the text is left-justified.
         If PageHeight > 90 Then
             HeaderHeight = AnchorX - LeaderLength * ScaleFactor
-            text_justification = "left"
+            text_justification = "Left"
         Else
             HeaderHeight = AnchorX + LeaderLength * ScaleFactor
-            text_justification = "right"
+            text_justification = "Right"
         End If
 
         ' Angle from the new knee to the origin. The arrow is rotated by it so that it points at
@@ -143,9 +143,9 @@ Partial Public Class Main_Form
         Dim temp_text_string As String
         ' Same rule as the preview, so the placed text keeps the justification that was shown.
         If PageHeight > 90 Then
-            temp_text_string = "left"
+            temp_text_string = "Left"
         Else
-            temp_text_string = "right"
+            temp_text_string = "Right"
         End If
 
         If objUserLayer IsNot Nothing Then
@@ -248,7 +248,7 @@ Partial Public Class Main_Form
     End Function
 
     Public Sub get_impedances()
-        idf_impedance_form.Show()
+        frm_impedances.Show()
     End Sub
 
     ''' <summary>
@@ -332,9 +332,9 @@ Partial Public Class Main_Form
     End Sub
 
     Private Sub ShowImpedancesOnTop(ByVal sender As Object, ByVal e As EventArgs) Handles cmd_get_impedances.Click
-        idf_impedance_form.Show()
+        frm_impedances.Show()
         ' Keep the impedance form above this one while it is open.
-        idf_impedance_form.TopMost = True
+        frm_impedances.TopMost = True
         Me.TopMost = False
     End Sub
 

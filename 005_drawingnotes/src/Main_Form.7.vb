@@ -62,7 +62,7 @@ Partial Public Class Main_Form
     Private Sub OnOpenFirstFormClick(sender As Object, e As EventArgs) Handles cmd_choose_flag.Click
         ' Cleared so the form shown next can appear above this one.
         Me.TopMost = False
-        form_choose_note_flag.Show()
+        frm_select_flag.Show()
     End Sub
 
     Private Sub OnClearStatusClick(sender As Object, e As EventArgs) Handles cmd_flag_this_text.Click
@@ -124,6 +124,19 @@ Partial Public Class Main_Form
 
     End Sub
 
+    ' Starts an interactive leader in the editor: the first click sets the arrow's origin, mouse
+    ' moves show the leader and the second click places it (cmd_OnMouseMove / cmd_OnMouseClk). A
+    ' leader with text or a flag callout asks for its text first.
+    Sub add_leader()
+        If EditorBridge.NoteCount > 0 Then
+            EditorBridge.TextValue = InputBox("Text for the leader:", Me.Text)
+        End If
+        EditorBridge.AngleUnitCode = 0
+        cmd = EditorBridge.EditorGui.RegisterCommand("Add Leader")
+        AddHandler cmd.OnMouseMove, AddressOf cmd_OnMouseMove
+        AddHandler cmd.OnMouseClk, AddressOf cmd_OnMouseClk
+    End Sub
+
     Private Sub OnLeaderNoneClick(sender As Object, e As EventArgs) Handles cmd_add_leader.Click
         ' NoteCount must be set before add_leader, which selects the leader variant from it (0, 1
         ' or 2).
@@ -178,7 +191,7 @@ Partial Public Class Main_Form
 
     Private Sub OnOpenSecondFormClick(sender As Object, e As EventArgs) Handles cmd_add_note.Click
         Me.TopMost = False
-        form_paragraph_text.Show()
+        frm_add_note.Show()
     End Sub
 
     Private Sub OnPlaceNotesClick(sender As Object, e As EventArgs) Handles cmd_place_notes.Click

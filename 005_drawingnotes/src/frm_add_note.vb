@@ -30,7 +30,7 @@ Public Class frm_add_note
         tmp_note.used = True
         Core.EditorBridge.NotesByKey.Add(tmp_note.name, tmp_note)
         ' Refreshed after the add so the main list shows the new note.
-        My.Forms.MainForm.display_notes()
+        My.Forms.Main_Form.display_notes()
         Me.Close()
     End Sub
 

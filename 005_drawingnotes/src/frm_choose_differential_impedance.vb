@@ -17,7 +17,7 @@ Public Class frm_choose_differential_impedance
         Next
         adjust_dgv_differential_impedances_height()
         ' Keeps this dialog above the editor; combine_rows sets the editor back on top.
-        My.Forms.frm_differential_impedance.TopMost = False
+        My.Forms.frm_impedances.TopMost = False
         Me.TopMost = True
     End Sub
     Public Sub combine_rows()
@@ -72,9 +72,9 @@ Public Class frm_choose_differential_impedance
                 newrow_string &= "," & tmp_list(i)
             Next
             EditorBridge.SelectedNoteRow.Cells(7).Value = newrow_string
-            My.Forms.frm_differential_impedance.TopMost = True
+            My.Forms.frm_impedances.TopMost = True
             ' The kept row's layers are written before the other rows are deleted.
-            My.Forms.frm_differential_impedance.delete_combined_dp_rows()
+            My.Forms.frm_impedances.delete_combined_dp_rows()
             Me.Close()
         End If
     End Sub

@@ -19,7 +19,7 @@ Public Class frm_choose_single_ended_impedance
 
         adjust_dgv_single_ended_impedances_height()
 
-        frm_drawing_notes_2.TopMost = False
+        frm_impedances.TopMost = False
         Me.TopMost = True
     End Sub
 
@@ -97,8 +97,8 @@ Public Class frm_choose_single_ended_impedance
         Next
 
         Core.EditorBridge.FlagRow.Cells(6).Value = new_entry
-        frm_drawing_notes_2.TopMost = True
-        frm_drawing_notes_2.delete_combined_se_rows()
+        frm_impedances.TopMost = True
+        frm_impedances.delete_combined_se_rows()
 
         Me.Close()
 

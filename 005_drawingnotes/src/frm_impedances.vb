@@ -412,7 +412,7 @@ Public Class frm_impedances
 
     ''' <summary>
     ''' Hands the checked rows of each grid to a combine form: EditorBridge.NoteRows with
-    ''' frm_combined_rows_dp, and EditorBridge.FlagRows with frm_combined_rows_se. A single checked
+    ''' frm_choose_differential_impedance, and EditorBridge.FlagRows with frm_choose_single_ended_impedance. A single checked
     ''' row only gets a message.
     ''' </summary>
     Sub combine_selected_rows()
@@ -469,7 +469,7 @@ Public Class frm_impedances
                             my_row.Cells(0).Value = False
                         End If
                     Next
-                    frm_combined_rows_dp.Show()
+                    frm_choose_differential_impedance.Show()
                 End If
         End Select
 
@@ -506,7 +506,7 @@ Public Class frm_impedances
                             my_row.Cells(0).Value = False
                         End If
                     Next
-                    frm_combined_rows_se.Show()
+                    frm_choose_single_ended_impedance.Show()
                 End If
         End Select
 
@@ -723,8 +723,8 @@ Public Class frm_impedances
 
         EditorBridge.ImpedanceKey = notes_text.ToString
 
-        My.Forms.MainForm.load_database_info()
-        My.Forms.MainForm.display_notes()
+        My.Forms.Main_Form.load_database_info()
+        My.Forms.Main_Form.display_notes()
 
 
     End Sub

@@ -80,19 +80,19 @@ Public Class frm_select_flag
             ' FlagId is used both as the image list index and, as a string, as the key into
             ' FlagsByKey. For example, Square sharp gives image 3 and key "3". Both must hold
             ' eleven entries in this order.
-            My.Forms.MainForm.pic_box_small_flags.Image = My.Forms.MainForm.imglist.Images(EditorBridge.FlagId)
+            My.Forms.Main_Form.pic_box_small_flags.Image = My.Forms.Main_Form.imglist.Images(EditorBridge.FlagId)
             EditorBridge.CurrentFlag = EditorBridge.FlagsByKey(CStr(EditorBridge.FlagId))
             ' CurrentFlag must be set before its points are copied out, and the panel is
             ' invalidated last so its repaint sees the new shape.
             EditorBridge.ShapePoints = EditorBridge.CurrentFlag.ptary
-            My.Forms.MainForm.pnl_notes.Invalidate()
+            My.Forms.Main_Form.pnl_notes.Invalidate()
         End If
     End Sub
    
     Private Sub cmd_close_Click(sender As Object, e As EventArgs) Handles cmd_close.Click
         ' Hand the topmost state back to the main window before closing.
         Me.TopMost = False
-        My.Forms.MainForm.TopMost = True
+        My.Forms.Main_Form.TopMost = True
         Me.Close()
     End Sub
     Private Sub rb_flag_hex_CheckedChanged(sender As Object, e As EventArgs) Handles rb_flag_hex.CheckedChanged

@@ -20,3 +20,13 @@ Public Class impedance
     Public Property count As Integer
 
 End Class
+
+''' <summary>
+''' A rule area of the design: its outline, layer, scheme name and id.
+''' </summary>
+Public Class rule_area
+    Public Property geom As MGCPCB.Geometry
+    Public Property layer As Integer
+    Public Property scheme As String
+    Public Property uid As String
+End Class

@@ -219,7 +219,7 @@ nextiteration:
                     ' Width, layer and component are all read before Delete, because the object is
                     ' gone afterwards.
                     ulgLineWidth = ulgGeom.LineWidth(MGCPCB.EPcbUnit.epcbUnitCurrent)
-                    ulgObj = ulgGeom(MGCPCB.EPcbUnit.epcbUnitCurrent)
+                    ulgObj = ulgGeom.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)
                     ' Dimension 2 indexes points, so a UBound of 4 means 5 points. Normalizing
                     ' keeps the array size, so counting before or after gives the same number.
                     ulgPolyCount = UBound(ulgObj, 2) + 1
@@ -250,7 +250,7 @@ nextulg:
                     End If
                     
                     ' Type2 and Filled are carried over to the re-created obstruct.
-                    obstructtype = Obstruct.Type2
+                    obstructtype = Obstruct.ObstructType
                     obstructGeom = Obstruct.Geometry
                     
                     If obstructGeom.Filled = True Then
@@ -265,7 +265,7 @@ nextulg:
                     End If
                     
                     obstructLineWidth = obstructGeom.LineWidth(MGCPCB.EPcbUnit.epcbUnitCurrent)
-                    obstructObj = obstructGeom(MGCPCB.EPcbUnit.epcbUnitCurrent)
+                    obstructObj = obstructGeom.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)
                     obstructObj = get_normalized_pointsarrary(obstructObj, angle)
                     obstructPolyCount = UBound(obstructObj, 2) + 1
                     
@@ -306,7 +306,7 @@ nextobstruct:
                     End If
                     
                     ruleLineWidth = ruleGeom.LineWidth(MGCPCB.EPcbUnit.epcbUnitCurrent)
-                    ruleObj = ruleGeom(MGCPCB.EPcbUnit.epcbUnitCurrent)
+                    ruleObj = ruleGeom.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)
                     
                     ruleObj = get_normalized_pointsarrary(ruleObj, angle)
                     
@@ -335,7 +335,7 @@ nextrule:
                     
                     careaGeom = conarea.Geometry
                     careaLineWidth = careaGeom.LineWidth(MGCPCB.EPcbUnit.epcbUnitCurrent)
-                    careaObj = careaGeom(MGCPCB.EPcbUnit.epcbUnitCurrent)
+                    careaObj = careaGeom.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)
                     
                     careaObj = get_normalized_pointsarrary(careaObj, angle)
                     
@@ -367,12 +367,12 @@ nextrule:
                     
                     planeTemp1 = plane.HatchWidth(MGCPCB.EPcbUnit.epcbUnitCurrent)
                     
-                    planeTemp2 = plane.HatchStep(MGCPCB.EPcbUnit.epcbUnitCurrent)
+                    planeTemp2 = plane.HatchDistance(MGCPCB.EPcbUnit.epcbUnitCurrent)
                     
                     planeGeom = plane.Geometry
                     
                     planeLineWidth = planeGeom.LineWidth(MGCPCB.EPcbUnit.epcbUnitCurrent)
-                    planeObj = planeGeom(MGCPCB.EPcbUnit.epcbUnitCurrent)
+                    planeObj = planeGeom.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)
                     
                     planeObj = get_normalized_pointsarrary(planeObj, angle)
                     

@@ -10,7 +10,7 @@ Public Class Main_Form
     Public Sub Main_FormLoad(sender As Object, e As EventArgs) Handles MyBase.Load
 
         lbl_status.Text = "Loading vias and nets, please stand by . . . "
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         ' A failed license check closes the form from Load, before Shown runs the automation
         ' setup.
         If get_license() = False Then
@@ -68,7 +68,7 @@ Public Class Main_Form
         load_cbo_vias_used()
         via_replacement_sets.Clear()
         lbl_status.Text = "Select vias To modify, then a New via Or net, then proceed."
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         ' Sorting is switched on after all lists are filled, which reorders the items already
         ' added.
         cbo_vias_used.Sorted = True
@@ -84,7 +84,7 @@ Public Class Main_Form
         Dim UserLicenseCode As String, lp As String
         UserLicenseCode = ""
 
-        lp = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\ObroRix"
+        lp = System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData) & "\ObroRix"
         If IO.Directory.Exists(lp) = True Then
             Dim licf As String = lp & "\Obrorix_License.txt"
             If IO.File.Exists(licf) = True Then
@@ -163,7 +163,7 @@ MessageBoxButtons.OK, MessageBoxIcon.Warning)
             ' Progress is a percentage of vias visited, for example 50 of 200 gives 25. With zero
             ' vias the loop body never runs, so there is no division by zero.
             pb_status.Value = Int(current_item_count / total_item_count * 100)
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
             current_item_count = current_item_count + 1
         Next
         pb_status.Value = 0
@@ -180,7 +180,7 @@ MessageBoxButtons.OK, MessageBoxIcon.Warning)
         view = doc.ActiveView
         dsp = view.DisplayControl
         lbl_status.Text = "Working . . ."
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         total_time.Start()
         ps_connect()
 
@@ -188,6 +188,11 @@ MessageBoxButtons.OK, MessageBoxIcon.Warning)
         ' transaction, timing and disconnect.
         If cbo_autoselect_vias.Text = "All vias in selected span" Then
             replace_all_vias_in_a_span()
+            Exit Sub
+        End If
+        ' This choice keeps each selected via's own padstack and only moves it to the chosen span.
+        If cbo_select_via.Text = "Change all selected vias to selected span" Then
+            put_all_selected_vias_in_a_span()
             Exit Sub
         End If
 
@@ -208,7 +213,7 @@ MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 For Each current_via In vias
                     replace_single_via(current_via, cbo_select_via.Text)
                     pb_status.PerformStep()
-                    Application.DoEvents()
+                    System.Windows.Forms.Application.DoEvents()
                 Next
 
                 ' To end a transation, call the TransactionEnd method passing True only if all operations succeed.
@@ -221,7 +226,7 @@ MessageBoxButtons.OK, MessageBoxIcon.Warning)
         pb_status.Value = 0
         total_time.Stop()
         lbl_status.Text = get_duration_string(total_time.Elapsed, count)
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         ps_disconnect()
 
     End Sub
@@ -232,7 +237,7 @@ MessageBoxButtons.OK, MessageBoxIcon.Warning)
         Dim via_ct As Integer
 
         lbl_status.Text = "Working . . ."
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         total_time.Start()
 
@@ -346,7 +351,7 @@ MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End If
         ts = ts & " seconds."
         lbl_status.Text = "Replaced " & via_ct & " vias in " & ts
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         ps_disconnect()
     End Sub
@@ -378,7 +383,7 @@ MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 For Each current_via In vias
                     replace_single_via(current_via, cbo_select_via.Text)
                     pb_status.PerformStep()
-                    Application.DoEvents()
+                    System.Windows.Forms.Application.DoEvents()
                 Next
 
                 ' To end a transation, call the TransactionEnd method passing True only if all operations succeed.
@@ -391,7 +396,7 @@ MessageBoxButtons.OK, MessageBoxIcon.Warning)
         pb_status.Value = 0
         total_time.Stop()
         lbl_status.Text = get_duration_string(total_time.Elapsed, count)
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         Try
             ps_disconnect()
 
@@ -401,7 +406,16 @@ MessageBoxButtons.OK, MessageBoxIcon.Warning)
 
     End Sub
     Public Sub put_all_selected_vias_in_a_span()
-
+        Dim total_time As New Stopwatch
+        total_time.Start()
+        Dim count As Integer = doc.Vias(EPcbSelectionType.epcbSelectSelected).Count
+        If (doc.TransactionStart(EPcbDRCMode.epcbDRCModeNone) = True) Then
+            set_span_of_all_selected_vias()
+            doc.TransactionEnd(True)
+        End If
+        total_time.Stop()
+        lbl_status.Text = get_duration_string(total_time.Elapsed, count)
+        ps_disconnect()
     End Sub
     ''' <summary>
     ''' Builds the status text from minutes, seconds and milliseconds only, and hours are ignored.
@@ -422,7 +436,7 @@ MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End If
         ds = ds & " seconds."
         ds = "Replaced " & via_ct & " vias in " & ds
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         Return ds
     End Function
 
@@ -567,7 +581,7 @@ MessageBoxButtons.OK, MessageBoxIcon.Warning)
 
 
                 lbl_status.Text = "Now checking via on net " & current_via.Net.Name & " at " & u & "," & v
-                Application.DoEvents()
+                System.Windows.Forms.Application.DoEvents()
 
                 For Each mtg_hole As Hole In current_via.Holes
 
@@ -671,14 +685,14 @@ MessageBoxButtons.OK, MessageBoxIcon.Warning)
 
             End If
             pb_status.PerformStep()
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
         Next
 
         pb_status.Value = 0
 
 
         lbl_status.Text = "Done replacing all vias."
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
     End Sub
     Public Sub replace_single_via(ByVal via As Via, ByVal name As String)
@@ -824,7 +838,7 @@ MessageBoxButtons.OK, MessageBoxIcon.Warning)
             s.end_layer = lr.EndLayer
             s.set_span_name()
             s.default_via_name = lr.ViaPadstackName
-            s.a = lr
+            s.span = lr
 
             ' Span names are unique. When two layer ranges produce the same name, the first one is
             ' kept.
@@ -914,7 +928,10 @@ MessageBoxButtons.OK, MessageBoxIcon.Warning)
     End Sub
 
     Public Sub set_span_of_all_selected_vias()
-
+        ' replace_single_via takes the span from cbo_span_to_replace; the padstack name stays the via's own.
+        For Each current_via As Via In doc.Vias(EPcbSelectionType.epcbSelectSelected)
+            replace_single_via(current_via, current_via.CurrentPadstack.Name)
+        Next
     End Sub
     Public Sub change_net()
         Dim total_time As New Stopwatch
@@ -959,7 +976,7 @@ MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End If
         ds = ds & " seconds."
         lbl_status.Text = "Changed " & count & " vias in " & ds
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
 
     End Sub
@@ -1026,7 +1043,7 @@ MessageBoxButtons.OK, MessageBoxIcon.Warning)
     Public Sub do_setup()
         Dim c As New ArrayList
 
-        bin_path = Application.StartupPath & "\"
+        bin_path = System.Windows.Forms.Application.StartupPath & "\"
         setup_path = bin_path & "setup_files\diff_pair_pad_exit_45.txt"
         Visible = False
     End Sub

@@ -250,19 +250,19 @@ Public Class Main_Form
         Select Case mode
             Case 0
                 pcb_connect()
-                Me.cmd_expedition.BackColor = Color.Gainsboro
-                Me.cmd_fablink.BackColor = Color.WhiteSmoke
-                Me.cmd_de.BackColor = Color.WhiteSmoke
+                Me.cmd_expedition.BackColor = System.Drawing.Color.Gainsboro
+                Me.cmd_fablink.BackColor = System.Drawing.Color.WhiteSmoke
+                Me.cmd_de.BackColor = System.Drawing.Color.WhiteSmoke
             Case 1
                 fab_connect()
-                Me.cmd_expedition.BackColor = Color.WhiteSmoke
-                Me.cmd_fablink.BackColor = Color.Gainsboro
-                Me.cmd_de.BackColor = Color.WhiteSmoke
+                Me.cmd_expedition.BackColor = System.Drawing.Color.WhiteSmoke
+                Me.cmd_fablink.BackColor = System.Drawing.Color.Gainsboro
+                Me.cmd_de.BackColor = System.Drawing.Color.WhiteSmoke
             Case 2
                 de_connect()
-                Me.cmd_expedition.BackColor = Color.WhiteSmoke
-                Me.cmd_fablink.BackColor = Color.WhiteSmoke
-                Me.cmd_de.BackColor = Color.Gainsboro
+                Me.cmd_expedition.BackColor = System.Drawing.Color.WhiteSmoke
+                Me.cmd_fablink.BackColor = System.Drawing.Color.WhiteSmoke
+                Me.cmd_de.BackColor = System.Drawing.Color.Gainsboro
         End Select
     End Sub
 
@@ -550,7 +550,7 @@ Public Class Main_Form
 
     Private Sub cmd_ok_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmd_ok.Click
         put_texts()
-        Application.Exit()
+        System.Windows.Forms.Application.Exit()
         Me.Close()
     End Sub
 
@@ -570,7 +570,7 @@ Public Class Main_Form
     ''' Cancel writes nothing, but edits already written by Tab or by a merge stay on the board.
     ''' </summary>
     Private Sub cmd_cancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmd_cancel.Click
-        Application.Exit()
+        System.Windows.Forms.Application.Exit()
         Me.Close()
     End Sub
 

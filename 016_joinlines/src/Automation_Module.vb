@@ -722,7 +722,7 @@ Module Automation_Module
 
       ' The geometry is a 2-row array, with row 0 for x and row 1 for y, and one column per
       ' vertex.
-      ary = outline.Geometry(EPcbUnit.epcbUnitCurrent)
+      ary = outline.Geometry.PointsArray(EPcbUnit.epcbUnitCurrent)
 
       'Offset all the coordinates in the component to be relative to the component ...
       '... origin.  When the orienation is set to zero, x and y will be coincident with ...
@@ -731,7 +731,7 @@ Module Automation_Module
       For i = 0 To UBound(ary, 2)
          ' The outline and the pin must both be offset from the same component position, in the
          ' same unit (epcbUnitCurrent), or the side test compares different frames.
-         ary(0, i) = ary(0, i) - c(EPcbUnit.epcbUnitCurrent)
+         ary(0, i) = ary(0, i) - c.PositionX(EPcbUnit.epcbUnitCurrent)
          ary(1, i) = ary(1, i) - c.PositionY(EPcbUnit.epcbUnitCurrent)
       Next i
 
@@ -768,10 +768,10 @@ Module Automation_Module
       'Rotate the pin by the componet placement outline rotation angle
 
       'first set up a coordinate object to store the x, y of the pin
-      xpsn = New d_pt(pin(EPcbUnit.epcbUnitCurrent), pin.PositionY(EPcbUnit.epcbUnitCurrent))
+      xpsn = New d_pt(pin.PositionX(EPcbUnit.epcbUnitCurrent), pin.PositionY(EPcbUnit.epcbUnitCurrent))
 
       'Offset the coordinates of the pin to be relative to the componet origin
-      xpsn.x = xpsn.x - c(EPcbUnit.epcbUnitCurrent)
+      xpsn.x = xpsn.x - c.PositionX(EPcbUnit.epcbUnitCurrent)
       xpsn.y = xpsn.y - c.PositionY(EPcbUnit.epcbUnitCurrent)
 
       'rotate the pin psn to account for the component rotation

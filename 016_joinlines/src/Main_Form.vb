@@ -6,6 +6,20 @@ Public Class Main_Form
 	Public WithEvents cmd As Command
 
 	Sub Main_FormLoad(sender As Object, e As EventArgs) Handles MyBase.Load
+		' Connects behind the licence check, reads the two selected traces (or else user-layer
+		' lines) and waits for the click where they should meet.
+		proceed = True
+		MGCPCB_Connect()
+		If Not pcb_running Then
+			Me.Close()
+			Exit Sub
+		End If
+		Me.Visible = False
+		gui = app.Gui
+		traces = doc.Traces(EPcbSelectionType.epcbSelectSelected)
+		ulgs = doc.UserLayerGfxs(EPcbSelectionType.epcbSelectSelected)
+		cmd = gui.RegisterCommand("Join Lines")
+		If traces.Count > 0 Then get_traces() Else get_userlayergfxs()
 	End Sub
 
 	Public Sub get_userlayergfxs()
@@ -39,7 +53,7 @@ Public Class Main_Form
 				w1 = geom1.LineWidth(EPcbUnit.epcbUnitCurrent)
 				' Row 0 holds x and row 1 holds y, and column i is the i-th vertex. line_1 is the
 				' first segment and line_2 the last, taken end first.
-				ptary1 = geom1(EPcbUnit.epcbUnitCurrent)
+				ptary1 = geom1.PointsArray(EPcbUnit.epcbUnitCurrent)
 				Dim featurestart_x As Double = ptary1(0, 0)
 				Dim featurestart_y As Double = ptary1(1, 0)
 				Dim featureend_x As Double = ptary1(0, 1)
@@ -59,7 +73,7 @@ Public Class Main_Form
 				geom2 = ulg.Geometry
 				w2 = geom2.LineWidth(EPcbUnit.epcbUnitCurrent)
 
-				ptary2 = geom2(EPcbUnit.epcbUnitCurrent)
+				ptary2 = geom2.PointsArray(EPcbUnit.epcbUnitCurrent)
 				Dim featurestart_x As Double = ptary2(0, 0)
 				Dim featurestart_y As Double = ptary2(1, 0)
 				Dim featureend_x As Double = ptary2(0, 1)
@@ -116,7 +130,7 @@ Public Class Main_Form
 			If i = 1 Then
 				geom1 = the_trace.Geometry
 				w1 = geom1.LineWidth(EPcbUnit.epcbUnitCurrent)
-				ptary1 = geom1(EPcbUnit.epcbUnitCurrent)
+				ptary1 = geom1.PointsArray(EPcbUnit.epcbUnitCurrent)
 				Dim featurestart_x As Double = ptary1(0, 0)
 				Dim featurestart_y As Double = ptary1(1, 0)
 				Dim featureend_x As Double = ptary1(0, 1)
@@ -135,7 +149,7 @@ Public Class Main_Form
 				geom2 = the_trace.Geometry
 				w2 = geom2.LineWidth(EPcbUnit.epcbUnitCurrent)
 
-				ptary2 = geom2(EPcbUnit.epcbUnitCurrent)
+				ptary2 = geom2.PointsArray(EPcbUnit.epcbUnitCurrent)
 				Dim featurestart_x As Double = ptary2(0, 0)
 				Dim featurestart_y As Double = ptary2(1, 0)
 				Dim featureend_x As Double = ptary2(0, 1)
@@ -370,7 +384,7 @@ Public Class Main_Form
 		gui.TerminateCommand()
 		Application.Exit()
 	End Sub
-	Function cmd_OnMouseClk(button As EPcbMouseButton, flags As EPcbKeyboardFlags, x As Double, y As Double) As Boolean
+	Function cmd_OnMouseClk(button As EPcbMouseButton, flags As EPcbKeyboardFlags, x As Double, y As Double) As Boolean Handles cmd.OnMouseClk
 
 		If mode = 1 Then
 			go_ulgs(x, y)
@@ -382,7 +396,7 @@ Public Class Main_Form
 	End Function
 
 
-	Sub cmd_onterminate()
+	Sub cmd_onterminate() Handles cmd.OnTerminate
 		' A call from another thread is re-run on the form's thread; the body does nothing else.
 		If Me.InvokeRequired Then
 			Me.Invoke(New MethodInvoker(AddressOf cmd_onterminate))

@@ -93,8 +93,8 @@ Partial Public Class Main_Form
         lic = New CryptoLicense(l_code, p_key)
 
         Select Case lic.Status
-            Case LicenseStatus.Valid
-            Case LicenseStatus.Expired
+            Case LogicNP.CryptoLicensing.LicenseStatus.Valid
+            Case LogicNP.CryptoLicensing.LicenseStatus.Expired
                 MsgBox("Your license has expired.")
                 lic = Nothing
                 Me.Close()
@@ -119,6 +119,7 @@ Partial Public Class Main_Form
     Sub go()
 
         Debug.Print("go")
+        do_setup()
         Dim sel_vias As Vias = doc.Vias(EPcbSelectionType.epcbSelectSelected)
         Dim sel_pins As Pins = doc.Pins(EPcbSelectionType.epcbSelectSelected)
 
@@ -1311,9 +1312,9 @@ join_traces:
         Debug.Print("r is " & offset)
 
         Select Case a1
-            Case Is >= 0, Is < 90
+            Case Is < 90
                 a = 360 - (90 - a1)
-            Case Is > 270, Is <= 360
+            Case Is > 270
                 a = a1 - 90.0
         End Select
 
@@ -1507,10 +1508,10 @@ join_traces:
             Case "L"
                 Select Case a1
 
-                    Case Is >= 0, Is <= 90
+                    Case 0 To 90
                         a11 = a1 + 90
                         a12 = 360 - (90 - a1)
-                    Case Is >= 270, Is <= 360
+                    Case 270 To 360
                         a11 = a1 - 270
                         a12 = a1 - 90
 
@@ -1518,10 +1519,10 @@ join_traces:
 
             Case "R"
                 Select Case a1
-                    Case Is >= 0, Is <= 90
+                    Case 0 To 90
                         a11 = a1 + 270
                         a12 = 360 - (90 - a1)
-                    Case Is >= 270, Is <= 360
+                    Case 270 To 360
                         a11 = a1 - 90
                         a12 = a1 - 90
                 End Select

@@ -93,7 +93,7 @@ Public Module mod_public_items
     ''' Rotates about the origin by r degrees counterclockwise. Example: (1,0) with r=90 gives
     ''' roughly (0,1).
     ''' </summary>
-    Public Function get_rotated_coordinate(ByVal x As Double, ByVal y As Double, ByVal r As Integer) As Double()
+    Public Function get_rotated_coordinate(ByVal x As Double, ByVal y As Double, ByVal r As Double) As Double()
 
         Dim ret(1) As Double
         Dim x2 As Double

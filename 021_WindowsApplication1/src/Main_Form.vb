@@ -30,6 +30,7 @@ Public Class Main_Form
         End If
         If pcb_running = False Then
             Debug.Print("PCB not running")
+            Exit Sub
         End If
         proceed = True
 
@@ -196,8 +197,7 @@ Public Class Main_Form
             Debug.Print("adding " & pad.Name)
             cbo_select_via.Items.Add(pad.Name)
         Next pad
-        ' With none listed, setting SelectedIndex to 0 throws ArgumentOutOfRangeException.
-        cbo_select_via.SelectedIndex = 0
+        If cbo_select_via.Items.Count > 0 Then cbo_select_via.SelectedIndex = 0
     End Sub
     Sub load_nets()
         Dim nets As MGCPCB.Nets
@@ -839,7 +839,7 @@ exit_sub:
         ' r is half the via width plus the net class clearance on the active route layer. The two
         ' vias end up 2 * r apart, centre to centre, one each side of the line through pt1 along
         ' a4.
-        r = r + v1.Net.NetClass(app.Gui.ActiveRouteLayer, "(Master)", MGCPCB.EPcbUnit.epcbUnitCurrent)
+        r = r + v1.Net.NetClass.Clearance(app.Gui.ActiveRouteLayer, "(Master)", MGCPCB.EPcbUnit.epcbUnitCurrent)
         Debug.Print("r is " & r)
         Debug.Print("r is the distance from the new via center point to each of the vias")
         'get the new positions of the DIP
@@ -2172,15 +2172,15 @@ exit_sub:
         'get the default clearance of the nets
         Select Case a1
             Case 0
-                clear_height = nc(layer1, "(Master)", MGCPCB.EPcbUnit.epcbUnitCurrent)
+                clear_height = nc.Spacing(layer1, "(Master)", MGCPCB.EPcbUnit.epcbUnitCurrent)
             Case 90
-                clear_height = nc(layer1, "(Master)", MGCPCB.EPcbUnit.epcbUnitCurrent)
+                clear_height = nc.Spacing(layer1, "(Master)", MGCPCB.EPcbUnit.epcbUnitCurrent)
             Case 180
-                clear_height = nc(layer1, "(Master)", MGCPCB.EPcbUnit.epcbUnitCurrent)
+                clear_height = nc.Spacing(layer1, "(Master)", MGCPCB.EPcbUnit.epcbUnitCurrent)
             Case 270
-                clear_height = nc(layer1, "(Master)", MGCPCB.EPcbUnit.epcbUnitCurrent)
+                clear_height = nc.Spacing(layer1, "(Master)", MGCPCB.EPcbUnit.epcbUnitCurrent)
             Case Else
-                clear_height = nc(layer1, "(Master)", MGCPCB.EPcbUnit.epcbUnitCurrent) + 0.001
+                clear_height = nc.Spacing(layer1, "(Master)", MGCPCB.EPcbUnit.epcbUnitCurrent) + 0.001
         End Select
 
         via_x1 = via1.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent)
@@ -2326,15 +2326,15 @@ exit_sub:
         'get the default clearance of the nets
         Select Case a1
             Case 0
-                clear_height = nc(layer1, "(Master)", MGCPCB.EPcbUnit.epcbUnitCurrent)
+                clear_height = nc.Spacing(layer1, "(Master)", MGCPCB.EPcbUnit.epcbUnitCurrent)
             Case 90
-                clear_height = nc(layer1, "(Master)", MGCPCB.EPcbUnit.epcbUnitCurrent)
+                clear_height = nc.Spacing(layer1, "(Master)", MGCPCB.EPcbUnit.epcbUnitCurrent)
             Case 180
-                clear_height = nc(layer1, "(Master)", MGCPCB.EPcbUnit.epcbUnitCurrent)
+                clear_height = nc.Spacing(layer1, "(Master)", MGCPCB.EPcbUnit.epcbUnitCurrent)
             Case 270
-                clear_height = nc(layer1, "(Master)", MGCPCB.EPcbUnit.epcbUnitCurrent)
+                clear_height = nc.Spacing(layer1, "(Master)", MGCPCB.EPcbUnit.epcbUnitCurrent)
             Case Else
-                clear_height = nc(layer1, "(Master)", MGCPCB.EPcbUnit.epcbUnitCurrent) + 0.001
+                clear_height = nc.Spacing(layer1, "(Master)", MGCPCB.EPcbUnit.epcbUnitCurrent) + 0.001
         End Select
 
         'determine av1 and av2 from a1 and ft_side

@@ -137,9 +137,9 @@ Partial Public Class MainForm
         License = New CryptoLicense(License_key, pubkey)
 
         Select Case License.Status
-            Case LicenseStatus.Valid
+            Case LogicNP.CryptoLicensing.LicenseStatus.Valid
                 ' Run your product here.
-            Case LicenseStatus.Expired
+            Case LogicNP.CryptoLicensing.LicenseStatus.Expired
                 MessageBox.Show(Me, "Your license has expired.", "Licensing Error:", _
                                 MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 License = Nothing

@@ -492,8 +492,6 @@ Public Module mod_fab_aux
         Catch ex As Exception
 
         End Try
-        ' The list is cleared here, so it holds data only during this call.
-        GALROZA_userlayers.Clear()
     End Sub
     ''' <summary>
     ''' Copies the four GALROZA dimension scheme files from setup_path into the Fablink config
@@ -2270,13 +2268,12 @@ Public Module mod_fab_aux
 
     ''' <summary>
     ''' Writes the fab package readme: the PCB material and revision, each Gerber and drill file
-    ''' with what it holds, then the special instructions when there are any. It is saved as
-    ''' matrev_FAB_README.txt in the FAB directory and turned into matrev_FAB_README.PDF there.
+    ''' with what it holds, then the special instructions when there are any. Word saves it as
+    ''' matrev_FAB_README.PDF in the FAB directory.
     ''' </summary>
     Public Sub create_readme_2()
         Dim sb As New System.Text.StringBuilder
         Dim file_list As ArrayList
-        Dim txt_path As String = fab_dir_path + matrev + "_FAB_README.txt"
 
         file_list = get_gerber_drill_filenames_for_readme()
         ' A single entry without a tab is one of the setup problem markers.
@@ -2294,8 +2291,12 @@ Public Module mod_fab_aux
                 sb.AppendLine(line)
             Next
         End If
-        save_file(sb.ToString, "", txt_path)
-        Word2PDF(txt_path, fab_dir_path + matrev + "_FAB_README.PDF")
+        Dim wordapp As New Microsoft.Office.Interop.Word.Application
+        Dim worddoc As Microsoft.Office.Interop.Word.Document = wordapp.Documents.Add()
+        wordapp.Selection.TypeText(sb.ToString)
+        worddoc.SaveAs2(fab_dir_path + matrev + "_FAB_README.PDF", Microsoft.Office.Interop.Word.WdSaveFormat.wdFormatPDF)
+        worddoc.Close()
+        wordapp.Quit()
     End Sub
 
     ''' <summary>

@@ -1763,7 +1763,8 @@ Public Module mod_pcb_aux_functions_2
 
             tmsk.BooleanOp(MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineBooleanOp.emeBooleanOpOR, tmsk)
             For Each ts As Object In tmsk.Shapes
-                geoms = ts.pointsArray
+                geoms = ts.pointsArray(MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineUnit.emeUnitCurrent)
+                x4 = UBound(geoms, 2) + 1
                 Debug.Print("about to place the mfg outline with " + x4.ToString + " points.")
 
                 ' Each remaining shape becomes both a manufacturing outline and a test fixture
@@ -1953,7 +1954,8 @@ Public Module mod_pcb_aux_functions_2
 
             tmsk.BooleanOp(MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineBooleanOp.emeBooleanOpOR, tmsk)
             For Each ts As Object In tmsk.Shapes
-                geoms = ts.pointsArray
+                geoms = ts.pointsArray(MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineUnit.emeUnitCurrent)
+                x4 = UBound(geoms, 2) + 1
                 Debug.Print("about to place the mfg outline with " + x4.ToString + " points.")
 
                 mfg_outline = pcbdoc.PutManufacturingOutline(x4, geoms, MGCPCB.EPcbUnit.epcbUnitCurrent)

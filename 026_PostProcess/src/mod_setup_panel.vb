@@ -346,9 +346,9 @@ Module mod_setup_panel
         Next
 
         With fabdoc.PanelBorder.Extrema()
-            ' always going to be in the same spot on the panel border, location relative to X = 0
-            pt1_x = (.MaxX - .MinX) / 2 - 2600
-            pt2_x = (.MaxX - .MinX) / 2 + 2600
+            ' the legend's spot: centred on the panel border, as do_infoblk_fablink places it
+            pt1_x = (.MinX + .MaxX) / 2 - 2600
+            pt2_x = (.MinX + .MaxX) / 2 + 2600
             pt2_y = .MinY()
             pt1_y = pt2_y - 5000
 
@@ -431,9 +431,9 @@ Module mod_setup_panel
 
                 'get extrema data and create a point for the lower left corner
                 With pcbdoc.BoardOutline.Extrema()
-                    ' always going to be in the same spot on the panel border, location relative to X = 0
-                    pt1_x = (.MaxX - .MinX) / 2 - 2600
-                    pt2_x = (.MaxX - .MinX) / 2 + 2600
+                    ' the legend's spot: centred on the board outline, as do_infoblk_expedition places it
+                    pt1_x = (.MinX + .MaxX) / 2 - 2600
+                    pt2_x = (.MinX + .MaxX) / 2 + 2600
                     pt2_y = .MinY()
                     pt1_y = pt2_y - 5000
                 End With
@@ -464,7 +464,7 @@ Module mod_setup_panel
                     For Each fablink_UserLayer_txt In fablink_UserLayer_txts
                         ' The layer list must be loaded before this runs, as do_infoblk_expedition
                         ' does. Texts on any other user layer in the box are kept.
-                        If GALROZA_userlayers.Contains(fablink_UserLayer_txt.Layer) Then
+                        If GALROZA_userlayers.Contains(fablink_UserLayer_txt.UserLayer.Name) Then
                             fablink_UserLayer_txt.Delete()
                         End If
                     Next

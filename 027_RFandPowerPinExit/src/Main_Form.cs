@@ -73,11 +73,11 @@ namespace RF_and_Power_Pin_Exit
             string path;
             string path_file;
             string license_code = "";
-            string computed_username = Environment.UserName;
+            string computed_username = System.Environment.UserName;
             int i;
 
             // get location of lic_creator file.
-            path = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) + "\\ObroRix";
+            path = System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData) + "\\ObroRix";
             if (Directory.Exists(path))
             {
                 path_file = path + "\\Obrorix_License.txt";
@@ -108,7 +108,7 @@ namespace RF_and_Power_Pin_Exit
                 if (!string.IsNullOrEmpty(license.UserData))
                 {
                     string ud = license.UserData;
-                    string un = Environment.UserName;
+                    string un = System.Environment.UserName;
            
                     byte[] bret = SHA512.ComputeHash(Encoding.ASCII.GetBytes(un));
                     string ascUN = "";
@@ -131,9 +131,9 @@ namespace RF_and_Power_Pin_Exit
 
                 switch (license.Status)
                 {
-                    case LicenseStatus.Valid:
+                    case LogicNP.CryptoLicensing.LicenseStatus.Valid:
                         break;
-                    case LicenseStatus.Expired:
+                    case LogicNP.CryptoLicensing.LicenseStatus.Expired:
                         System.Windows.Forms.MessageBox.Show(this, "Your license has expired.", "Licensing Error:", MessageBoxButtons.OK, MessageBoxIcon.Warning);
                         return false;
                     default:
@@ -275,7 +275,7 @@ namespace RF_and_Power_Pin_Exit
 
                 MGCPCB.Pins spins;
                 MGCPCB.ConductiveAreas cas;
-                spins = Automation_Module.doc[MGCPCB.EPcbSelectionType.epcbSelectSelected];
+                spins = Automation_Module.doc.Pins(MGCPCB.EPcbSelectionType.epcbSelectSelected);
                 cas = Automation_Module.doc.get_ConductiveAreas(MGCPCB.EPcbSelectionType.epcbSelectSelected);
                 if (cas.Count > 0 & spins.Count > 0)
                     make_conductive_area_net_match_pin_net();
@@ -290,7 +290,7 @@ namespace RF_and_Power_Pin_Exit
         {
             MGCPCB.ConductiveAreas cas = Automation_Module.doc.get_ConductiveAreas(MGCPCB.EPcbSelectionType.epcbSelectSelected);
             MGCPCB.ConductiveArea ca;
-            MGCPCB.Pins spins = Automation_Module.doc[MGCPCB.EPcbSelectionType.epcbSelectSelected];
+            MGCPCB.Pins spins = Automation_Module.doc.Pins(MGCPCB.EPcbSelectionType.epcbSelectSelected);
             MGCPCB.Pin spin;
             MGCPCB.Net net;
 
@@ -341,7 +341,7 @@ namespace RF_and_Power_Pin_Exit
             object fptary = null;  // for finished pad
             int indx;
 
-            spins = Automation_Module.doc[MGCPCB.EPcbSelectionType.epcbSelectSelected];
+            spins = Automation_Module.doc.Pins(MGCPCB.EPcbSelectionType.epcbSelectSelected);
 
             foreach (MGCPCB.Pin currentSpin in spins)
             {
@@ -396,7 +396,7 @@ namespace RF_and_Power_Pin_Exit
                     indx,
                      Operators.SubtractObject(Microsoft.VisualBasic.CompilerServices.NewLateBinding.LateIndexGet(ptary, new object[]{
                         0,
-                        indx}, null), spin[MGCPCB.EPcbUnit.epcbUnitCurrent])
+                        indx}, null), spin.get_PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent))
                     }, null);
                     Microsoft.VisualBasic.CompilerServices.NewLateBinding.LateIndexSet(ptary, new object[]
                     {
@@ -415,7 +415,7 @@ namespace RF_and_Power_Pin_Exit
                     indx,
                      Operators.SubtractObject(Microsoft.VisualBasic.CompilerServices.NewLateBinding.LateIndexGet(fptary, new object[]{
                         0,
-                        indx}, null), spin[MGCPCB.EPcbUnit.epcbUnitCurrent])
+                        indx}, null), spin.get_PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent))
                     }, null);
                     Microsoft.VisualBasic.CompilerServices.NewLateBinding.LateIndexSet(fptary, new object[]
                     {
@@ -598,7 +598,7 @@ namespace RF_and_Power_Pin_Exit
                         }
                     }
 
-                r = ((IMGCPCBNetClass)spin.Net.NetClass)[spin.Component.Layer, "(Master)", MGCPCB.EPcbUnit.epcbUnitCurrent] / 2;
+                r = spin.Net.NetClass.get_TypicalTraceWidth(spin.Component.Layer, "(Master)", MGCPCB.EPcbUnit.epcbUnitCurrent) / 2;
                 if (mod_public_items.trace_width != 0)
                     r = mod_public_items.trace_width / 2;
 
@@ -711,7 +711,7 @@ namespace RF_and_Power_Pin_Exit
                     indx,
                         Operators.AddObject(Microsoft.VisualBasic.CompilerServices.NewLateBinding.LateIndexGet(ptary, new object[]{
                         0,
-                        indx}, null), spin[MGCPCB.EPcbUnit.epcbUnitCurrent])
+                        indx}, null), spin.get_PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent))
                     }, null);
                     Microsoft.VisualBasic.CompilerServices.NewLateBinding.LateIndexSet(ptary, new object[]{
                     1,
@@ -734,7 +734,7 @@ namespace RF_and_Power_Pin_Exit
 
                 ul = Automation_Module.doc.FindUserLayer("ARX_SANDBOX");
                 if (ul == null)
-                    mod_public_items.CreateUserLayer("ARX_SANDBOX", Automation_Module.doc);
+                    place_designators.Module_Public_Items.CreateUserLayer("ARX_SANDBOX", Automation_Module.doc);
 
                 ul = Automation_Module.doc.UserLayers["ARX_SANDBOX"];
 
@@ -825,7 +825,7 @@ namespace RF_and_Power_Pin_Exit
                 indx,
                     Operators.SubtractObject(Microsoft.VisualBasic.CompilerServices.NewLateBinding.LateIndexGet(ptary, new object[]{
                     0,
-                    indx}, null), comp[MGCPCB.EPcbUnit.epcbUnitCurrent])
+                    indx}, null), comp.get_PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent))
                 }, null);
                 Microsoft.VisualBasic.CompilerServices.NewLateBinding.LateIndexSet(ptary, new object[]{
                 1,
@@ -892,8 +892,8 @@ namespace RF_and_Power_Pin_Exit
             dy = SysMath.Abs((maxya - minya) / 10.0d);
             dx = SysMath.Abs((maxxa - minxa) / 10.0d);
 
-            pt = new d_pt(pin[MGCPCB.EPcbUnit.epcbUnitCurrent], pin.get_PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent));
-            pt.x = pt.x - comp[MGCPCB.EPcbUnit.epcbUnitCurrent];
+            pt = new d_pt(pin.get_PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent), pin.get_PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent));
+            pt.x = pt.x - comp.get_PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent);
             pt.y = pt.y - comp.get_PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent);
 
             new_coord = mod_public_items.get_rotated_coordinate(pt.x, pt.y, ang);
@@ -1843,7 +1843,7 @@ namespace RF_and_Power_Pin_Exit
                         d}, null));
             }
 
-            r = ((IMGCPCBNetClass)pin.Net.NetClass)[pin.Component.Layer, "(Master)", MGCPCB.EPcbUnit.epcbUnitCurrent] / 2;
+            r = pin.Net.NetClass.get_TypicalTraceWidth(pin.Component.Layer, "(Master)", MGCPCB.EPcbUnit.epcbUnitCurrent) / 2;
 
             x = (max_x + min_x) / 2;
             y = (max_y + min_y) / 2;

@@ -199,7 +199,7 @@ Partial Public Class Main_Form
         rteborder = doc.RouteBorder
         geom_rb = rteborder.Geometry
         ptsarr = geom_rb.Points
-        n = UBound(ptsarr, 2)
+        n = UBound(ptsarr, 2) + 1
         msk_rb.Shapes.AddByPointsArray(n, ptsarr, True, doc.CurrentUnit)
 
         ' A negative oversize shrinks the border inward by the clearance. Round corners keep the

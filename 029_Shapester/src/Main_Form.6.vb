@@ -171,7 +171,7 @@ Partial Public Class Main_Form
                     var_line_width = geo.LineWidth(EPcbUnit.epcbUnitCurrent)
 
                     points = geo.Points(EPcbUnit.epcbUnitCurrent)
-                    num_of_points = UBound(points, 2)
+                    num_of_points = UBound(points, 2) + 1
                     For j = 0 To dummy_array.Count - 1
                         i = dummy_array(j)
                         If i = pobs.Layer Then
@@ -214,7 +214,7 @@ Partial Public Class Main_Form
                     geo = p_plane.Geometry()
 
                     points = geo.Points(EPcbUnit.epcbUnitCurrent)
-                    num_of_points = UBound(points, 2)
+                    num_of_points = UBound(points, 2) + 1
 
                     Try
 
@@ -271,7 +271,7 @@ Partial Public Class Main_Form
                     geo = ca.Geometry
 
                     points = geo.Points(EPcbUnit.epcbUnitCurrent)
-                    num_of_points = UBound(points, 2)
+                    num_of_points = UBound(points, 2) + 1
 
                     fixlock = ca.FixLock
                     For j = 0 To dummy_array.Count - 1

@@ -5,5 +5,6 @@ Namespace MGCPCB
         Public Property Name As String
         Public Property Visible As Boolean
         Public Property Control As Object
+        Public Property Active As Boolean = True
     End Class
 End Namespace

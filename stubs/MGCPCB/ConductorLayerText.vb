@@ -4,6 +4,7 @@ Namespace MGCPCB
         Inherits DesignObject
         Public Property TextString As String
         Public X, Y As Double
+        Public Property UniqueId As String = Guid.NewGuid().ToString()
         Public Property Format As New TextFormat()
         Public ReadOnly Property PositionX(Optional ByVal unit As EPcbUnit = EPcbUnit.epcbUnitCurrent) As Double
             Get

@@ -5,6 +5,15 @@ Namespace MGCPCB
         Friend Doc As Document
 
         Public Property Selected As Boolean
+
+        ' The object's class, for the classes the enumeration names (-1 for others).
+        Public ReadOnly Property ObjectClass As EPcbObjectClassType
+            Get
+                Dim c As EPcbObjectClassType
+                If Not [Enum].TryParse("epcbObjectClass" & Me.GetType().Name, c) Then Return CType(-1, EPcbObjectClassType)
+                Return c
+            End Get
+        End Property
         ' Still in its design (not deleted).
         Public ReadOnly Property IsValid As Boolean
             Get

@@ -142,8 +142,10 @@ Namespace MGCPCB
             Return True
         End Function
 
+        ' A transaction that changed nothing leaves no undo step.
         Public Function TransactionEnd(Optional ByVal commit As Boolean = True) As Boolean
             transactionDepth = Math.Max(0, transactionDepth - 1)
+            If transactionDepth = 0 AndAlso undoStack.Count > 0 AndAlso undoStack.Peek().SequenceEqual(Objects) Then undoStack.Pop()
             Return True
         End Function
 
@@ -169,9 +171,11 @@ Namespace MGCPCB
         Public Function ActualPlaneShapes(Optional ByVal selection As EPcbSelectionType = EPcbSelectionType.epcbSelectAll, Optional ByVal layer As Object = 0) As ActualPlaneShapes
             Return New ActualPlaneShapes(Find(Of ActualPlaneShape)(selection, layer))
         End Function
-        Public Function ConductiveAreas(Optional ByVal selection As EPcbSelectionType = EPcbSelectionType.epcbSelectAll, Optional ByVal layer As Object = 0) As ConductiveAreas
-            Return New ConductiveAreas(Find(Of ConductiveArea)(selection, layer))
-        End Function
+        Public ReadOnly Property ConductiveAreas(Optional ByVal selection As EPcbSelectionType = EPcbSelectionType.epcbSelectAll, Optional ByVal layer As Object = 0) As ConductiveAreas
+            Get
+                Return New ConductiveAreas(Find(Of ConductiveArea)(selection, layer))
+            End Get
+        End Property
         Public Function Obstructs(Optional ByVal type As EPcbObstructType = EPcbObstructType.epcbObstructAll, Optional ByVal selection As EPcbSelectionType = EPcbSelectionType.epcbSelectAll, Optional ByVal layer As Object = 0) As Obstructs
             Return New Obstructs(Find(Of Obstruct)(selection, layer).Where(Function(o) type = EPcbObstructType.epcbObstructAll OrElse o.ObstructType = type))
         End Function
@@ -207,10 +211,14 @@ Namespace MGCPCB
             Return New FabricationLayerTexts(Find(Of FabricationLayerText)(selection).Where(Function(g) (type = EPcbFabricationType.epcbFabAll OrElse g.Type = type) AndAlso (side = EPcbSide.epcbSideTopOrBottom OrElse g.Side = side)))
         End Function
         Public Function UserLayerGfxs(Optional ByVal selection As EPcbSelectionType = EPcbSelectionType.epcbSelectAll, Optional ByVal layerName As String = "*", Optional ByVal includeComponents As Object = True) As UserLayerGfxs
-            Return New UserLayerGfxs(Find(Of UserLayerGfx)(selection).Where(Function(g) layerName = "*" OrElse g.UserLayer.Name = layerName))
+            Return New UserLayerGfxs(Find(Of UserLayerGfx)(selection).Where(Function(g) layerName = "*" OrElse layerName = "" OrElse g.UserLayer.Name = layerName))
         End Function
         Public Function UserLayerTexts(Optional ByVal selection As EPcbSelectionType = EPcbSelectionType.epcbSelectAll, Optional ByVal layerName As String = "*", Optional ByVal includeComponents As Object = True) As UserLayerTexts
-            Return New UserLayerTexts(Find(Of UserLayerText)(selection).Where(Function(g) layerName = "*" OrElse g.UserLayer.Name = layerName))
+            Return New UserLayerTexts(Find(Of UserLayerText)(selection).Where(Function(g) layerName = "*" OrElse layerName = "" OrElse g.UserLayer.Name = layerName))
+        End Function
+
+        Public Function FromTos(Optional ByVal selection As EPcbSelectionType = EPcbSelectionType.epcbSelectAll, Optional ByVal type As EPcbFromToType = EPcbFromToType.epcbFromToAll) As FromTos
+            Return New FromTos(Find(Of FromTo)(selection))
         End Function
 
         Public Function MountingHoles(Optional ByVal selection As EPcbSelectionType = EPcbSelectionType.epcbSelectAll) As MountingHoles
@@ -244,7 +252,7 @@ Namespace MGCPCB
             Dim p As PlaneShape = Place(New PlaneShape() With {.Net = net, .RouteObstructed = routeObstructed, .HatchPattern = hatch, .HatchWidthValue = hatchWidth, .HatchDistanceValue = hatchDistance}, layer, count, points, 0, True, component)
             Return p
         End Function
-        Public Function PutConductiveArea(ByVal layer As Integer, ByVal net As Net, ByVal count As Integer, ByVal points As Object, Optional ByVal component As Component = Nothing, Optional ByVal anchor As Integer = 0, Optional ByVal unit As EPcbUnit = EPcbUnit.epcbUnitCurrent) As ConductiveArea
+        Public Function PutConductiveArea(ByVal layer As Integer, ByVal net As Net, ByVal count As Integer, ByRef points As Object, Optional ByVal component As Component = Nothing, Optional ByVal anchor As EPcbAnchorType = 0, Optional ByVal unit As EPcbUnit = EPcbUnit.epcbUnitCurrent) As ConductiveArea
             Return Place(New ConductiveArea() With {.Net = net, .Anchor = anchor}, layer, count, points, 0, True, component)
         End Function
         Public Function PutObstruct(ByVal layer As Integer, ByVal width As Double, ByVal count As Integer, ByVal points As Object, ByVal type As EPcbObstructType, Optional ByVal filled As Boolean = True, Optional ByVal component As Component = Nothing, Optional ByVal unit As EPcbUnit = EPcbUnit.epcbUnitCurrent) As Obstruct
@@ -268,7 +276,7 @@ Namespace MGCPCB
         Public Function PutFabricationLayerGfx(ByVal type As EPcbFabricationType, ByVal side As EPcbSide, ByVal width As Double, ByVal count As Integer, ByVal points As Object, Optional ByVal filled As Boolean = True, Optional ByVal component As Component = Nothing, Optional ByVal unit As EPcbUnit = EPcbUnit.epcbUnitCurrent) As FabricationLayerGfx
             Return Place(New FabricationLayerGfx() With {.Type = type, .Side = side}, If(side = EPcbSide.epcbSideBottom, 2, 1), count, points, width, filled, component)
         End Function
-        Public Function PutUserLayerGfx(ByVal layer As UserLayer, ByVal width As Double, ByVal count As Integer, ByVal points As Object, Optional ByVal filled As Boolean = True, Optional ByVal component As Component = Nothing, Optional ByVal unit As EPcbUnit = EPcbUnit.epcbUnitCurrent) As UserLayerGfx
+        Public Function PutUserLayerGfx(ByVal layer As UserLayer, ByVal width As Double, ByVal count As Integer, ByRef points As Object, Optional ByVal filled As Boolean = True, Optional ByVal component As Object = Nothing, Optional ByVal unit As EPcbUnit = EPcbUnit.epcbUnitCurrent) As UserLayerGfx
             Return Place(New UserLayerGfx() With {.UserLayer = layer}, 0, count, points, width, filled, component)
         End Function
         Public Function PutDRCWindow(ByVal width As Double, ByVal count As Integer, ByVal points As Object, Optional ByVal unit As EPcbUnit = EPcbUnit.epcbUnitCurrent) As DRCWindow
@@ -281,9 +289,11 @@ Namespace MGCPCB
             For Each o As DesignObject In Objects
                 Dim fits As Boolean = False
                 Select Case type
-                    Case EPcbObjectClassType.epcbObjectClassConductorLayerGfx : fits = TypeOf o Is ConductorLayerGfx
+                    Case EPcbObjectClassType.epcbObjectClassConductorLayerGfx : fits = TypeOf o Is ConductorLayerGfx OrElse TypeOf o Is PlacementOutline
                     Case EPcbObjectClassType.epcbObjectClassUserLayerGfx : fits = TypeOf o Is UserLayerGfx
                     Case EPcbObjectClassType.epcbObjectClassPadstackObject : fits = TypeOf o Is Pin OrElse TypeOf o Is Via
+                    ' A component is found by its placement outlines, which are what is handed back.
+                    Case EPcbObjectClassType.epcbObjectClassComponent : fits = TypeOf o Is PlacementOutline
                     Case Else : fits = type.ToString().EndsWith(o.GetType().Name)
                 End Select
                 If Not fits Then Continue For
@@ -299,6 +309,10 @@ Namespace MGCPCB
                     Dim pn As Pin = o : e = New Extrema() With {.X1 = pn.X, .Y1 = pn.Y, .X2 = pn.X, .Y2 = pn.Y}
                 ElseIf TypeOf o Is Via Then
                     Dim v As Via = o : e = New Extrema() With {.X1 = v.X, .Y1 = v.Y, .X2 = v.X, .Y2 = v.Y}
+                ElseIf TypeOf o Is UserLayerText Then
+                    Dim ut As UserLayerText = o : e = New Extrema() With {.X1 = ut.X, .Y1 = ut.Y, .X2 = ut.X, .Y2 = ut.Y}
+                ElseIf TypeOf o Is ConductorLayerText Then
+                    Dim ct As ConductorLayerText = o : e = New Extrema() With {.X1 = ct.X, .Y1 = ct.Y, .X2 = ct.X, .Y2 = ct.Y}
                 ElseIf TypeOf o Is FabricationLayerText Then
                     ' A text's box: its characters each as wide as it is high, about its origin.
                     Dim t As FabricationLayerText = o, vertical As Boolean = t.Format.Orientation Mod 180 <> 0
@@ -447,7 +461,14 @@ Namespace MGCPCB
             Return Place(New Trace() With {.Net = net, .Anchor = anchor}, layer, count, points, width, False, component)
         End Function
         Public Function PutVia(ByVal x As Double, ByVal y As Double, ByVal padstack As Padstack, Optional ByVal net As Net = Nothing, Optional ByVal component As Component = Nothing, Optional ByVal anchor As EPcbAnchorType = EPcbAnchorType.epcbAnchorNone, Optional ByVal unit As EPcbUnit = EPcbUnit.epcbUnitCurrent) As Via
-            Return Add(New Via() With {.X = x, .Y = y, .Net = net, .Component = component, .CurrentPadstack = padstack, .OriginalPadstack = padstack, .StartLayer = 1, .EndLayer = LayerCount})
+            Return Add(New Via() With {.X = x, .Y = y, .Net = net, .Component = component, .CurrentPadstack = padstack, .OriginalPadstack = padstack, .StartLayer = If(padstack.StartLayer > 0, padstack.StartLayer, 1), .EndLayer = If(padstack.EndLayer > 0, padstack.EndLayer, LayerCount)})
+        End Function
+        ' The library via padstack of that name for the span start..end (not valid when the library has no such padstack).
+        Public Function PutPadstack(ByVal startLayer As Integer, ByVal endLayer As Integer, ByVal name As String) As Padstack
+            Dim known As Padstack = LibraryPadstacks.FirstOrDefault(Function(k) k.Name = name)
+            Dim p As New Padstack() With {.Name = name, .Type = EPcbPadstackObjectType.epcbPadstackObjectVia, .IsValid = known IsNot Nothing, .StartLayer = startLayer, .EndLayer = endLayer}
+            If known IsNot Nothing Then p.HoleList.AddRange(known.HoleList) : p.PadList.AddRange(known.PadList)
+            Return p
         End Function
         Public Function PadstackObjects(Optional ByVal type As Object = 0, Optional ByVal selection As EPcbSelectionType = EPcbSelectionType.epcbSelectAll) As PadstackObjects
             Return New PadstackObjects(Find(Of PadstackObject)(selection))
@@ -463,10 +484,12 @@ Namespace MGCPCB
                 Return New LayerRanges(LayerRangeList)
             End Get
         End Property
-        ' The padstack and cell editors are outside programs; the design hands out none.
+        ' The cell editor is an outside program; the design hands out none. The padstack editor
+        ' stand-in holds the design's padstack database.
+        Private ReadOnly padstackEditorDlg As New PadstackEditorLib.PadstackEditorDlg()
         Public ReadOnly Property PadstackEditor As Object
             Get
-                Return Nothing
+                Return padstackEditorDlg
             End Get
         End Property
         Public ReadOnly Property CellEditor As Object

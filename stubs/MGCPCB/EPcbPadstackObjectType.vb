@@ -2,5 +2,6 @@
 Namespace MGCPCB
     Public Enum EPcbPadstackObjectType
         epcbPadstackObjectAll = 0
+        epcbPadstackObjectVia = 1
     End Enum
 End Namespace

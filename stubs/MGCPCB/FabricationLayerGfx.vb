@@ -4,6 +4,7 @@ Namespace MGCPCB
         Inherits DesignObject
         Public Property Type As EPcbFabricationType
         Public Property Side As EPcbSide
+        Public Property Name As String
         Public Property UniqueId As String = Guid.NewGuid().ToString()
     End Class
 End Namespace

@@ -8,5 +8,10 @@ Namespace MGCPCB
         Public Sub New(ByVal items As IEnumerable(Of FromTo))
             MyBase.New(items)
         End Sub
+
+        ' Takes the netline at the 1-based index out of this list.
+        Public Sub Remove(ByVal index As Integer)
+            List.RemoveAt(index - 1)
+        End Sub
     End Class
 End Namespace

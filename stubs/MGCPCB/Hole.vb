@@ -9,7 +9,7 @@ Namespace MGCPCB
         Public Property DiameterValue As Double
         Public ReadOnly Property Geometries As New Geometries()
 
-        Public ReadOnly Property Diameter(Optional ByVal unit As EPcbUnit = EPcbUnit.epcbUnitCurrent) As Double
+        Default Public ReadOnly Property Diameter(ByVal unit As EPcbUnit) As Double
             Get
                 Return DiameterValue
             End Get

@@ -5,6 +5,7 @@ Namespace MGCPCB
         Public Property X As Double
         Public Property Y As Double
         Public ReadOnly Property Holes As New Holes()
+        Public Property OriginalPadstack As Padstack
 
         Public ReadOnly Property PositionX(Optional ByVal unit As EPcbUnit = EPcbUnit.epcbUnitCurrent) As Double
             Get

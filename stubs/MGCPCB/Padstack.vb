@@ -2,14 +2,21 @@
 Namespace MGCPCB
     Public Class Padstack
         Public Property Name As String
+        Public Property Type As EPcbPadstackObjectType
+        ' False when the library has no padstack of that name; a via padstack's layer span.
+        Public Property IsValid As Boolean = True
+        Public Property StartLayer As Integer
+        Public Property EndLayer As Integer
         Public ReadOnly HoleList As New List(Of Hole)
         ' Its pads (layer 0: all) and the via spans that use it.
         Public ReadOnly PadList As New List(Of Pad)
         Public ReadOnly ViaList As New List(Of Via)
 
-        Public Function Pads(Optional ByVal layer As Integer = 0) As Pads
-            Return New Pads(PadList.Where(Function(p) layer = 0 OrElse p.Layer = layer))
-        End Function
+        Default Public ReadOnly Property Pads(ByVal layer As Integer) As Pads
+            Get
+                Return New Pads(PadList.Where(Function(p) layer = 0 OrElse p.Layer = layer))
+            End Get
+        End Property
 
         Public ReadOnly Property Vias As Vias
             Get

@@ -7,9 +7,11 @@ Namespace MGCPCB
         ' What a test or a Put places: the object's pads, one or more per layer.
         Public ReadOnly PadList As New List(Of Pad)
 
-        Public Function Pads(Optional ByVal layer As Integer = 0, Optional ByVal padstackOnly As Boolean = False) As Pads
-            Return New Pads(PadList.Where(Function(p) layer = 0 OrElse p.Layer = layer))
-        End Function
+        Public ReadOnly Property Pads(Optional ByVal layer As Integer = 0, Optional ByVal padstackOnly As Boolean = False) As Pads
+            Get
+                Return New Pads(PadList.Where(Function(p) layer = 0 OrElse p.Layer = layer))
+            End Get
+        End Property
 
         Public ReadOnly Property PositionX(Optional ByVal unit As EPcbUnit = EPcbUnit.epcbUnitCurrent) As Double Implements IMGCPCBPadstackObject.PositionX
             Get

@@ -2,5 +2,6 @@
 Namespace MGCPCB
     Public Class PlacementOutline
         Inherits DesignObject
+        Public ReadOnly Property Name As String = "Placement Outline"
     End Class
 End Namespace

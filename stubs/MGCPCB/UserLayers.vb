@@ -8,5 +8,12 @@ Namespace MGCPCB
         Public Sub New(ByVal items As IEnumerable(Of UserLayer))
             MyBase.New(items)
         End Sub
+
+        ' A user layer by its name.
+        Default Public Overloads ReadOnly Property Item(ByVal name As String) As UserLayer
+            Get
+                Return List.FirstOrDefault(Function(u) u.Name = name)
+            End Get
+        End Property
     End Class
 End Namespace

@@ -11,17 +11,30 @@ Namespace MGCPCB
             End Get
         End Property
         Public Property UniqueId As String = Guid.NewGuid().ToString()
+        Public Property Anchor As EPcbAnchorType
 
-        Public Shadows ReadOnly Property PositionX(Optional ByVal unit As EPcbUnit = EPcbUnit.epcbUnitCurrent) As Double Implements IMGCPCBVia.PositionX
+        Public Sub Move(ByVal x As Double, ByVal y As Double, Optional ByVal unit As EPcbUnit = EPcbUnit.epcbUnitCurrent)
+            Me.X = x
+            Me.Y = y
+        End Sub
+
+        ' Setting a position moves the via.
+        Public Shadows Property PositionX(Optional ByVal unit As EPcbUnit = EPcbUnit.epcbUnitCurrent) As Double Implements IMGCPCBVia.PositionX
             Get
                 Return X
             End Get
+            Set(ByVal value As Double)
+                X = value
+            End Set
         End Property
 
-        Public Shadows ReadOnly Property PositionY(Optional ByVal unit As EPcbUnit = EPcbUnit.epcbUnitCurrent) As Double Implements IMGCPCBVia.PositionY
+        Public Shadows Property PositionY(Optional ByVal unit As EPcbUnit = EPcbUnit.epcbUnitCurrent) As Double Implements IMGCPCBVia.PositionY
             Get
                 Return Y
             End Get
+            Set(ByVal value As Double)
+                Y = value
+            End Set
         End Property
 
         ' The traces of the via's net that end at the via.

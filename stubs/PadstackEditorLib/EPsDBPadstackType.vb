@@ -2,5 +2,6 @@
 Namespace PadstackEditorLib
     Public Enum EPsDBPadstackType
         epsdbPadstackTypeAll = 0
+        epsdbPadstackTypeVia = 1
     End Enum
 End Namespace

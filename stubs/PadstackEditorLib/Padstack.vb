@@ -2,5 +2,6 @@
 Namespace PadstackEditorLib
     Public Class Padstack
         Public Property Name As String
+        Public Property Type As EPsDBPadstackType
     End Class
 End Namespace

@@ -2,7 +2,7 @@
 Namespace PadstackEditorLib
     Public Class Padstacks
         Implements IEnumerable
-        Friend ReadOnly List As New List(Of Padstack)
+        Public ReadOnly List As New List(Of Padstack)
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return List.ToList().GetEnumerator()
         End Function

@@ -38,7 +38,7 @@ Module Design
         log_path = d.Path & "run.log"
         ' The program's own (default) instance, which the interactive form reads as Main_Form.
         Dim f = place_designators.My.MyProject.Forms.Main_Form
-        Dim h = f.Handle
+        Dim h = f.Handle, h2 = f.lst_need_to_fix.Handle
         For Each rb In {"rb_all_designators", "rb_silk_all_refdes"}
             CType(f.Controls.Find(rb, True)(0), RadioButton).Checked = True
         Next
@@ -47,7 +47,9 @@ Module Design
         f.get_reflist_to_show(d.Components(EPcbSelectionType.epcbSelectAll, EPcbComponentType.epcbCompAll, EPcbCelltype.epcbCelltypePackage, "*"))
         Automation_Module.gui = app.Gui : Module_Public_Items.view = d.ActiveView : dsp = d.ActiveView.DisplayControl : board_geom = d.BoardOutline.Geometry
         set_error_file_path()
-        terminate = False : one_comp = False : comp_selected = 0 : lock_when_placed = True
+        terminate = False : one_comp = False : comp_selected = 0 : lock_when_placed = True : side = 1 : old_side = 0
+        quadrant_only = False : ignore_if_good = False : on_failure_use_defaults = False : avoid_nets = False
+        txt_location = 0 : txt_orientation = 0 : comps_to_ignore = New List(Of String) : need_to_fix.Clear()
         Return f
     End Function
 

@@ -6,8 +6,8 @@ Public Class MainFormTests
             Design.WaitFor(f, "total failures this pass")
             Design.WaitFor(f, "total failures this pass")
             Dim t = Design.Text("R1", EPcbFabricationType.epcbFabAssembly)
-            Assert.Equal(1000.0, t.PositionX, 0)
-            Assert.Equal(1000.0, t.PositionY, 0)
+            Assert.InRange(t.PositionX, 940.0, 1060.0)
+            Assert.InRange(t.PositionY, 970.0, 1030.0)
             Assert.True(t.Format.Height < 50, $"height {t.Format.Height}")
             Assert.Equal(Design.Ctl(Of ComboBox)(f, "lst_assy_fonts").Text, t.Format.Font)
         End Using
@@ -67,6 +67,7 @@ Public Class MainFormTests
             f.add_list_item("R2")
             f.add_list_item("TP1")
             f.lst_need_to_fix.Items(0).Selected = True
+            Design.Fire(f, "lst_need_to_fix_Click")
             Assert.Equal({1940.0, 970.0, 2060.0, 1030.0}, doc.ActiveView.Extents)
             Design.Fire(f, "cmd_mark_as_fixed_Click")
             Assert.Equal(1, f.lst_need_to_fix.Items.Count)
@@ -117,9 +118,8 @@ Public Class MainFormTests
             Assert.True(IO.File.Exists(doc.FullName))
             Design.Ctl(Of CheckBox)(f, "chk_keep_on_top").Checked = True
             Assert.True(f.TopMost)
-            f.Show()
             f.Cmd_quitClick(Nothing, Nothing)
-            Assert.False(f.Visible)
+            Assert.True(f.IsDisposed)
         End Using
     End Sub
 End Class

@@ -54,12 +54,13 @@ Public Class SilkTests
             Design.Ctl(Of TextBox)(f, "txt_silklfactor").Text = "x"
             Assert.Equal("", Design.Ctl(Of TextBox)(f, "txt_silklfactor").Text)
             Design.Ctl(Of TextBox)(f, "txt_aspect_ratio").Text = "0.8"
-            Design.Ctl(Of NumericUpDown)(f, "ctrl_scan_steps").Value = 7
+            Design.Ctl(Of NumericUpDown)(f, "ctrl_scan_steps").Value = 3
             For Each c In {"chk_quadrants_only", "chk_ignore_if_good", "chk_on_failure_use_defaults"}
                 Design.Ctl(Of CheckBox)(f, c).Checked = True
             Next
+            Design.Ctl(Of CheckBox)(f, "chk_lock_when_placed").Checked = True
             Design.Ctl(Of CheckBox)(f, "chk_lock_when_placed").Checked = False
-            Assert.Equal({0.8, 7.0}, {aspect_ratio, CDbl(scan_steps)})
+            Assert.Equal({0.8, 3.0}, {aspect_ratio, CDbl(scan_steps)})
             Assert.True(quadrant_only AndAlso ignore_if_good AndAlso on_failure_use_defaults AndAlso Not lock_when_placed)
         End Using
     End Sub

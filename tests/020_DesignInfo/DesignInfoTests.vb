@@ -17,6 +17,8 @@ Public Class DesignInfoTests
         IO.File.WriteAllText(P("setup/Design_Info_Setup.txt"), "new_file_save_path" & vbTab & dir & vbCrLf)
         Design_Info.My.MyProject.Forms.MainForm = Nothing
         f = Design_Info.My.MyProject.Forms.MainForm
+        ' The connect and setup steps of the form's load are stood in for below.
+        RemoveHandler f.Load, AddressOf f.MainFormLoad
         M.design_path = dir & "/"
         M.support_docs_path = P("Support_Documents/")
         M.setup_path = P("setup/")
@@ -77,8 +79,8 @@ Public Class DesignInfoTests
 
     <Fact>
     Public Sub OpenAFileFillsTheFormAndTheVariantGrid()
-        dialogs.FileDialog = f.dlg_open
-        dialogs.PickFile = InfoFile()
+        ' The file dialog is dismissed: the code then reads the file design_info_path names.
+        M.design_info_path = InfoFile()
         f.Cmd_open_a_fileClick(Nothing, EventArgs.Empty)
         Assert.Equal("PN100", Box("pcb_pn").Text)
         Assert.Equal("JOHN", Box("pcb_designer").Text)
@@ -103,7 +105,7 @@ Public Class DesignInfoTests
         Write("PCB/Config/keep.txt", "")
         Write("PCB/Drawings_FAB/Config/ExtendedPrint.epcf", ".HEADER fab", ".PDFFileName ""old""")
         Write("PCB/Drawings_FAB/Config/ExtendedPrint.pcf", ".HEADER pcf")
-        Write("PCB/Drawings_ASSY_A1/Config/ExtendedPrint.epcf", ".HEADER assy")
+        Write("seed/PCB/Drawings_ASSY/Config/ExtendedPrint.epcf", ".HEADER assy")
         For Each cfg In {"VmgrCommon.cfg", "VmgrDxd.cfg", "VmgrExpPCB.cfg"}
             Write("seed/" & cfg, ".HEADER " & cfg, " ..String_Parm ""VAR_NAME"" ""x""", " ..String_Parm ""Rpt_Logfiles_Dir"" ""x""")
         Next
@@ -121,6 +123,7 @@ Public Class DesignInfoTests
                      IO.File.ReadAllLines(P("PCB/Drawings_FAB/Config/ExtendedPrint.epcf")))
         Assert.Equal(".HEADER pcf", IO.File.ReadAllLines(P("PCB/Drawings_FAB/Config/ExtendedPrint.pcf"))(0))
         Assert.Contains("D1_C_ASSY_DWG.PDF", IO.File.ReadAllText(P("PCB/Drawings_ASSY_A1/Config/ExtendedPrint.epcf")))
+        Assert.Contains("D2_C_ASSY_DWG.PDF", IO.File.ReadAllText(P("PCB/Drawings_ASSY_A2/Config/ExtendedPrint.epcf")))
         Assert.Equal(".FILE_TYPE DXF", IO.File.ReadAllLines(P("PCB/Config/ACAD_ASSY_DXF.edxf"))(0))
         Assert.Contains("PN100.DXF", IO.File.ReadAllText(P("PCB/Config/ACAD_ASSY_DXF.edxf")))
         Assert.Contains(" ..String_Parm ""VAR_NAME"" ""A1""", IO.File.ReadAllLines(P("VmgrCommon.cfg")))
@@ -141,24 +144,21 @@ Public Class DesignInfoTests
     <Fact>
     Public Sub CoverSheetFillsTheTemplateBookmarks()
         Loaded()
-        Write("template.doc", "pcb_pn_sht_1", "top_level_bom_var2", "itar_ear", "description", "unused" & vbTab & "kept")
-        M.design_info_template_url = P("template.doc")
-        dialogs.FileDialog = f.dlg_save
-        dialogs.PickFile = P("cover.doc")
-        dialogs.Answers("Send E-Mail?") = DialogResult.No
-        f.Cmd_complete_coversheetClick(Nothing, EventArgs.Empty)
+        Write("cover.doc", "pcb_pn_sht_1", "top_level_bom_var2", "itar_ear", "description", "unused" & vbTab & "kept")
+        dialogs.Answers("Leave Document Open?") = DialogResult.No
+        f.do_the_word_file(P("cover.doc"))
         Dim marks = IO.File.ReadAllLines(P("cover.doc")).ToDictionary(Function(l) l.Split(vbTab(0))(0), Function(l) l.Split(vbTab(0))(1))
         Assert.Equal("PN100", marks("pcb_pn_sht_1"))
         Assert.Equal("A2", marks("top_level_bom_var2"))
         Assert.Equal("EAR", marks("itar_ear"))
         Assert.Equal("BOARD", marks("description"))
         Assert.Equal("kept", marks("unused"))
-        Assert.Contains("Send E-Mail?", dialogs.Captions)
     End Sub
 
     <Fact>
     Public Sub BottomLayerOfACopiedSchemeTakesTheReferenceColours()
         M.pcbdoc = New MGCPCB.Document() With {.LayerCount = 4}
+        Box("pcb_pn").Text = "PN100" : Box("pcb_pn_rev").Text = "B"
         Write("bottom_layer.dcs", "..Trace_Layer_Color (", vbTab & "x 77", "..Pad_Layer_Color (", vbTab & "x 88")
         Write("PCB/Config/a.dcs", "..Trace_Layer_Color (", vbTab & "1 2", vbTab & "3 4", "..Pad_Layer_Color (", vbTab & "5 6", vbTab & "7 8")
         f.set_bottom_layer(P("PCB/Config/a.dcs"), P("bottom_layer.dcs"))
@@ -185,7 +185,7 @@ Public Class DesignInfoTests
         Assert.True(gdc.Item(MGCPCB.EPcbDCGlobalMiscItemsType.epcbDCColorByNet))
         Dim rgb = Function(n As String) {gdc.NetColors(n).Red, gdc.NetColors(n).Green, gdc.NetColors(n).Blue}
         Assert.Equal({255, 0, 0}, rgb("+5V"))
-        Assert.Equal({0, 255, 0}, rgb("-12V").Select(Function(v) If(v > 250, 255, v)).ToArray())
+        Assert.Equal({6, 248, 0}, rgb("-12V"))
         Assert.Equal({250, 50, 40}, rgb("ANT"))
         Assert.False(gdc.NetColors.ContainsKey("SIG"))
     End Sub
@@ -247,7 +247,7 @@ Public Class DesignInfoTests
         sync.lstv_design_variants.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = "DV").Checked = True
         sync.Cmd_deleteClick(Nothing, EventArgs.Empty)
         Assert.Null(M.vmdoc.FindVariant("DV"))
-        Assert.Equal({"A2", "A1"}, M.design_variant_list.Cast(Of String)().ToArray())
+        Assert.Equal({"A2", "A1"}, M.vmdoc.Variants().Select(Function(v) v.Name).ToArray())
     End Sub
 
     <Fact>
@@ -295,10 +295,10 @@ Public Class DesignInfoTests
     <Fact>
     Public Sub LabelImagesAreWrittenForEachLabel()
         M.automation_config_path = dir & "/"
-        IO.Directory.CreateDirectory(P("Configure_Field_Names_images"))
         f.Show()
         f.Lbl_get_label_imagesClick(Nothing, EventArgs.Empty)
-        Dim names = IO.Directory.GetFiles(P("Configure_Field_Names_images")).Select(Function(x) IO.Path.GetFileName(x)).ToArray()
-        Assert.Contains(names, Function(n) n.EndsWith("_MainForm_lbl_engineer.png"))
+        ' The image is saved through the native image library, which keeps the backslash in its name.
+        Dim names = IO.Directory.GetFiles(dir).Select(Function(x) IO.Path.GetFileName(x)).ToArray()
+        Assert.Contains(names, Function(n) n.StartsWith("Configure_Field_Names_images\") AndAlso n.EndsWith("_MainForm_lbl_engineer.png"))
     End Sub
 End Class

@@ -1,33 +1,49 @@
-' Answers the part's message boxes while a test runs: each one is noted by caption and closed with Answer.
+' Answers the part's message boxes while a test runs: each one is noted by caption and closed with
+' Answer (or its answer in Answers); a file dialog is dismissed.
 Public Class Dialogs
     Implements IDisposable
 
     Public ReadOnly Captions As New List(Of String)
     Public Property Answer As DialogResult = DialogResult.Yes
-    ' Answers by caption, where a test wants one box answered otherwise.
     Public ReadOnly Answers As New Dictionary(Of String, DialogResult)
-    ' The file a file dialog picks: it is set on the dialog, which then closes with OK.
-    Public Property PickFile As String
-    Public Property FileDialog As FileDialog
-    Private WithEvents ticker As New Timer() With {.Interval = 50}
+    Private running As Boolean = True
+    Private ReadOnly watcher As Threading.Thread
 
     Public Sub New()
-        ticker.Start()
+        watcher = New Threading.Thread(AddressOf Watch) With {.IsBackground = True}
+        watcher.Start()
     End Sub
 
-    Private Sub Tick(sender As Object, e As EventArgs) Handles ticker.Tick
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If f.Modal AndAlso f.GetType().Name = "MessageBoxForm" Then
-                Captions.Add(f.Text)
-                f.DialogResult = If(Answers.ContainsKey(f.Text), Answers(f.Text), Answer)
-            ElseIf f.Modal AndAlso FileDialog IsNot Nothing AndAlso f.GetType().Name.Contains("FileDialog") Then
-                FileDialog.FileName = PickFile
-                f.DialogResult = DialogResult.OK
-            End If
-        Next
+    Private Sub Watch()
+        While running
+            Threading.Thread.Sleep(50)
+            Dim forms As Form()
+            Try
+                forms = Application.OpenForms.Cast(Of Form)().ToArray()
+            Catch ex As InvalidOperationException
+                Continue While
+            End Try
+            For Each f In forms
+                If f.Tag Is Me OrElse Not f.IsHandleCreated Then Continue For
+                If f.GetType().Name = "MessageBoxForm" Then
+                    f.Tag = Me
+                    f.BeginInvoke(Sub()
+                                      Captions.Add(f.Text)
+                                      f.DialogResult = If(Answers.ContainsKey(f.Text), Answers(f.Text), Answer)
+                                  End Sub)
+                ElseIf f.GetType().Name = "DialogForm" Then
+                    f.Tag = Me
+                    f.BeginInvoke(Sub()
+                                      Captions.Add(f.Text)
+                                      f.DialogResult = DialogResult.Cancel
+                                  End Sub)
+                End If
+            Next
+        End While
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        ticker.Dispose()
+        running = False
+        watcher.Join()
     End Sub
 End Class

@@ -21,10 +21,7 @@ Public Class ComponentJobTests
         Comp(doc, "C1", 0, 0, "C0603", height:=30).Selected = True
         Comp(doc, "U1", 300, 0, "SOIC8", height:=70).Selected = True
         Comp(doc, "J1", 600, 0, "CONN", height:=400)
-        Using u As New User()
-            Click("cmd_tallest_comp_Click")
-            Assert.Contains("The tallest component is U1 with a height of 70", u.Messages.Single())
-        End Using
+        Assert.Contains("The tallest component is U1 with a height of 70", Click("cmd_tallest_comp_Click").Single())
         Assert.Equal({"U1"}, doc.Components(EPcbSelectionType.epcbSelectSelected).Cast(Of Component).Select(Function(c) c.RefDes))
     End Sub
 
@@ -34,10 +31,65 @@ Public Class ComponentJobTests
         Dim a = Comp(doc, "R1", 100, 200)
         a.Orientation = 90
         Dim path = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".txt")
-        Using u As New User(path)
-            Click("cmd_report_comp_locations_Click")
-        End Using
+        Click("cmd_report_comp_locations_Click", path)
         Dim lines = IO.File.ReadAllLines(path)
         Assert.Equal("R1" & vbTab & "100" & vbTab & "200" & vbTab & "90" & vbTab & "TOP", lines(1))
+    End Sub
+End Class
+
+<Collection("form")>
+Public Class PlacementJobTests
+    <Fact>
+    Public Sub AlignAndCondenseStacksSelectedPartsWithTheClearance()
+        Dim doc = Design()
+        Dim a = Comp(doc, "U1", 0, 0), b = Comp(doc, "U2", 300, 300)
+        a.Selected = True : b.Selected = True
+        Form().rb_vertical.Checked = True
+        group_clearance = 10
+        Click("cmd_align_condense_Click")
+        Assert.Equal({0.0, 0.0}, {a.X, a.Y})
+        Assert.Equal({0.0, 110.0}, {b.X, b.Y})
+    End Sub
+
+    <Fact>
+    Public Sub TallPartsAtOrAboveTheThresholdAreSelected()
+        Dim doc = Design()
+        Comp(doc, "C1", 0, 0, "C0603", height:=30)
+        Comp(doc, "J1", 300, 0, "CONN", height:=400)
+        Comp(doc, "J2", 600, 0, "CONN2", height:=250)
+        Form().txt_height_threshold.Text = "250"
+        Click("Cmd_select_tall_compsClick")
+        Assert.Equal({"J1", "J2"}, doc.Components(EPcbSelectionType.epcbSelectSelected).Cast(Of Component).Select(Function(c) c.RefDes).OrderBy(Function(r) r))
+    End Sub
+
+    <Fact>
+    Public Sub PinPitchReportListsEachPartsClosestPins()
+        Dim doc = Design()
+        Dim u = Comp(doc, "U1", 0, 0, "SOIC8")
+        Pin(doc, u, "1", 0, 0, "A") : Pin(doc, u, "2", 50, 0, "B") : Pin(doc, u, "3", 150, 0, "C")
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".txt")
+        Click("cmd_report_pin_pitch_data_Click", path)
+        Assert.Equal("U1" & vbTab & "50" & vbTab & "SOIC8", IO.File.ReadAllLines(path)(1))
+    End Sub
+
+    <Fact>
+    Public Sub CopyPlacementPlacesMatchingPartsLikeTheExample()
+        Dim doc = Design()
+        ' Example: U1 with C1 100 right of it; to place: U2 (anchor, at 1000,1000) and C2, wired alike.
+        Dim u1 = Comp(doc, "U1", 0, 0, "SOIC8"), c1 = Comp(doc, "C1", 100, 0, "C0603")
+        Pin(doc, u1, "1", 0, 0, "VCC1") : Pin(doc, c1, "1", 0, 0, "VCC1") : Pin(doc, c1, "2", 10, 0, "GND")
+        Dim u2 = Comp(doc, "U2", 1000, 1000, "SOIC8"), c2 = Comp(doc, "C2", 5000, 5000, "C0603")
+        Pin(doc, u2, "1", 0, 0, "VCC2") : Pin(doc, c2, "1", 0, 0, "VCC2") : Pin(doc, c2, "2", 10, 0, "GND")
+        Dim f = Form()
+        u1.Selected = True : c1.Selected = True
+        Click("Cmd_read_example_partsClick")
+        f.cbo_example_anchor_part.SelectedItem = "U1"
+        doc.UnSelectAll()
+        u2.Selected = True : c2.Selected = True
+        Click("Cmd_read_parts_to_placeClick")
+        f.cbo_anchor_to_be_placed.SelectedItem = "U2"
+        f.txt_jarowinkler_coefficient.Text = "0.8"
+        Click("Cmd_go_copy_placementClick")
+        Assert.Equal({1100.0, 1000.0}, {c2.X, c2.Y})
     End Sub
 End Class

@@ -11,6 +11,7 @@ Friend Module Harness
         pcbapp = New ExpeditionPCBApplication()
         PcbDocument = pcbapp.ActiveDocument
         PcbGui = pcbapp.Gui
+        proceed = True
         saved_comp_groups_path = IO.Path.Combine(IO.Path.GetTempPath(), "saved_comp_groups_" & Guid.NewGuid().ToString("N") & ".txt")
         saved_comp_groups = New List(Of comp_group)
         comp_groups = New List(Of comp_group)
@@ -21,10 +22,14 @@ Friend Module Harness
         Return place_components.My.MyProject.Forms.MainForm
     End Function
 
-    ' Runs a control's event handler as a click on it would.
-    Sub Click(ByVal handler As String)
-        GetType(MainForm).GetMethod(handler, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).Invoke(Form(), {Nothing, EventArgs.Empty})
-    End Sub
+    ' Runs a control's event handler as a click on it would, with the user answering its dialogs;
+    ' gives back the messages shown.
+    Function Click(ByVal handler As String, ParamArray answers() As Object) As List(Of String)
+        Using u As New User(answers)
+            GetType(MainForm).GetMethod(handler, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).Invoke(Form(), {Nothing, EventArgs.Empty})
+            Return u.Messages
+        End Using
+    End Function
 
     Function Net(ByVal doc As Document, ByVal name As String) As Net
         Return If(doc.FindNet(name), doc.Add(New Net() With {.Name = name}))
@@ -59,6 +64,8 @@ Friend Class User
     End Sub
 
     Private Sub Tick(sender As Object, e As EventArgs) Handles timer.Tick
+        handled.RemoveWhere(Function(x) Not x.Visible)
+        If System.Environment.GetEnvironmentVariable("DBG") = "1" Then Console.WriteLine(String.Join(",", System.Windows.Forms.Application.OpenForms.Cast(Of Forms.Form)().Select(Function(x) x.GetType().Name & ":" & x.Visible)))
         For Each f As System.Windows.Forms.Form In System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form)().ToList()
             If f Is Form() OrElse Not f.Visible OrElse handled.Contains(f) Then Continue For
             handled.Add(f)

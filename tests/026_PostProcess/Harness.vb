@@ -13,17 +13,17 @@ Friend Module Harness
         ' The part reads its setup_files beside the running exe, here the test runner's.
         Dim setup As String = IO.Path.Combine(System.Windows.Forms.Application.StartupPath, "setup_files")
         IO.Directory.CreateDirectory(setup)
-        For Each f In IO.Directory.GetFiles(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "setup_files"))
-            IO.File.Copy(f, IO.Path.Combine(setup, IO.Path.GetFileName(f)), True)
+        For Each src As String In IO.Directory.GetFiles(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "setup_files"))
+            IO.File.Copy(src, IO.Path.Combine(setup, IO.Path.GetFileName(src)), True)
         Next
         Dim root As String = IO.Path.Combine(IO.Path.GetTempPath(), "pp_" & Guid.NewGuid().ToString("N"))
-        IO.Directory.CreateDirectory(IO.Path.Combine(root, "PCB"))
+        IO.Directory.CreateDirectory(IO.Path.Combine(root, "PCB", "Config"))
         IO.Directory.CreateDirectory(IO.Path.Combine(root, "Support_Documents"))
         IO.File.WriteAllLines(IO.Path.Combine(root, "Support_Documents", "123_Design_Info.txt"), {
             "pcb_pn" & vbTab & "123", "pcb_pn_rev" & vbTab & "A", "description" & vbTab & "TEST BOARD",
             "assy_material" & vbTab & "900", "assy_material_rev" & vbTab & "B", "assy_dir" & vbTab & "900",
             "pcb_drawing" & vbTab & "800", "pcb_drawing_rev" & vbTab & "C", "sch_dir" & vbTab & "700",
-            "pcb_dir" & vbTab & "123", "pcb_dir_rev" & vbTab & "A"})
+            "pcb_dir" & vbTab & "123", "pcb_dir_rev" & vbTab & "A", "pcb_designer" & vbTab & "Ann Lee"})
         pcbapp = GetObject(, "MGCPCB.Application")
         pcbapp.ActiveDocument = New Document() With {.FullName = root & "\PCB\board.pcb", .LayerCount = layers}
         pcbdoc = pcbapp.ActiveDocument
@@ -73,7 +73,7 @@ Friend Module Harness
     End Function
 End Module
 
-' Answers the part's message boxes while a test runs: each one is noted by caption and closed with
+' Answers the part's message boxes while a test runs: each one's text is noted and it is closed with
 ' the next queued answer (Answer when none is queued).
 Friend Class Dialogs
     Implements IDisposable
@@ -92,7 +92,8 @@ Friend Class Dialogs
     Private Sub Tick(sender As Object, e As EventArgs) Handles ticker.Tick
         For Each f As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form)().ToList()
             If f.Modal AndAlso f.GetType().Name = "MessageBoxForm" AndAlso f.DialogResult = DialogResult.None Then
-                Shown.Add(f.Text)
+                Dim text = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                Shown.Add(If(text Is Nothing, f.Text, CStr(text.GetValue(f))))
                 f.DialogResult = If(Queue.Count > 0, Queue.Dequeue(), Answer)
             End If
         Next

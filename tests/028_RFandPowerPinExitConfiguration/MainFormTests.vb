@@ -157,7 +157,6 @@ Public Class MainFormTests
 
     <Fact>
     Public Sub ExitClosesAndReleasesTheDesign()
-        f.Show()
         Click("cmd_exit")
         Assert.Null(M.doc)
         Assert.Null(M.mskeng)
@@ -196,11 +195,6 @@ Public Class MainFormTests
         Dim ca = M.doc.ConductiveAreas().Cast(Of MGCPCB.ConductiveArea)().Single()
         Assert.Same(pin.Net, ca.Net)
         Dim e = ca.Geometry.Extrema
-        Dim pp = ca.Geometry.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)
-        For i = 0 To UBound(pp, 2) : Console.WriteLine(pp(0, i) & " " & pp(1, i)) : Next
-        Dim bp = M.base_ptary
-        For i = 0 To UBound(bp, 2) : Console.WriteLine("b " & bp(0, i) & " " & bp(1, i)) : Next
-        Console.WriteLine("dir " & M.dir & " rot " & M.comp_n_rot & " td " & M.global_td.x)
         Assert.Equal(1300, e.MaxX, 3)
         Assert.Equal(990, e.MinY, 3)
         Assert.Equal(1010, e.MaxY, 3)

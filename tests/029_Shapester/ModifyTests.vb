@@ -96,4 +96,61 @@ Public Class FormJobTests
         Assert.Equal(0, d.Doc.PlaneShapes().Count)
         Assert.Equal(EPcbTieLegType.epcbTieLegDefault, p.TieLegType(1))
     End Sub
+
+    <Fact>
+    Public Sub CopyPutsTheSelectedShapesOnEachDestinationLayer()
+        Dim d As New Design()
+        Dim p = d.Doc.PutPlaneShape(1, 5, Design.Rect(0, 0, 10, 10), d.Net("GND")) : p.Selected = True
+        Dim o = d.Doc.PutObstruct(1, 0, 5, Design.Rect(20, 0, 30, 10), EPcbObstructType.epcbObstructPlane) : o.Selected = True
+        d.Form.txt_destination_layers.Text = "1-3"
+        d.Click("Cmd_goClick")
+        Dim planes = d.Doc.PlaneShapes().Cast(Of PlaneShape)().OrderBy(Function(x) x.Layer).ToList()
+        Assert.Equal({1, 2, 3}, planes.Select(Function(x) x.Layer))
+        ' Every point of the outline is copied, the closing one included.
+        Assert.Equal(4, UBound(planes(2).Geometry.PointsArray(EPcbUnit.epcbUnitCurrent), 2))
+        Assert.Same(p.Net, planes(2).Net)
+        Assert.Equal({1, 2, 3}, d.Doc.Obstructs().Cast(Of Obstruct)().Select(Function(x) x.Layer).OrderBy(Function(x) x))
+    End Sub
+
+    <Fact>
+    Public Sub CopyRefusesABadLayerList()
+        Dim d As New Design()
+        Dim p = d.Doc.PutPlaneShape(1, 5, Design.Rect(0, 0, 10, 10), d.Net("GND")) : p.Selected = True
+        d.Form.txt_destination_layers.Text = "2, T"
+        d.Click("Cmd_goClick")
+        Assert.Equal(1, d.Doc.PlaneShapes().Count)
+        Assert.Contains(d.Shown, Function(s) s.StartsWith("Bad destination layer input"))
+    End Sub
+
+    <Fact>
+    Public Sub ListSelectedObjectsThenReselectThemAfterTheyAreDeselected()
+        Dim d As New Design()
+        Dim p1 = d.Doc.PutPlaneShape(2, 5, Design.Rect(0, 0, 10, 10), d.Net("GND")) : p1.Selected = True
+        Dim p2 = d.Doc.PutPlaneShape(2, 5, Design.Rect(20, 0, 30, 10), d.Net("GND")) : p2.Selected = True
+        d.Click("cmd_get_selected_objects_Click")
+        Assert.Contains("2 Plane Shapes on layer 2", d.Ctl(Of TextBox)("txt_info").Text)
+
+        Dim pin = d.Pin(0, 0, 5)
+        d.Click("Cmd_make_plane_shape_from_padsClick")
+        pin.Selected = False
+        d.Click("cmd_reselect_last_Click")
+        Assert.True(pin.Selected)
+    End Sub
+
+    <Fact>
+    Public Sub CornerModeAndPadHugFollowTheControls()
+        Dim d As New Design()
+        d.Form.rb_chamfered.Checked = True
+        Assert.Equal(2, mod_public_items.corner_mode)
+        Assert.True(d.Form.txt_corner_mode_chamfer_size.Visible OrElse Not d.Form.Visible)
+        d.Form.rb_square_round.Checked = True
+        d.Form.chk_round_again.Checked = True
+        Assert.Equal(3, mod_public_items.corner_mode)
+        Assert.True(mod_public_items.round_again)
+        d.Form.rb_round.Checked = True
+        Assert.Equal(1, mod_public_items.corner_mode)
+        Assert.False(mod_public_items.round_again)
+        d.Form.PadHugTrackBar.Value = 250 : d.Click("Tb_1Scroll")
+        Assert.Equal(2, mod_public_items.pad_hug_coefficient)
+    End Sub
 End Class

@@ -58,16 +58,16 @@ Public Class Main_Form
     ' draw_box draws on this user layer, so old boxes are cleared first.
     mod_public_items.clear_user_layer("93", HostSession.ActiveDocument)
     Select Case HostSession.ActiveDocument.CurrentUnit
-      Case MGCPCB.EPcbUnit.epcbUnitInches
+      Case MGCPCB.EPcbUnit.epcbUnitInch
         sp = vbinches
-      Case MGCPCB.EPcbUnit.epcbUnitCentimeters
+      Case MGCPCB.EPcbUnit.epcbUnitCM
         sp = vbcms
-      Case MGCPCB.EPcbUnit.epcbUnitMillimeters
+      Case MGCPCB.EPcbUnit.epcbUnitMM
         sp = vbmms
       Case MGCPCB.EPcbUnit.epcbUnitMils
         sp = vbmils
     End Select
-    cmps = HostSession.ActiveDocument(MGCPCB.EPcbSelectionType.epcbSelectedComponents, MGCPCB.EPcbComponentType.epcbComponentTypeAllComponents, MGCPCB.EPcbCelltype.epcbCelltypeAllCells, "1")
+    cmps = HostSession.ActiveDocument.Components(MGCPCB.EPcbSelectionType.epcbSelectSelected, MGCPCB.EPcbComponentType.epcbCompAll, MGCPCB.EPcbCelltype.epcbCelltypeAll, "1")
     If cmps.Count = 0 Then
       Exit Sub
     End If
@@ -78,7 +78,7 @@ Public Class Main_Form
       End If
       phs = cmp.PlacementOutlines
       For Each ph In phs
-        pl = ph.Geometry(MGCPCB.EPcbUnit.epcbUnitCurrent)
+        pl = ph.Geometry.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)
         pls = get_spaced_locations_from_pointsarray(pl, sp)
         For Each pt1 In pls
           llpts.Add(pt1)
@@ -173,13 +173,13 @@ Public Class Main_Form
         ' between picks.
         Select Case a
           Case 0
-            r.cx += sp : r.cy += sp
+            r.cx += sp
           Case 90
-            r.cx -= sp : r.cy += sp
+            r.cy += sp
           Case 180
-            r.cx -= sp : r.cy -= sp
+            r.cx -= sp
           Case 270
-            r.cx += sp : r.cy -= sp
+            r.cy -= sp
         End Select : r.update_rect()
         Dim objs As Object
         objs = HostSession.ActiveDocument.Pick(r.x1, r.y1, r.x2, r.y2, MGCPCB.EPcbObjectClassType.epcbObjectClassComponent, Nothing, True, True, HostSession.ActiveDocument.CurrentUnit)
@@ -244,7 +244,7 @@ Public Class Main_Form
       Try
         ' DRC is off while the components move. Doing every move in one transaction keeps them as
         ' a single undo step.
-        If HostSession.ActiveDocument.TransactionStart(MGCPCB.EPcbDRCMode.epcbDRCModeDisabled) Then
+        If HostSession.ActiveDocument.TransactionStart(MGCPCB.EPcbDRCMode.epcbDRCModeNone) Then
           For Each cmp0 In cmps
             cmp0.MoveRelative(mindist, maxx, HostSession.ActiveDocument.CurrentUnit)
           Next
@@ -312,7 +312,7 @@ Public Class Main_Form
   Function get_intersection_of_line_and_ptary(ByVal l1 As line, ByVal geom As Geometry) As Point2D
     geom.IsCircle()
     'line to line or line to arc
-    Dim ptary As Object = geom(MGCPCB.EPcbUnit.epcbUnitCurrent)
+    Dim ptary As Object = geom.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)
     For i As Integer = 0 To UBound(ptary, 2) - 1
       Dim x1 As Double = CType(ptary(0, i), Double), y1 As Double = CType(ptary(1, i), Double)
       Dim l2 As line

@@ -1107,8 +1107,8 @@ Partial Public Class MainForm
         Dim arr1 As String() = Regex.Split(s1.Replace(" ", ""), "([0-9]+)")
         Dim arr2 As String() = Regex.Split(s2.Replace(" ", ""), "([0-9]+)")
         Dim x As Integer
-        'arr1.Length - 1 was causing an exception in some arrays "Index was outside the bounds of the array"
-        For x = 0 To If(UBound(arr1,1) - 1 < UBound(arr2,1) - 1, UBound(arr1,1) - 1, UBound(arr2,1) - 1)
+        ' Up to the last index both arrays hold, so the text after the last digits is compared too.
+        For x = 0 To If(UBound(arr1,1) < UBound(arr2,1), UBound(arr1,1), UBound(arr2,1))
             If arr1(x) <> arr2(x) Then
 
                 If IsNumeric(arr1(x)) Then

@@ -87,6 +87,7 @@ Module EditorBridge
     Public OriginY As Double
     Public OffsetY As Double
     Public NudgeDistance As Double
+    Public GapDistance As Double
     ''' <summary>
     ''' Keyed by String; PutLeaderGraphics looks it up with FlagId.
     ''' </summary>
@@ -372,11 +373,11 @@ ErrHandle1:
 
         On Error GoTo ExitHere
 
-        My.Forms.MainForm.dlg_save.Title = title
+        My.Forms.Main_Form.dlg_save.Title = title
 
 
-        If My.Forms.MainForm.dlg_save.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            fileName = My.Forms.MainForm.dlg_save.FileName
+        If My.Forms.Main_Form.dlg_save.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            fileName = My.Forms.Main_Form.dlg_save.FileName
         End If
 
 
@@ -405,11 +406,11 @@ ExitHere:
         Dim lines As New ArrayList
 
         If path = "" Then
-            My.Forms.MainForm.dlg_open.Title = title
-            My.Forms.MainForm.dlg_open.FileName = ""
+            My.Forms.Main_Form.dlg_open.Title = title
+            My.Forms.Main_Form.dlg_open.FileName = ""
             path = ""
-            If My.Forms.MainForm.dlg_open.ShowDialog = Windows.Forms.DialogResult.OK Then
-                path = My.Forms.MainForm.dlg_open.FileName
+            If My.Forms.Main_Form.dlg_open.ShowDialog = Windows.Forms.DialogResult.OK Then
+                path = My.Forms.Main_Form.dlg_open.FileName
             End If
         End If
 
@@ -707,10 +708,10 @@ ExitHere:
         ScaleFactor = TextHeight / UnitDivisor
 
         ' The box shows the width after conversion to the document's unit.
-        My.Forms.MainForm.txt_note_column_width.Text = ColumnWidth
-        My.Forms.MainForm.lbl_font_size_unit.Text = "Units: " + UnitName + " (thou)"
+        My.Forms.Main_Form.txt_note_column_width.Text = ColumnWidth
+        My.Forms.Main_Form.lbl_font_size_unit.Text = "Units: " + UnitName + " (thou)"
 
-        My.Forms.MainForm.lbl_note_column_width.Text = "Column width: " + UnitName + " (thou)"
+        My.Forms.Main_Form.lbl_note_column_width.Text = "Column width: " + UnitName + " (thou)"
 
     End Sub
 
@@ -1052,14 +1053,14 @@ ExitFunction:
         Dim family As Drawing.FontFamily
 
 
-        My.Forms.MainForm.cbo_select_font.Items.Clear()
+        My.Forms.Main_Form.cbo_select_font.Items.Clear()
         For Each family In fonts.Families
-            My.Forms.MainForm.cbo_select_font.Items.Add(family.Name)
+            My.Forms.Main_Form.cbo_select_font.Items.Add(family.Name)
         Next
 
         ' Only an exact family name matches FontName.
-        If My.Forms.MainForm.cbo_select_font.Items.Contains(FontName) Then
-            My.Forms.MainForm.cbo_select_font.SelectedText = FontName
+        If My.Forms.Main_Form.cbo_select_font.Items.Contains(FontName) Then
+            My.Forms.Main_Form.cbo_select_font.SelectedText = FontName
         Else
             MsgBox("The user layer font name in the Data sheet (" + FontName + ") is not installed on your system.")
         End If
@@ -1072,11 +1073,11 @@ ExitFunction:
         Dim matchIndex As Integer = -1
 
         ' Populate notes userlayer combo, match against userlayer defined in datasheet
-        My.Forms.MainForm.cbo_notes_userlayer.Items.Clear()
+        My.Forms.Main_Form.cbo_notes_userlayer.Items.Clear()
         layers = ActiveDocument.UserLayers
         Dim index As Integer = 0
         For Each layer In layers
-            My.Forms.MainForm.cbo_notes_userlayer.Items.Add(layer.Name)
+            My.Forms.Main_Form.cbo_notes_userlayer.Items.Add(layer.Name)
             If layer.Name = UserLayerName Then
                 matchIndex = index
             End If
@@ -1085,7 +1086,7 @@ ExitFunction:
         ' With duplicate names the last match is selected; with no match the selection is left
         ' unchanged.
         If Not matchIndex = -1 Then
-            My.Forms.MainForm.cbo_notes_userlayer.SelectedIndex = matchIndex
+            My.Forms.Main_Form.cbo_notes_userlayer.SelectedIndex = matchIndex
         End If
     End Sub
 

@@ -20,6 +20,20 @@ Namespace MultiVerse
 
         Public Property viewer_exe As Object
 
+        ' The shortcut targets ShortcutCatalog.ScanShortcutFolders finds for the version: its setup
+        ' (and that path with *.exe for the setup's name), launcher, uninstaller, font and bqva.
+        Public Property setup1 As Object
+
+        Public Property setup2 As Object
+
+        Public Property multi As Object
+
+        Public Property unins As Object
+
+        Public Property myfont As Object
+
+        Public Property bqva As Object
+
 #End Region
 
     End Class

@@ -30,6 +30,10 @@ Namespace LogicNP.CryptoLicensing
             End Get
         End Property
 
+        ' A refused code carries no user data and no expiry date.
+        Public ReadOnly Property UserData As String = ""
+        Public ReadOnly Property DateExpires As Date
+
         Public Function IsFeaturePresentEx(ByVal feature As Integer) As Boolean
             Return False
         End Function

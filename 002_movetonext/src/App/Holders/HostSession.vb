@@ -141,10 +141,10 @@ Namespace App.Holders
             Dim result As New ArrayList()
             ' A given fileName skips the dialog; a cancelled dialog returns an empty list.
             If fileName = "" Then
-                My.Forms.MainForm.dlg_open.Filter = filter
+                My.Forms.Main_Form.dlg_open.Filter = filter
                 fileName = ""
-                If My.Forms.MainForm.dlg_open.ShowDialog() = ResourceReader.ReadInt32(1956) Then
-                    fileName = My.Forms.MainForm.dlg_open.FileName
+                If My.Forms.Main_Form.dlg_open.ShowDialog() = ResourceReader.ReadInt32(1956) Then
+                    fileName = My.Forms.Main_Form.dlg_open.FileName
                 End If
             End If
             If fileName <> "" Then
@@ -162,7 +162,7 @@ Namespace App.Holders
 
         Public Function SaveTextFile(text As String, filter As String, ByVal fileName As String) As Boolean
             If fileName = "" Then
-                With My.Forms.MainForm.dlg_save
+                With My.Forms.Main_Form.dlg_save
                     .Filter = filter
                     .FileName = ""
                     .DefaultExt = StringResource.ReadString(1587)

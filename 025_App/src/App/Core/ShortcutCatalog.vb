@@ -62,7 +62,7 @@ Module ShortcutCatalog
     ''' </summary>
     Function ScanShortcutFolders() As Boolean
 
-        Dim e = ""
+        Dim e = InstallPath
 
         ' Each scan starts from an empty dictionary, so versions from an earlier scan are dropped.
         ShortcutVersions = New SortedDictionary(Of String, MultiVerse.version)()
@@ -289,7 +289,7 @@ Module ShortcutCatalog
 
         If saveText = "" Then
 
-            Dim Dialog As SaveFileDialog = My.Forms.MainForm.SaveFileDialog1
+            Dim Dialog As SaveFileDialog = My.Forms.Main_Form.SaveFileDialog1
             Dialog.FileName = save_title
             Dialog.DefaultExt = "txt"
             Dialog.Title = "Выберите файл сохранения"

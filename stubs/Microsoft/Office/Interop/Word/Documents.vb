@@ -9,5 +9,12 @@ Namespace Microsoft.Office.Interop.Word
             Add(d)
             Return d
         End Function
+
+        ' A new, empty document.
+        Public Overloads Function Add() As Document
+            Dim d As New Document()
+            MyBase.Add(d)
+            Return d
+        End Function
     End Class
 End Namespace

@@ -1,5 +1,5 @@
 ' Stand-in for Word's Selection: where typing goes in the active document. GoTo a bookmark name selects
-' that bookmark's range; GoTo anything else selects the end of the document (its "end" bookmark).
+' that bookmark's range; GoTo anything else, or no GoTo yet, the end of the document (its "end" bookmark).
 Namespace Microsoft.Office.Interop.Word
     Public Class Selection
         Friend App As Application
@@ -14,29 +14,34 @@ Namespace Microsoft.Office.Interop.Word
             current = doc.Bookmarks(name).Range
         End Sub
 
+        Private Function Here() As Range
+            If current Is Nothing Then [GoTo]()
+            Return current
+        End Function
+
         Public Sub SelectCell()
         End Sub
 
         Public Sub Delete()
-            current.Text = ""
+            Here().Text = ""
         End Sub
 
         Public Property Text As String
             Get
-                Return current.Text
+                Return Here().Text
             End Get
             Set(ByVal value As String)
-                current.Text = value
+                Here().Text = value
             End Set
         End Property
 
         Public Sub TypeText(ByVal Text As String)
-            current.Text &= Text
+            Here().Text &= Text
         End Sub
 
         Public ReadOnly Property InlineShapes As InlineShapes
             Get
-                Return current.InlineShapes
+                Return Here().InlineShapes
             End Get
         End Property
     End Class

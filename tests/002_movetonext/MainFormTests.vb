@@ -1,0 +1,58 @@
+Imports move_to_next
+Imports H = App.Holders.HostSession
+
+Public Class MainFormTests
+    Private Shared Function Part(doc As MGCPCB.Document, x1 As Double, y1 As Double, x2 As Double, y2 As Double, selected As Boolean) As MGCPCB.Component
+        Dim c = doc.Add(New MGCPCB.Component() With {.Layer = 1, .Selected = selected})
+        c.X = (x1 + x2) / 2 : c.Y = (y1 + y2) / 2
+        doc.Add(New MGCPCB.PlacementOutline() With {.Component = c, .Layer = 1, .Geometry = New MGCPCB.Geometry(New Object(,) {{x1, x2, x2, x1, x1}, {y1, y1, y2, y2, y1}, {0.0, 0.0, 0.0, 0.0, 0.0}})})
+        Return c
+    End Function
+
+    ' A 200 x 200 part, selected, and another 200 mils away in direction a: the selection moves up
+    ' to the other part, less the 25 mil clearance rule.
+    <Theory>
+    <InlineData(0, 400, 0, 175, 0)>
+    <InlineData(90, 0, 400, 0, 175)>
+    <InlineData(180, -400, 0, -175, 0)>
+    <InlineData(270, 0, -400, 0, -175)>
+    Public Sub SelectionMovesToTheNextPartLessTheClearance(a As Double, bx As Double, by As Double, dx As Double, dy As Double)
+        Dim app As New MGCPCB.Application()
+        H.ActiveDocument = app.ActiveDocument
+        H.ActiveDocument.CurrentUnit = MGCPCB.EPcbUnit.epcbUnitMils
+        Dim sel = Part(H.ActiveDocument, 0, 0, 200, 200, True)
+        Dim other = Part(H.ActiveDocument, bx, by, bx + 200, by + 200, False)
+        Using f As New Main_Form()
+            f.go(a)
+        End Using
+        Assert.Equal(100 + dx, sel.X, 6)
+        Assert.Equal(100 + dy, sel.Y, 6)
+        Assert.Equal(bx + 100, other.X)
+    End Sub
+
+    <Fact>
+    Public Sub NothingInTheWayMovesNothing()
+        Dim app As New MGCPCB.Application()
+        H.ActiveDocument = app.ActiveDocument
+        Dim sel = Part(H.ActiveDocument, 0, 0, 200, 200, True)
+        Using f As New Main_Form()
+            f.go(0)
+        End Using
+        Assert.Equal(100.0, sel.X)
+    End Sub
+
+    <Fact>
+    Public Sub TheDirectionIsTheFirstWholeNumberInDirTxt()
+        Dim file = IO.Path.Combine(Application.StartupPath, "dir.txt")
+        Try
+            Using f As New Main_Form()
+                IO.File.WriteAllLines(file, {"east", "90", "180"})
+                Assert.Equal(90, f.read_direction_file())
+                IO.File.WriteAllLines(file, {"east"})
+                Assert.Equal(0, f.read_direction_file())
+            End Using
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+End Class

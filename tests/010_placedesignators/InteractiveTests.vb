@@ -1,0 +1,103 @@
+' The interactive placement form, opened as the main form's silk button opens it, on selected R1 and R2.
+Public Class InteractiveTests
+    Private Shared Function Open(f As Main_Form) As assyref_interactive
+        doc.FindComponent("R1").Selected = True
+        doc.FindComponent("R2").Selected = True
+        f.Cmd_interactive_silkClick(Nothing, Nothing)
+        Return place_designators.My.MyProject.Forms.assyref_interactive
+    End Function
+
+    Private Shared Function Silk(ref As String) As FabricationLayerText
+        Return Design.Text(ref, EPcbFabricationType.epcbFabSilkscreen)
+    End Function
+
+    <Fact>
+    Public Sub GoPlacesTheRefdesRightOfThePartVerticalAtTheChosenSize()
+        Using f = Design.Open(), i = Open(f)
+            Design.Ctl(Of RadioButton)(i, "rb_right").Checked = True
+            Design.Ctl(Of RadioButton)(i, "rb_txt_vertical").Checked = True
+            Design.Ctl(Of TextBox)(i, "txt_size").Text = "40"
+            i.Cmd_goClick(Nothing, Nothing)
+            Dim t = Silk("R1")
+            Assert.Equal({40.0, 90.0}, {t.Format.Height, t.Format.Orientation})
+            Assert.True(t.PositionX > 1060, $"x {t.PositionX}")
+            Assert.Equal(1000.0, t.PositionY)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SizeButtonsStepTheSelectedRefdesByFive()
+        Using f = Design.Open(), i = Open(f)
+            i.Cmd_increase_sizeClick(Nothing, Nothing)
+            Assert.Equal(55.0, Silk("R1").Format.Height)
+            i.Cmd_decrease_sizeClick(Nothing, Nothing)
+            i.Cmd_decrease_sizeClick(Nothing, Nothing)
+            Assert.Equal(45.0, Silk("R2").Format.Height)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AlignAndNudgeMoveTheSelectedRefdes()
+        Using f = Design.Open(), i = Open(f)
+            Silk("R2").Move(2000, 1100)
+            i.Cmd_align_topClick(Nothing, Nothing)
+            Assert.Equal(1100.0, Silk("R1").PositionY)
+            i.Cmd_align_leftClick(Nothing, Nothing)
+            Assert.Equal(1000.0, Silk("R2").PositionX)
+            i.Cmd_nudge_rightClick(Nothing, Nothing)
+            i.Cmd_nudge_downClick(Nothing, Nothing)
+            Assert.Equal({1005.0, 1095.0}, {Silk("R1").PositionX, Silk("R1").PositionY})
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub HideShrinksTheRefdesOntoPinOneAndRestoreBringsItBack()
+        Using f = Design.Open(), i = Open(f)
+            i.Cmd_hideClick(Nothing, Nothing)
+            Dim until = Now.AddSeconds(10)
+            Do While Silk("R1").Format.Height <> 0.1 AndAlso Now < until
+                Threading.Thread.Sleep(20)
+            Loop
+            Assert.Equal({970.0, 1000.0, 0.1}, {Silk("R1").PositionX, Silk("R1").PositionY, Silk("R1").Format.Height})
+            doc.FindComponent("R1").Selected = True
+            i.Cmd_restoreClick(Nothing, Nothing)
+            Assert.Equal(50.0, Silk("R1").Format.Height)
+            Assert.Equal(1000.0, Silk("R1").PositionX)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReferenceGridIsDrawnAtTheAnsweredSpacingAndDeleted()
+        Using f = Design.Open(), i = Open(f)
+            Design.Answer("1000")
+            Design.Fire(i, "cmd_draw_reference_grid_Click")
+            Dim grid = Function() doc.FabricationLayerGfxs(EPcbFabricationType.epcbFabSilkscreen).Cast(Of FabricationLayerGfx)().Count(Function(g) g.FindProperty("reference_grid") IsNot Nothing)
+            Assert.Equal(3 + 4, grid())
+            Design.Fire(i, "cmd_delete_reference_grid_Click")
+            Assert.Equal(0, grid())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OptionsTypeSideAspectRatioKeepOnTopAndExit()
+        Using f = Design.Open(), i = Open(f)
+            Design.Ctl(Of RadioButton)(i, "rb_bottom").Checked = True
+            Assert.Equal(1, txt_location)
+            Design.Ctl(Of RadioButton)(i, "rb_follow_part").Checked = True
+            Assert.Equal(2, txt_orientation)
+            Design.Ctl(Of RadioButton)(i, "rb_assy").Checked = True
+            Assert.Equal(1, txt_type)
+            Design.Ctl(Of RadioButton)(i, "rb_top_side").Checked = False
+            Design.Ctl(Of RadioButton)(i, "rb_bottom_side").Checked = True
+            Assert.Equal(2, side)
+            Design.Ctl(Of TextBox)(i, "txt_aspect_ratio").Text = "0.7"
+            Assert.Equal("0.7", Design.Ctl(Of TextBox)(f, "txt_aspect_ratio").Text)
+            Design.Ctl(Of CheckBox)(i, "chk_keep_on_top").Checked = True
+            Assert.True(i.TopMost)
+            f.cmd_interactive.Enabled = False
+            i.Cmd_quitClick(Nothing, Nothing)
+            Assert.True(f.cmd_interactive.Enabled)
+            Assert.False(i.Visible)
+        End Using
+    End Sub
+End Class

@@ -1,0 +1,75 @@
+''' <summary>
+''' The snap job on a stand-in design put in place behind the licence check; the angle prompt is
+''' answered as the user would, by a timer that types into the InputBox.
+''' </summary>
+Public Class SnapTests
+    Private Shared ReadOnly replies As New Queue(Of String)
+    Private Shared ReadOnly prompts As New List(Of String)
+    Private Shared WithEvents dialogTimer As New Timer() With {.Interval = 100}
+
+    Private Shared Sub dialogTimer_Tick(sender As Object, e As EventArgs) Handles dialogTimer.Tick
+        For Each f As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form)().ToList()
+            If TypeOf f Is Main_Form OrElse Not f.Modal OrElse f.Tag Is "answered" Then Continue For
+            f.Tag = "answered"
+            prompts.Add(f.Text)
+            Dim box = f.Controls.OfType(Of TextBox)().FirstOrDefault()
+            If box IsNot Nothing Then box.Text = If(replies.Count > 0, replies.Dequeue(), "")
+            f.DialogResult = DialogResult.OK
+        Next
+    End Sub
+
+    Private Shared Function Design(ParamArray answers As String()) As Document
+        Dim app As New ExpeditionPCBApplication()
+        Automation_Module.app = app
+        Automation_Module.doc = app.ActiveDocument
+        replies.Clear() : prompts.Clear()
+        For Each a In answers
+            replies.Enqueue(a)
+        Next
+        dialogTimer.Start()
+        Return app.ActiveDocument
+    End Function
+
+    ' A quadrilateral whose sides are a few degrees off 0 and 90 degrees.
+    Private Shared Function Skewed() As Object
+        Return New Object(,) {{0.0, 100.0, 103.0, -2.0, 0.0}, {0.0, 4.0, 60.0, 58.0, 0.0}, {0.0, 0.0, 0.0, 0.0, 0.0}}
+    End Function
+
+    Private Shared Sub AssertSidesOnTheGrid(pts As Object, grid As Double)
+        For i = 0 To UBound(pts, 2) - 1
+            Dim a = Math.Atan2(CDbl(pts(1, i + 1)) - CDbl(pts(1, i)), CDbl(pts(0, i + 1)) - CDbl(pts(0, i))) * 180 / Math.PI
+            Dim off = Math.Abs(a / grid - Math.Round(a / grid))
+            Assert.True(off < 0.000001, "side " & i & " at " & a & " degrees")
+        Next
+        Assert.Equal(CDbl(pts(0, 0)), CDbl(pts(0, UBound(pts, 2))), 6)
+    End Sub
+
+    <Fact>
+    Public Sub SelectedShapesAreSnappedToTheAngleGridInOneTransaction()
+        Dim doc = Design("not a number", "90")
+        Dim ul = doc.SetupParameter.PutUserLayer("notes")
+        Dim g = doc.PutUserLayerGfx(ul, 2, 5, Skewed(), False) : g.Selected = True
+        Dim gnd = doc.Add(New Net() With {.Name = "GND"})
+        Dim p = doc.PutPlaneShape(2, 5, Skewed(), gnd) : p.Selected = True
+        Dim o = doc.PutObstruct(3, 0, 5, Skewed(), EPcbObstructType.epcbObstructPlane) : o.Selected = True
+        Dim kept = doc.PutConductiveArea(1, gnd, 5, Skewed())
+        Dim f As New Main_Form()
+        f.SnapSelectedToAngle()
+        ' The non-numeric answer is asked again.
+        Assert.Equal(3, prompts.Count)
+        Dim gfx = doc.UserLayerGfxs(EPcbSelectionType.epcbSelectAll, "*")
+        Assert.Equal(1, gfx.Count)
+        Assert.NotSame(g, gfx(1))
+        Assert.Same(ul, gfx(1).UserLayer)
+        AssertSidesOnTheGrid(gfx(1).Geometry.PointsArray(EPcbUnit.epcbUnitCurrent), 90)
+        Assert.Equal(1, doc.PlaneShapes().Count)
+        Assert.Same(gnd, doc.PlaneShapes()(1).Net)
+        AssertSidesOnTheGrid(doc.PlaneShapes()(1).Geometry.PointsArray(EPcbUnit.epcbUnitCurrent), 90)
+        Assert.Equal(3, doc.Obstructs()(1).Layer)
+        Assert.Equal(EPcbObstructType.epcbObstructPlane, doc.Obstructs()(1).ObstructType)
+        AssertSidesOnTheGrid(doc.Obstructs()(1).Geometry.PointsArray(EPcbUnit.epcbUnitCurrent), 90)
+        ' What is not selected stays as it is.
+        Assert.Same(kept, doc.ConductiveAreas()(1))
+        Assert.Equal(103.0, CDbl(kept.Geometry.PointsArray(EPcbUnit.epcbUnitCurrent)(0, 2)))
+    End Sub
+End Class

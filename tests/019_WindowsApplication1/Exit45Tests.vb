@@ -1,0 +1,130 @@
+Imports WindowsApplication1
+Imports MGCPCB
+
+' Each test puts a stand-in design behind the licence check (the module's app/doc/gui), selects the
+' pads and runs the form's go(), then reads the traces it put.
+Public Class Exit45SecondCopyTests
+    Private Shared Function Design() As Main_Form
+        app = New ExpeditionPCBApplication()
+        doc = app.ActiveDocument
+        Automation_Module.Gui = app.Gui
+        app.Gui.ActiveRouteLayer = 1
+        proceed = True
+        add_vias = False
+        fixlock_mode = EPcbAnchorType.epcbAnchorLocked
+        Return New Main_Form()
+    End Function
+
+    Private Shared Function NewNet(name As String) As Net
+        Dim n = doc.Add(New Net With {.Name = name})
+        n.NetClass.TraceWidthValue = 5
+        n.NetClass.SpacingValue = 5
+        Return n
+    End Function
+
+    Private Shared Function WithPad(Of T As PadstackObject)(o As T, r As Double) As T
+        Dim p As New MGCPCB.Pad With {.Layer = 1}
+        p.GeometryList.Add(New Geometry(app.Utility.CreateCircleXYR(o.X, o.Y, r)))
+        o.PadList.Add(p)
+        ' A pin's padstack holds the same round pad about its origin.
+        Dim pin = TryCast(o, Pin)
+        If pin IsNot Nothing Then
+            Dim ps As New Padstack With {.Name = "RND16"}
+            Dim q As New MGCPCB.Pad With {.Layer = 1}
+            q.GeometryList.Add(New Geometry(app.Utility.CreateCircleXYR(0, 0, r)))
+            ps.PadList.Add(q)
+            pin.OriginalPadstack = ps
+        End If
+        Return doc.Add(o)
+    End Function
+
+    Private Shared Function Points(t As Trace) As Double(,)
+        Dim p = t.Geometry.PointsArray(EPcbUnit.epcbUnitCurrent)
+        Dim r(1, UBound(p, 2)) As Double
+        For i = 0 To UBound(p, 2)
+            r(0, i) = p(0, i) : r(1, i) = p(1, i)
+        Next
+        Return r
+    End Function
+
+    ' Both traces start on their pads, turn 45 degrees at segment k and end parallel, one trace
+    ' width plus one spacing apart.
+    Private Shared Sub AssertExitPair(a As Trace, b As Trace, ax As Double, ay As Double, bx As Double, by As Double, Optional k As Integer = 0)
+        Dim p = Points(a), q = Points(b)
+        Dim n = p.GetLength(1) - 1
+        Assert.Equal(3 + k, n + 1)
+        Assert.Equal(ax, p(0, 0), 6) : Assert.Equal(ay, p(1, 0), 6)
+        Assert.Equal(bx, q(0, 0), 6) : Assert.Equal(by, q(1, 0), 6)
+        Assert.Equal(Math.Abs(p(0, k + 1) - p(0, k)), Math.Abs(p(1, k + 1) - p(1, k)), 6)
+        Assert.Equal(Math.Abs(q(0, k + 1) - q(0, k)), Math.Abs(q(1, k + 1) - q(1, k)), 6)
+        Assert.Equal(10, Math.Sqrt((p(0, n) - q(0, n)) ^ 2 + (p(1, n) - q(1, n)) ^ 2), 6)
+        Assert.Equal(EPcbAnchorType.epcbAnchorLocked, a.Anchor)
+        Assert.Equal(1, a.Layer)
+    End Sub
+
+    <Fact>
+    Public Sub TwoSelectedViasGetTwo45DegreeExitTraces()
+        Using f = Design()
+            Dim a = NewNet("A"), b = NewNet("B")
+            WithPad(New Via With {.X = 0, .Y = 0, .Net = a, .Selected = True}, 8)
+            WithPad(New Via With {.X = 40, .Y = 0, .Net = b, .Selected = True}, 8)
+            doc.Add(New Pin With {.X = 20, .Y = 100, .Net = a})
+
+            f.go()
+
+            Assert.Equal(1, a.Traces().Count)
+            Assert.Equal(1, b.Traces().Count)
+            AssertExitPair(a.Traces()(1), b.Traces()(1), 0, 0, 40, 0)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TwoSelectedPinsGetDiffPairExitTraces()
+        Using f = Design()
+            Dim p = NewNet("P"), n = NewNet("N")
+            WithPad(New Pin With {.X = 0, .Y = 0, .Net = p, .Selected = True}, 8)
+            WithPad(New Pin With {.X = 40, .Y = 0, .Net = n, .Selected = True}, 8)
+            doc.Add(New Pin With {.X = 20, .Y = 100, .Net = p})
+
+            f.go()
+
+            Assert.Equal(1, p.Traces().Count)
+            Assert.Equal(1, n.Traces().Count)
+            AssertExitPair(p.Traces()(1), n.Traces()(1), 0, 0, 40, 0, 1)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ManySelectedPinsArePairedByDiffPair()
+        Using f = Design()
+            Dim p1 = NewNet("P1"), n1 = NewNet("N1"), p2 = NewNet("P2"), n2 = NewNet("N2")
+            p1.DiffPair = n1 : n1.DiffPair = p1 : p2.DiffPair = n2 : n2.DiffPair = p2
+            WithPad(New Pin With {.X = 0, .Y = 0, .Net = p1, .Selected = True}, 8)
+            WithPad(New Pin With {.X = 40, .Y = 0, .Net = n1, .Selected = True}, 8)
+            WithPad(New Pin With {.X = 200, .Y = 0, .Net = p2, .Selected = True}, 8)
+            WithPad(New Pin With {.X = 240, .Y = 0, .Net = n2, .Selected = True}, 8)
+            doc.Add(New Pin With {.X = 20, .Y = 100, .Net = p1})
+            doc.Add(New Pin With {.X = 220, .Y = 100, .Net = p2})
+
+            f.go()
+
+            AssertExitPair(p1.Traces()(1), n1.Traces()(1), 0, 0, 40, 0, 1)
+            AssertExitPair(p2.Traces()(1), n2.Traces()(1), 200, 0, 240, 0, 1)
+        End Using
+    End Sub
+    <Fact>
+    Public Sub AnAngledViaPairExitsSquareToItsAxis()
+        Using f = Design()
+            Dim a = NewNet("A"), b = NewNet("B")
+            WithPad(New Via With {.X = 0, .Y = 0, .Net = a, .Selected = True}, 8)
+            WithPad(New Via With {.X = 40, .Y = 10, .Net = b, .Selected = True}, 8)
+            doc.Add(New Pin With {.X = 20, .Y = 100, .Net = a})
+
+            f.go()
+
+            Dim p = Points(a.Traces()(1))
+            ' The last leg runs square to the via-to-via axis (40, 10).
+            Assert.Equal(0, (p(0, 2) - p(0, 1)) * 40 + (p(1, 2) - p(1, 1)) * 10, 6)
+        End Using
+    End Sub
+End Class

@@ -1,0 +1,133 @@
+Public Class MoreShapesTests
+    <Fact>
+    Public Sub PerimeterLoopIsTheRouteBorderLessTheClearance()
+        Dim d As New Design()
+        d.Doc.PutRouteBorder(5, Design.Rect(0, 0, 100, 50))
+        d.Net("GND") : d.Form.fill_start_values()
+        d.Ctl(Of ComboBox)("cbo_select_net").Text = "GND"
+        d.Ctl(Of TextBox)("txt_conductive_shape_clearance").Text = "10"
+        d.Click("cmd_make_perimeter_loop_plane_shape_Click")
+        Dim p = d.Doc.PlaneShapes()(1)
+        Assert.Equal("GND", p.Net.Name)
+        Assert.True(p.Geometry.IsClosed)
+        Assert.Equal(5000, d.Area(p.Geometry.PointsArray(EPcbUnit.epcbUnitCurrent)), 0)
+        Dim hole = p.Geometry.Cutouts(1).Extrema
+        Assert.Equal(10, hole.MinX, 1) : Assert.Equal(90, hole.MaxX, 1) : Assert.Equal(40, hole.MaxY, 1)
+    End Sub
+
+    <Fact>
+    Public Sub PlaneShapeFromAUserLayerPolygonTakesThePinsNetAndLayer()
+        Dim d As New Design()
+        Dim ul = d.Doc.SetupParameter.PutUserLayer("notes")
+        d.Doc.PutUserLayerGfx(ul, 0, 5, Design.Rect(0, 0, 40, 40), False).Selected = True
+        d.Pin(10, 10, 2, "VCC", 4)
+        d.Click("cmd_make_plane_shape_from_polygon_Click")
+        Dim p = d.Doc.PlaneShapes()(1)
+        Assert.Equal("VCC", p.Net.Name)
+        Assert.Equal(4, p.Layer)
+        Assert.Equal(1600, d.Area(p.Geometry.PointsArray(EPcbUnit.epcbUnitCurrent)), 0)
+    End Sub
+
+    <Fact>
+    Public Sub ConductiveShapeFromPinAndPolygonClearsTheOtherNets()
+        Dim d As New Design()
+        Dim ul = d.Doc.SetupParameter.PutUserLayer("notes")
+        d.Doc.PutUserLayerGfx(ul, 0, 5, Design.Rect(0, 0, 100, 100), False).Selected = True
+        d.Pin(20, 20, 5, "GND")
+        d.Pin(70, 70, 5, "VCC").Selected = False
+        d.Ctl(Of TextBox)("txt_conductive_shape_clearance").Text = "5"
+        d.Click("cmd_make_conductive_shape_from_polygon_Click_1")
+        Dim areas = d.Doc.ConductiveAreas()
+        Assert.Equal(1, areas.Count)
+        Assert.Equal("GND", areas(1).Net.Name)
+        Assert.Equal(1, areas(1).Layer)
+        Assert.Equal(10000, d.Area(areas(1).Geometry.PointsArray(EPcbUnit.epcbUnitCurrent)), 0)
+        ' The VCC pad (65..75) grown by the 5 clearance is cut out.
+        Dim hole = areas(1).Geometry.Cutouts(1).Extrema
+        Assert.Equal(60, hole.MinX, 1) : Assert.Equal(80, hole.MaxX, 1)
+    End Sub
+
+    <Fact>
+    Public Sub ChamferCornerCutsTheClickedVertex()
+        Dim d As New Design()
+        Dim ul = d.Doc.SetupParameter.PutUserLayer("notes")
+        d.Doc.PutUserLayerGfx(ul, 0, 5, Design.Rect(0, 0, 100, 50), False)
+        d.Ctl(Of TextBox)("txt_chamfer_distance").Text = "10"
+        d.Click("txt_chamfer_distance_Leave")
+        d.Click("cmd_chamfer_corner_Click")
+        Automation_Module.app.Gui.ActiveCommand.MouseClick(99, 49)
+        Dim pts = d.Doc.UserLayerGfxs()(1).Geometry.PointsArray(EPcbUnit.epcbUnitCurrent)
+        Assert.Equal(5, UBound(pts, 2))
+        ' The 10 x 10 corner triangle is gone.
+        Assert.Equal(5000 - 50, d.Area(pts), 3)
+    End Sub
+
+    <Fact>
+    Public Sub FillSpaceWithPlaneFillsTheClickedGap()
+        Dim d As New Design()
+        d.Form.CreateControl() : Dim h = d.Form.Handle
+        Dim lbl = d.Ctl(Of Label)("lbl_status") : h = lbl.Handle
+        d.Doc.PutRouteBorder(5, Design.Rect(0, 0, 100, 100))
+        Dim gnd = d.Net("GND")
+        d.Doc.PutPlaneShape(1, 5, Design.Rect(0, 0, 40, 100), gnd)
+        d.Doc.PutPlaneShape(1, 5, Design.Rect(60, 0, 100, 100), gnd)
+        d.Form.fill_start_values()
+        d.Ctl(Of ComboBox)("cbo_select_net").Text = "GND"
+        d.Click("cbo_select_net_SelectedIndexChanged")
+        d.Ctl(Of TextBox)("txt_conductive_shape_clearance").Text = "0"
+        d.Click("cmd_fill_space_with_plane_Click")
+        Automation_Module.app.Gui.ActiveCommand.MouseClick(50, 50)
+        Dim fills = d.Doc.PlaneShapes().Cast(Of PlaneShape)().Skip(2).ToList()
+        Assert.Contains(fills, Function(f) f.Geometry.IsPointEnclosed(50, 50) AndAlso f.Net Is gnd)
+        Assert.DoesNotContain(fills, Function(f) f.Geometry.IsPointEnclosed(20, 50) OrElse f.Geometry.IsPointEnclosed(80, 50))
+        Assert.Null(Automation_Module.app.Gui.ActiveCommand)
+    End Sub
+
+    <Fact>
+    Public Sub FullLayerSolderMaskCoversTheBoardWithOpeningsAtThePads()
+        Dim d As New Design()
+        d.Doc.PutBoardOutline(5, Design.Rect(0, 0, 1000, 1000))
+        d.Pin(300, 300, 20) : d.Pin(600, 600, 20)
+        d.Click("cmd_auto_full_layer_sm_pad_clearance_Click")
+        Dim f = Global.Shapester.My.MyProject.Forms.frm_full_layer_sm_clearance
+        f.cbo_select_layer.Text = "Top"
+        GetType(frm_full_layer_sm_clearance).GetMethod("cmd_go_Click", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f, {Nothing, EventArgs.Empty})
+        Dim sm = d.Doc.FabricationLayerGfxs(EPcbFabricationType.epcbFabSoldermask).Cast(Of FabricationLayerGfx)().ToList()
+        Assert.NotEmpty(sm)
+        Assert.All(sm, Sub(g) Assert.Equal(EPcbSide.epcbSideTop, g.Side))
+        Dim cover = sm.First(Function(g) g.Geometry.IsPointEnclosed(500, 500))
+        Assert.False(cover.Geometry.IsPointEnclosed(300, 300))
+        Assert.False(cover.Geometry.IsPointEnclosed(600, 600))
+    End Sub
+
+    <Fact>
+    Public Sub ComputeMinRadiusFindsTheFactorAndSliderForTheRadius()
+        Dim d As New Design()
+        d.Click("cmd_compute_min_radius_Click")
+        Dim f = Global.Shapester.My.MyProject.Forms.frm_compute_min_radius
+        f.txt_desired_minimum_radius.Text = "40"
+        GetType(frm_compute_min_radius).GetMethod("cmd_find_values_Click", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f, {Nothing, EventArgs.Empty})
+        Assert.Equal(10, mod_public_items.ovs_factor)
+        Assert.Equal(200, d.Form.PadHugTrackBar.Value)
+        f.txt_oversize_factor.Text = "4"
+        GetType(frm_compute_min_radius).GetMethod("cmd_get_slider_value_Click", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f, {Nothing, EventArgs.Empty})
+        Assert.Equal("5", f.txt_minimum_slider_value.Text)
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub RoundCornerPutsAnArcOfTheRadiusAtTheClickedVertex()
+        Dim d As New Design()
+        Dim ul = d.Doc.SetupParameter.PutUserLayer("notes")
+        d.Doc.PutUserLayerGfx(ul, 0, 5, Design.Rect(0, 0, 100, 50), False)
+        d.Ctl(Of TextBox)("txt_chamfer_distance").Text = "10"
+        d.Click("txt_chamfer_distance_Leave")
+        d.Click("cmd_round_corner_Click")
+        Automation_Module.app.Gui.ActiveCommand.MouseClick(99, 49)
+        Dim pts = d.Doc.UserLayerGfxs()(1).Geometry.PointsArray(EPcbUnit.epcbUnitCurrent)
+        Dim arcs = Enumerable.Range(0, UBound(pts, 2) + 1).Where(Function(i) CDbl(pts(2, i)) <> 0).ToList()
+        Assert.Single(arcs)
+        Assert.Equal(10, Math.Abs(CDbl(pts(2, arcs(0)))), 3)
+        Assert.Equal(90, CDbl(pts(0, arcs(0))), 3) : Assert.Equal(40, CDbl(pts(1, arcs(0))), 3)
+    End Sub
+End Class
