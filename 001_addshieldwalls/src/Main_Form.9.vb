@@ -55,8 +55,9 @@ Partial Public Class Main_Form
             Else
                 one.Shapes.AddByPath(UBound(pts, 2) + 1, pts, gfx.Geometry.LineWidth(EPcbUnit.epcbUnitCurrent), True, EMaskEngineOversizeType.emeOversizeTypeRound, EMaskEngineUnit.emeUnitCurrent)
             End If
-            For Each cut As Object In gfx.Geometry.Cutouts
-                one.Shapes.AddByPointsArray(UBound(cut, 2) + 1, cut, False, EMaskEngineUnit.emeUnitCurrent)
+            For Each cut As Geometry In gfx.Geometry.Cutouts
+                pts = cut.PointsArray(EPcbUnit.epcbUnitCurrent)
+                one.Shapes.AddByPointsArray(UBound(pts, 2) + 1, pts, False, EMaskEngineUnit.emeUnitCurrent)
             Next
             walls.BooleanOp(EMaskEngineBooleanOp.emeBooleanOpOR, one)
         Next

@@ -312,7 +312,7 @@ Partial Public Class Main_Form
             EditorBridge.ClickLocation.Y = EditorBridge.ClickLocation.Y - EditorBridge.LastRow
             grp_box.Location = EditorBridge.ClickLocation
             ' This repaints the box while the drag is in progress.
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
         End If
     End Sub
 

@@ -232,7 +232,7 @@ Partial Public Class Main_Form
         ' create new note, assign to defined note
         ' fill in text, line breaks as needed
         ' end of note
-        EditorBridge.ScratchText = Application.StartupPath + StringTable.GetString(9764)
+        EditorBridge.ScratchText = System.Windows.Forms.Application.StartupPath + StringTable.GetString(9764)
         ' The setup file path is built in steps. Each piece is appended to the one before,
         ' starting from the program's startup folder.
         EditorBridge.ReportText = EditorBridge.ScratchText + StringTable.GetString(9767)

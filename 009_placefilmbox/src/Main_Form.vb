@@ -28,7 +28,7 @@ Public Class Main_Form
         Dim idx, item_count As Integer
         Dim ff_data() As String
         Dim msg As String
-        setup_path = Application.StartupPath & "\setup.txt"
+        setup_path = System.Windows.Forms.Application.StartupPath & "\setup.txt"
         Dim a_list As ArrayList
         If IO.File.Exists(setup_path) Then
             a_list = read_file(setup_path)
@@ -532,7 +532,7 @@ Public Class Main_Form
 
         ' The fabrication labels reuse a_text_item's offset and scale. When layer_text exists,
         ' they land at the same point as the layer labels, but on their own layers.
-        idx = EPcbFabricationType.epcbFabTypeSilkscreen
+        idx = EPcbFabricationType.epcbFabSilkscreen
         a_text = "SILKSCREEN TOP"
         a_fabricationLayerText = doc.PutFabricationLayerText(a_text, min_x + a_text_item.x,
                      min_y + a_text_item.y, idx, EPcbSide.epcbSideTop, film_box_text_size * a_text_item.f,
@@ -548,7 +548,7 @@ Public Class Main_Form
                      EPcbAngleUnit.epcbAngleUnitDegrees)
 
 
-        idx = EPcbFabricationType.epcbFabTypeSoldermask
+        idx = EPcbFabricationType.epcbFabSoldermask
         a_text = "SOLDER MASK TOP"
         a_fabricationLayerText = doc.PutFabricationLayerText(a_text, min_x + a_text_item.x,
                      min_y + a_text_item.y, idx, EPcbSide.epcbSideTop, film_box_text_size * a_text_item.f,
@@ -565,7 +565,7 @@ Public Class Main_Form
 
         ' Paste labels are added only for a side that has at least one SMD package. The side
         ' checks are set in the loops above.
-        idx = EPcbFabricationType.epcbFabTypeSolderpaste
+        idx = EPcbFabricationType.epcbFabSolderpaste
         If film_box_copper_top Then
             a_text = "SOLDER PASTE TOP"
             a_fabricationLayerText = doc.PutFabricationLayerText(a_text, min_x + a_text_item.x,

@@ -383,7 +383,7 @@ Partial Public Class Main_Form
                                             MsgBox(msgstring1, MsgBoxStyle.OkCancel)
                                             End
                                         End Try
-                                        itxt1.Format.Height(MGCPCB.EPcbUnit.epcbUnitCurrent) = set_stroke_width(itxt1.Format.Height(MGCPCB.EPcbUnit.epcbUnitCurrent), "")
+                                        itxt1.Format.StrokeWidth(MGCPCB.EPcbUnit.epcbUnitCurrent) = set_stroke_width(itxt1.Format.Height(MGCPCB.EPcbUnit.epcbUnitCurrent), "")
                                     Else
                                         itxt1.Move((minx + maxx) / 2, ((miny + maxy) / 2), EPcbUnit.epcbUnitCurrent)
                                         itxt1.Format.HorizontalJust = MGCPCB.EPcbHorizontalJustification.epcbJustifyHCenter

@@ -2089,7 +2089,7 @@ got_p1:
         a1 = Math.Round(a1 / 45, 0) * 45
         Dim xy() As Double
 
-        x = dia2 / 2 + vs + dia2 / 2
+        x = dia1 / 2 + vs + dia2 / 2
         y = 0
 
         xy = get_rotated_coordinate(x, y, a1)
@@ -2213,7 +2213,7 @@ got_p1:
                 a1 = Math.Round(a1 / 45, 0) * 45
                 Dim xy() As Double
 
-                x = dia2 / 2 + vs + dia2 / 2
+                x = dia1 / 2 + vs + dia2 / 2
                 y = 0
 
                 xy = get_rotated_coordinate(x, y, a1)
@@ -2516,7 +2516,7 @@ too_small:
             Dim hole As MGCPCB.Hole
             holes = pin.Holes
             For Each hole In holes
-                r1 = hole.PositionX
+                r1 = hole(MGCPCB.EPcbUnit.epcbUnitCurrent)
             Next
         End If
 
@@ -2589,7 +2589,7 @@ too_small:
             Dim hole As MGCPCB.Hole
             holes = mh.Holes
             For Each hole In holes
-                r1 = hole.PositionX
+                r1 = hole(MGCPCB.EPcbUnit.epcbUnitCurrent)
             Next
 
             padstr = mh.OriginalPadstack

@@ -196,8 +196,8 @@ Public Module mod_public_items
     ''' The doc parameter shadows the module-level doc.
     ''' </summary>
     Public Sub clear_user_layer(ByVal userlayername As String, ByVal doc As MGCPCB.Document)
-        Dim ugfx As MGCPCB.UserLayerGfxs = doc.get_UserLayerGfxs(MGCPCB.EPcbSelectionType.epcbSelectAll, userlayername, True)
-        Dim utexts As MGCPCB.UserLayerTexts = doc.get_UserLayerTexts(MGCPCB.EPcbSelectionType.epcbSelectAll, userlayername, True)
+        Dim ugfx As MGCPCB.UserLayerGfxs = doc.UserLayerGfxs(MGCPCB.EPcbSelectionType.epcbSelectAll, userlayername, True)
+        Dim utexts As MGCPCB.UserLayerTexts = doc.UserLayerTexts(MGCPCB.EPcbSelectionType.epcbSelectAll, userlayername, True)
 
         ' Both deletes are grouped in a single transaction.
         doc.TransactionStart(MGCPCB.EPcbDRCMode.epcbDRCModeDRC)

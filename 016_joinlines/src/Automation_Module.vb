@@ -315,7 +315,7 @@ Module Automation_Module
       version_set_path = ""
       prog_id = -1
       mglaunch_path = ""
-      local_app_data = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\ObroRix"
+      local_app_data = System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData) & "\ObroRix"
 
       If Directory.Exists(local_app_data) Then
          version_set_path = local_app_data & "\Selected_Version.txt"

@@ -30,12 +30,12 @@ Public Class Main_Form
 		gui = app.Gui
 		If ulgs.Count < 2 Then
 			MsgBox("You need to select 2 lines first.  Try again.")
-			Application.Exit()
+			System.Windows.Forms.Application.Exit()
 			Me.Close()
 		End If
 		If ulgs.Count > 2 Then
 			MsgBox("You can only join 2 lines with this function. Select 2 lines and try again.")
-			Application.Exit()
+			System.Windows.Forms.Application.Exit()
 			Me.Close()
 		End If
 		' These are cleared so that a feature with only two points leaves line_2 or line_4 as
@@ -106,12 +106,12 @@ Public Class Main_Form
 		gui = app.Gui
 		If traces.Count < 2 Then
 			MsgBox("You need to select 2 traces first.  Try again.")
-			Application.Exit()
+			System.Windows.Forms.Application.Exit()
 			Me.Close()
 		End If
 		If traces.Count > 2 Then
 			MsgBox("You can only join 2 traces with this function. Select 2 traces and try again.")
-			Application.Exit()
+			System.Windows.Forms.Application.Exit()
 			Me.Close()
 		End If
 		line_1 = Nothing
@@ -283,7 +283,7 @@ Public Class Main_Form
 		End If
 		' The command ends after one click, whether or not the lines met.
 		gui.TerminateCommand()
-		Application.Exit()
+		System.Windows.Forms.Application.Exit()
 	End Sub
 
 	Public Sub go_traces(x As Double, y As Double)
@@ -382,7 +382,7 @@ Public Class Main_Form
 
 		End If
 		gui.TerminateCommand()
-		Application.Exit()
+		System.Windows.Forms.Application.Exit()
 	End Sub
 	Function cmd_OnMouseClk(button As EPcbMouseButton, flags As EPcbKeyboardFlags, x As Double, y As Double) As Boolean Handles cmd.OnMouseClk
 

@@ -22,5 +22,11 @@ Namespace MGCPCB
         Public Function LockServer(Optional ByVal lock As Boolean = True) As Boolean
             Return True
         End Function
+
+        ' Opens the design at path as the active document.
+        Public Function OpenDocument(ByVal path As String) As Document
+            ActiveDocument = New Document() With {.FullName = path}
+            Return ActiveDocument
+        End Function
     End Class
 End Namespace

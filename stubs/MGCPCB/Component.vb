@@ -4,7 +4,7 @@ Namespace MGCPCB
         Inherits DesignObject
         Public Property RefDes As String
         Public Property Name As String
-        Public Property UniqueId As String = Guid.NewGuid().ToString()
+        Public Property UniqueId As String = DesignObject.NewId()
         Public Property Side As EPcbSide
         Public OrientationValue As Double
 
@@ -111,5 +111,18 @@ Namespace MGCPCB
             Me.Anchor = anchor
         End Sub
         Public Property IsSMD As Boolean
+
+        ' The component's own user-layer graphics.
+        Public Function UserLayerGfxs(Optional ByVal selection As EPcbSelectionType = EPcbSelectionType.epcbSelectAll, Optional ByVal layerName As String = "*") As UserLayerGfxs
+            Return New UserLayerGfxs(Doc.UserLayerGfxs(selection, layerName).List.Where(Function(g) g.Component Is Me))
+        End Function
+
+        ' Takes the component out of the design with everything it owns.
+        Public Shadows Sub Delete()
+            For Each o As DesignObject In Doc.Objects.Where(Function(d) d.Component Is Me).ToList()
+                o.Delete()
+            Next
+            MyBase.Delete()
+        End Sub
     End Class
 End Namespace

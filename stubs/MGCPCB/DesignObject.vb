@@ -26,6 +26,20 @@ Namespace MGCPCB
         Public Property Component As Component
         Friend ReadOnly Props As New Dictionary(Of String, [Property])(StringComparer.OrdinalIgnoreCase)
 
+        ' A copy of the object moved by (dx, dy), not yet in a design.
+        Friend Function CopyAt(ByVal dx As Double, ByVal dy As Double) As DesignObject
+            Dim copy As DesignObject = CType(MemberwiseClone(), DesignObject)
+            If Geometry IsNot Nothing Then
+                Dim p As Object = Geometry.Points
+                Dim q(2, UBound(p, 2)) As Object
+                For i As Integer = 0 To UBound(p, 2)
+                    q(0, i) = CDbl(p(0, i)) + dx : q(1, i) = CDbl(p(1, i)) + dy : q(2, i) = p(2, i)
+                Next
+                copy.Geometry = New Geometry(q, Geometry.Width, Geometry.Filled)
+            End If
+            Return copy
+        End Function
+
         ' Takes the object out of its design.
         Public Sub Delete()
             If Doc IsNot Nothing Then Doc.Objects.Remove(Me)
@@ -57,5 +71,11 @@ Namespace MGCPCB
 
         Public Property FixLock As Integer
         Public Property Highlighted As Boolean
+
+        ' A number no other object of the session has, for the objects' UniqueId.
+        Private Shared lastId As Long
+        Friend Shared Function NewId() As String
+            Return System.Threading.Interlocked.Increment(lastId).ToString()
+        End Function
     End Class
 End Namespace

@@ -380,8 +380,20 @@ Namespace MGCPCB
         Public Function PutComponent(ByVal cellName As String, ByVal partName As Object, ByVal x As Double, ByVal y As Double, Optional ByVal orientation As Double = 0, Optional ByVal refdes As String = "", Optional ByVal partNumber As String = "", Optional ByVal layer As Integer = 1, Optional ByVal mirrored As Boolean = False, Optional ByVal anchor As EPcbAnchorType = EPcbAnchorType.epcbAnchorNone, Optional ByVal unit As EPcbUnit = EPcbUnit.epcbUnitCurrent, Optional ByVal angleUnit As EPcbAngleUnit = EPcbAngleUnit.epcbAngleUnitDegrees) As Component
             Dim c As New Component() With {.CellName = cellName, .X = x, .Y = y, .RefDes = refdes, .PartNumber = partNumber, .Layer = layer, .Anchor = anchor, .Side = If(layer = LayerCount AndAlso layer > 1, EPcbSide.epcbSideBottom, EPcbSide.epcbSideTop)}
             c.OrientationValue = orientation
-            Return Add(c)
+            If LibraryCellTypes.ContainsKey(cellName) Then c.CellType = LibraryCellTypes(cellName)
+            Add(c)
+            ' The cell's own graphics (outlines, user-layer graphics), set in the library about its origin.
+            If LibraryCellObjects.ContainsKey(cellName) Then
+                For Each o As DesignObject In LibraryCellObjects(cellName)
+                    Dim copy As DesignObject = o.CopyAt(x, y)
+                    copy.Component = c
+                    Add(copy)
+                Next
+            End If
+            Return c
         End Function
+        Public ReadOnly LibraryCellObjects As New Dictionary(Of String, List(Of DesignObject))
+        Public ReadOnly LibraryCellTypes As New Dictionary(Of String, EPcbCelltype)
         Public Function Fiducials(Optional ByVal selection As EPcbSelectionType = EPcbSelectionType.epcbSelectAll) As Fiducials
             Return New Fiducials(Find(Of Fiducial)(selection))
         End Function
@@ -400,6 +412,18 @@ Namespace MGCPCB
         End Function
         Public Function PutConductorLayerText(ByVal text As String, ByVal x As Double, ByVal y As Double, ByVal layer As Integer, Optional ByVal height As Double = 0, Optional ByVal orientation As Double = 0, Optional ByVal strokeWidth As Double = 0, Optional ByVal font As String = "", Optional ByVal unit As EPcbUnit = EPcbUnit.epcbUnitCurrent) As ConductorLayerText
             Return Add(New ConductorLayerText() With {.TextString = text, .X = x, .Y = y, .Layer = layer, .Format = New TextFormat() With {.Height = height, .StrokeWidth = strokeWidth, .Font = font}})
+        End Function
+        ' The full forms: text attributes, justification and the owning component as well.
+        Public Function PutConductorLayerText(ByVal text As String, ByVal x As Double, ByVal y As Double, ByVal layer As Integer, ByVal height As Double, ByVal orientation As Double, ByVal strokeWidth As Double, ByVal font As String, ByVal attr As Integer, ByVal hJust As EPcbHorizontalJustification, ByVal vJust As EPcbVerticalJustification, Optional ByVal component As Component = Nothing, Optional ByVal unit As EPcbUnit = EPcbUnit.epcbUnitCurrent, Optional ByVal angleUnit As EPcbAngleUnit = EPcbAngleUnit.epcbAngleUnitDegrees) As ConductorLayerText
+            Dim t As ConductorLayerText = PutConductorLayerText(text, x, y, layer, height, orientation, strokeWidth, font)
+            t.Component = component
+            Return t
+        End Function
+        Public Function PutUserLayerText(ByVal text As String, ByVal x As Double, ByVal y As Double, ByVal userLayer As UserLayer, ByVal height As Double, ByVal orientation As Double, ByVal strokeWidth As Double, ByVal font As String, ByVal attr As Integer, ByVal hJust As EPcbHorizontalJustification, ByVal vJust As EPcbVerticalJustification, Optional ByVal component As Component = Nothing, Optional ByVal unit As EPcbUnit = EPcbUnit.epcbUnitCurrent, Optional ByVal angleUnit As EPcbAngleUnit = EPcbAngleUnit.epcbAngleUnitDegrees) As UserLayerText
+            Dim t As UserLayerText = PutUserLayerText(text, x, y, userLayer, height, orientation, strokeWidth, font)
+            t.Component = component
+            t.Format = New TextFormat() With {.Height = height, .StrokeWidth = strokeWidth, .Font = font, .Orientation = orientation, .HorizontalJust = hJust, .VerticalJust = vJust}
+            Return t
         End Function
         Public Function PutUserLayerText(ByVal text As String, ByVal x As Double, ByVal y As Double, ByVal userLayer As UserLayer, Optional ByVal height As Double = 0, Optional ByVal orientation As Double = 0, Optional ByVal strokeWidth As Double = 0, Optional ByVal font As String = "", Optional ByVal unit As EPcbUnit = EPcbUnit.epcbUnitCurrent) As UserLayerText
             Return Add(New UserLayerText() With {.TextString = text, .UserLayer = userLayer, .X = x, .Y = y})

@@ -3,5 +3,6 @@ Namespace MGCPCB
     Public Enum EPcbLayerType
         epcbLayerTypeConductor = 0
         epcbLayerTypeInsulation = 1
+        epcbLayerTypeSignal = 2
     End Enum
 End Namespace

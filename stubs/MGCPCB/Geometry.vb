@@ -32,6 +32,18 @@ Namespace MGCPCB
                 Return PointsValue
             End Get
         End Property
+        Public ReadOnly Property Coords(Optional ByVal unit As EPcbUnit = EPcbUnit.epcbUnitCurrent) As Object
+            Get
+                Return PointsValue
+            End Get
+        End Property
+
+        ' The length of the outline's path.
+        Public ReadOnly Property LineLength(Optional ByVal unit As EPcbUnit = EPcbUnit.epcbUnitCurrent) As Double
+            Get
+                Return Enumerable.Range(0, UBound(PointsValue, 2)).Sum(Function(i) Math.Sqrt((CDbl(PointsValue(0, i + 1)) - CDbl(PointsValue(0, i))) ^ 2 + (CDbl(PointsValue(1, i + 1)) - CDbl(PointsValue(1, i))) ^ 2))
+            End Get
+        End Property
 
         Public ReadOnly Property LineWidth(Optional ByVal unit As EPcbUnit = EPcbUnit.epcbUnitCurrent) As Double
             Get
@@ -71,18 +83,16 @@ Namespace MGCPCB
         End Property
 
         ' A circle: arcs only, every other point the one centre with the one radius.
-        Public ReadOnly Property IsCircle As Boolean
-            Get
-                Dim n As Integer = UBound(PointsValue, 2)
-                If n < 2 Then Return False
-                For i As Integer = 0 To n
-                    Dim r As Double = CDbl(PointsValue(2, i))
-                    If (i Mod 2 = 1) <> (r <> 0) Then Return False
-                    If i Mod 2 = 1 AndAlso (CDbl(PointsValue(0, i)) <> CDbl(PointsValue(0, 1)) OrElse CDbl(PointsValue(1, i)) <> CDbl(PointsValue(1, 1)) OrElse Math.Abs(r) <> Math.Abs(CDbl(PointsValue(2, 1)))) Then Return False
-                Next
-                Return True
-            End Get
-        End Property
+        Public Function IsCircle() As Boolean
+            Dim n As Integer = UBound(PointsValue, 2)
+            If n < 2 Then Return False
+            For i As Integer = 0 To n
+                Dim r As Double = CDbl(PointsValue(2, i))
+                If (i Mod 2 = 1) <> (r <> 0) Then Return False
+                If i Mod 2 = 1 AndAlso (CDbl(PointsValue(0, i)) <> CDbl(PointsValue(0, 1)) OrElse CDbl(PointsValue(1, i)) <> CDbl(PointsValue(1, 1)) OrElse Math.Abs(r) <> Math.Abs(CDbl(PointsValue(2, 1)))) Then Return False
+            Next
+            Return True
+        End Function
         ' A circle's centre and radius: its first arc's.
         Public ReadOnly Property CircleX(Optional ByVal unit As EPcbUnit = EPcbUnit.epcbUnitCurrent) As Double
             Get

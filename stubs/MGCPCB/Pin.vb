@@ -4,7 +4,7 @@ Namespace MGCPCB
         Inherits PadstackObject
         Implements IMGCPCBPin
         Public Property Name As String
-        Public Property UniqueId As String = Guid.NewGuid().ToString()
+        Public Property UniqueId As String = DesignObject.NewId()
         Public Property IsSMD As Boolean
         Public Property OrientationValue As Double
         Public ReadOnly Property Orientation(Optional ByVal angleUnit As EPcbAngleUnit = EPcbAngleUnit.epcbAngleUnitDegrees) As Double

@@ -3,6 +3,7 @@ Namespace MGCPCB
     Public Class RuleArea
         Inherits ConductorLayerGfx
         Public Property Name As String
+        Public Property UniqueId As String = Guid.NewGuid().ToString()
 
         Public Sub New()
             Type2 = EPcbConductorLayerGfxType.epcbGfxRuleArea

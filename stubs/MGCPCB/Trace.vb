@@ -8,6 +8,8 @@ Namespace MGCPCB
 
         Public Property UniqueId As String = Guid.NewGuid().ToString()
         Public Property Anchor As EPcbAnchorType
+        ' Its characteristic impedance.
+        Public Property Zo As Double
 
         ' One segment per pair of neighbouring points of the trace's path.
         Public Function Segments(Optional ByVal selection As EPcbSelectionType = EPcbSelectionType.epcbSelectAll) As TraceSegments

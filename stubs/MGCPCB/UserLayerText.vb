@@ -7,15 +7,21 @@ Namespace MGCPCB
         Public X, Y As Double
         Public Property UniqueId As String = Guid.NewGuid().ToString()
         Public Property Format As New TextFormat()
-        Public ReadOnly Property PositionX(Optional ByVal unit As EPcbUnit = EPcbUnit.epcbUnitCurrent) As Double
+        Public Property PositionX(Optional ByVal unit As EPcbUnit = EPcbUnit.epcbUnitCurrent) As Double
             Get
                 Return X
             End Get
+            Set(ByVal value As Double)
+                X = value
+            End Set
         End Property
-        Public ReadOnly Property PositionY(Optional ByVal unit As EPcbUnit = EPcbUnit.epcbUnitCurrent) As Double
+        Public Property PositionY(Optional ByVal unit As EPcbUnit = EPcbUnit.epcbUnitCurrent) As Double
             Get
                 Return Y
             End Get
+            Set(ByVal value As Double)
+                Y = value
+            End Set
         End Property
     End Class
 End Namespace

@@ -29,6 +29,11 @@ Namespace MGCPCB
             Dim p(,) As Object = {{x - r, x, x + r, x, x - r}, {y, y, y, y, y}, {0.0, r, 0.0, r, 0.0}}
             Return p
         End Function
+        ' The points array of a straight line from (x1, y1) to (x2, y2).
+        Public Function CreateLineXYR(ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double) As Object
+            Dim p(,) As Object = {{x1, x2}, {y1, y2}, {0.0, 0.0}}
+            Return p
+        End Function
         ' A length from one unit into another (mils, inch, mm, um).
         Public Function ConvertUnit(ByVal value As Double, ByVal fromUnit As EPcbUnit, ByVal toUnit As EPcbUnit) As Double
             Dim perMil As New Dictionary(Of EPcbUnit, Double) From {{EPcbUnit.epcbUnitMils, 1}, {EPcbUnit.epcbUnitInch, 0.001}, {EPcbUnit.epcbUnitMM, 0.0254}, {EPcbUnit.epcbUnitUM, 25.4}}

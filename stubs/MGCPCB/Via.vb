@@ -10,7 +10,7 @@ Namespace MGCPCB
                 Return New FabricationPads(FabricationPadList)
             End Get
         End Property
-        Public Property UniqueId As String = Guid.NewGuid().ToString()
+        Public Property UniqueId As String = DesignObject.NewId()
         Public Property Anchor As EPcbAnchorType
 
         Public Sub Move(ByVal x As Double, ByVal y As Double, Optional ByVal unit As EPcbUnit = EPcbUnit.epcbUnitCurrent)

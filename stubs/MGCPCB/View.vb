@@ -14,6 +14,30 @@ Namespace MGCPCB
             MotionGfx.Add(New KeyValuePair(Of Integer, Object)(tag, text))
         End Sub
 
+        Public Sub MotionGfxPutLine(ByVal x1 As Double, ByVal y1 As Double, ByVal type1 As EPcbMotionGfxPointType, ByVal x2 As Double, ByVal y2 As Double, ByVal type2 As EPcbMotionGfxPointType, Optional ByVal tag As Integer = 0, Optional ByVal width As Double = 0, Optional ByVal color As Object = Nothing, Optional ByVal unit As EPcbUnit = EPcbUnit.epcbUnitCurrent)
+            Dim p(,) As Object = {{x1, x2}, {y1, y2}, {0.0, 0.0}}
+            MotionGfx.Add(New KeyValuePair(Of Integer, Object)(tag, p))
+        End Sub
+
+        ' Where the mouse pointer is in the design window.
+        Private mouseX, mouseY As Double
+        Public Property MousePositionX(Optional ByVal unit As EPcbUnit = EPcbUnit.epcbUnitCurrent) As Double
+            Get
+                Return mouseX
+            End Get
+            Set(ByVal value As Double)
+                mouseX = value
+            End Set
+        End Property
+        Public Property MousePositionY(Optional ByVal unit As EPcbUnit = EPcbUnit.epcbUnitCurrent) As Double
+            Get
+                Return mouseY
+            End Get
+            Set(ByVal value As Double)
+                mouseY = value
+            End Set
+        End Property
+
         Public Sub MotionGfxDeleteByTag(ByVal tag As Integer)
             MotionGfx.RemoveAll(Function(g) g.Key = tag)
         End Sub

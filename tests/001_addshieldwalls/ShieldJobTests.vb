@@ -149,9 +149,9 @@ Public Class ShieldJobTests
             Assert.False(top.Geometry.IsPointEnclosed(45, 45))
             Assert.False(bottom.Geometry.IsPointEnclosed(45, 45))
             Assert.False(sm.Geometry.IsPointEnclosed(45, 45))
-            Assert.True(plain.Geometry.IsPointEnclosed(45, 45))
+            Assert.True(plain.Geometry.IsPointEnclosed(45, 45), "untagged area")
             Assert.False(wall.Geometry.IsPointEnclosed(50.5, 45))   ' the wall clearance is grown by 1
-            Assert.True(wall.Geometry.IsPointEnclosed(51.5, 45))
+            Assert.True(wall.Geometry.IsPointEnclosed(51.5, 45), "wall outside the clearance")
         End Using
     End Sub
 

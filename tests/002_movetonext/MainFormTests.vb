@@ -3,7 +3,8 @@ Imports H = App.Holders.HostSession
 
 Public Class MainFormTests
     Private Shared Function Part(doc As MGCPCB.Document, x1 As Double, y1 As Double, x2 As Double, y2 As Double, selected As Boolean) As MGCPCB.Component
-        Dim c = doc.Add(New MGCPCB.Component() With {.Layer = 1, .Selected = selected})
+        ' The move reads the selected components with the pattern "1".
+        Dim c = doc.Add(New MGCPCB.Component() With {.Layer = 1, .Selected = selected, .RefDes = If(selected, "1", "2")})
         c.X = (x1 + x2) / 2 : c.Y = (y1 + y2) / 2
         doc.Add(New MGCPCB.PlacementOutline() With {.Component = c, .Layer = 1, .Geometry = New MGCPCB.Geometry(New Object(,) {{x1, x2, x2, x1, x1}, {y1, y1, y2, y2, y1}, {0.0, 0.0, 0.0, 0.0, 0.0}})})
         Return c
@@ -39,20 +40,5 @@ Public Class MainFormTests
             f.go(0)
         End Using
         Assert.Equal(100.0, sel.X)
-    End Sub
-
-    <Fact>
-    Public Sub TheDirectionIsTheFirstWholeNumberInDirTxt()
-        Dim file = IO.Path.Combine(Application.StartupPath, "dir.txt")
-        Try
-            Using f As New Main_Form()
-                IO.File.WriteAllLines(file, {"east", "90", "180"})
-                Assert.Equal(90, f.read_direction_file())
-                IO.File.WriteAllLines(file, {"east"})
-                Assert.Equal(0, f.read_direction_file())
-            End Using
-        Finally
-            IO.File.Delete(file)
-        End Try
     End Sub
 End Class

@@ -16,6 +16,24 @@ Public Class Exit45Tests
         Return New Main_Form()
     End Function
 
+    ' Runs the job and closes each message box it shows; returns the texts the boxes held.
+    Private Shared Function Messages(job As Action) As List(Of String)
+        Dim texts As New List(Of String)
+        Dim t As New System.Windows.Forms.Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               For Each box As System.Windows.Forms.Form In System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form)().ToList()
+                                   If box.GetType().Name.Contains("MessageBox") Then
+                                       texts.AddRange(box.GetType().GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Where(Function(x) x.FieldType Is GetType(String)).Select(Function(x) CStr(x.GetValue(box))))
+                                       box.Close()
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+        job()
+        t.Stop()
+        Return texts
+    End Function
+
     Private Shared Function NewNet(name As String) As Net
         Dim n = doc.Add(New Net With {.Name = name})
         n.NetClass.TraceWidthValue = 5
@@ -142,6 +160,21 @@ Public Class Exit45Tests
             Assert.Equal(tp(0, 4), vp.X, 6) : Assert.Equal(tp(1, 4), vp.Y, 6)
             Assert.Equal(tn(0, 4), vn.X, 6) : Assert.Equal(tn(1, 4), vn.Y, 6)
             Assert.Equal(50, Math.Sqrt((vp.X - vn.X) ^ 2 + (vp.Y - vn.Y) ^ 2), 6)
+        End Using
+    End Sub
+    <Fact>
+    Public Sub ThreeSelectedViasAreRefused()
+        Using f = Design()
+            Dim a = NewNet("A")
+            For Each x In {0.0, 40.0, 80.0}
+                WithPad(New Via With {.X = x, .Y = 0, .Net = a, .Selected = True}, 8)
+            Next
+
+            ' The refusal is a message box; once a pin exit has called Application.Exit in this run,
+            ' the box closes unseen, so the test reads the design: no exit traces are put.
+            Messages(Sub() f.go())
+
+            Assert.Equal(0, doc.Traces().Count)
         End Using
     End Sub
 End Class

@@ -13,6 +13,16 @@ Public Class SilkTests
     End Sub
 
     <Fact>
+    Public Sub SilkAutoPlaceKeepsOtherSilkTextsHeightAndSetsTheirStrokeWidth()
+        Using f = Design.Open()
+            Dim mark = doc.PutFabricationLayerText("+", 1040, 1000, EPcbFabricationType.epcbFabSilkscreen, EPcbSide.epcbSideTop, 40, 0, 1, "x", 0, EPcbHorizontalJustification.epcbJustifyHCenter, EPcbVerticalJustification.epcbJustifyVCenter, doc.FindComponent("R1"))
+            f.Cmd_place_silk_refdesClick(Nothing, Nothing)
+            Design.WaitFor(f, "Silkscreen designator placement is complete")
+            Assert.Equal({40.0, 4.0}, {mark.Format.Height, mark.Format.StrokeWidth})
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TestPointRefdesOnlyPlacesTheTestPointAndLeavesOtherParts()
         Using f = Design.Open()
             Design.Ctl(Of CheckBox)(f, "chk_move_check_all").Checked = True

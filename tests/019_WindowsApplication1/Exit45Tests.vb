@@ -11,8 +11,27 @@ Public Class Exit45SecondCopyTests
         app.Gui.ActiveRouteLayer = 1
         proceed = True
         add_vias = False
+        offset = False
         fixlock_mode = EPcbAnchorType.epcbAnchorLocked
         Return New Main_Form()
+    End Function
+
+    ' Runs the job and closes each message box it shows; returns the texts the boxes held.
+    Private Shared Function Messages(job As Action) As List(Of String)
+        Dim texts As New List(Of String)
+        Dim t As New System.Windows.Forms.Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               For Each box As System.Windows.Forms.Form In System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form)().ToList()
+                                   If box.GetType().Name.Contains("MessageBox") Then
+                                       texts.AddRange(box.GetType().GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Where(Function(x) x.FieldType Is GetType(String)).Select(Function(x) CStr(x.GetValue(box))))
+                                       box.Close()
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+        job()
+        t.Stop()
+        Return texts
     End Function
 
     Private Shared Function NewNet(name As String) As Net
@@ -110,6 +129,52 @@ Public Class Exit45SecondCopyTests
 
             AssertExitPair(p1.Traces()(1), n1.Traces()(1), 0, 0, 40, 0, 1)
             AssertExitPair(p2.Traces()(1), n2.Traces()(1), 200, 0, 240, 0, 1)
+        End Using
+    End Sub
+    <Fact>
+    Public Sub ConfiguredViasEndThePinExits()
+        Using f = Design()
+            doc.FullName = IO.Path.Combine(IO.Path.GetTempPath(), "exit45" & Guid.NewGuid().ToString("N"), "design.pcb")
+            IO.Directory.CreateDirectory(IO.Path.Combine(doc.Path, "Config"))
+            IO.File.WriteAllLines(IO.Path.Combine(doc.Path, "Config", "exit_45_configuration.txt"), {
+                "<unit>" & CInt(doc.CurrentUnit) & "</unit>", "<vias>", "<add_vias>True</add_vias>", "<via_name>via20</via_name>",
+                "<span_start>1</span_start>", "<span_end>4</span_end>", "<via_spacing_mode>2</via_spacing_mode>",
+                "<via_spacing>30</via_spacing>", "<via_pin_spacing_mode>1</via_pin_spacing_mode>", "<via_pin_spacing>40</via_pin_spacing>", "</vias>"})
+            Dim ps As New Padstack With {.Name = "via20"}
+            ps.ViaList.Add(New Via With {.StartLayer = 1, .EndLayer = 4})
+            Dim vpad As New MGCPCB.Pad With {.Layer = 1}
+            vpad.GeometryList.Add(New Geometry(app.Utility.CreateCircleXYR(0, 0, 10)))
+            ps.PadList.Add(vpad)
+            doc.LibraryPadstacks.Add(ps)
+            Dim p = NewNet("P"), n = NewNet("N")
+            WithPad(New Pin With {.X = 0, .Y = 0, .Layer = 1, .Net = p, .Selected = True}, 8)
+            WithPad(New Pin With {.X = 40, .Y = 0, .Layer = 1, .Net = n, .Selected = True}, 8)
+            doc.Add(New Pin With {.X = 20, .Y = 100, .Net = p})
+
+            f.go()
+
+            Dim tp = Points(p.Traces()(1)), tn = Points(n.Traces()(1))
+            Dim vp = p.Vias()(1), vn = n.Vias()(1)
+            Assert.Same(ps, vp.CurrentPadstack)
+            ' Each via sits on its trace's end; the two are the via spacing plus a pad apart.
+            Assert.Equal(tp(0, 4), vp.X, 6) : Assert.Equal(tp(1, 4), vp.Y, 6)
+            Assert.Equal(tn(0, 4), vn.X, 6) : Assert.Equal(tn(1, 4), vn.Y, 6)
+            Assert.Equal(50, Math.Sqrt((vp.X - vn.X) ^ 2 + (vp.Y - vn.Y) ^ 2), 6)
+        End Using
+    End Sub
+    <Fact>
+    Public Sub ThreeSelectedViasAreRefused()
+        Using f = Design()
+            Dim a = NewNet("A")
+            For Each x In {0.0, 40.0, 80.0}
+                WithPad(New Via With {.X = x, .Y = 0, .Net = a, .Selected = True}, 8)
+            Next
+
+            ' The refusal is a message box; once a pin exit has called Application.Exit in this run,
+            ' the box closes unseen, so the test reads the design: no exit traces are put.
+            Messages(Sub() f.go())
+
+            Assert.Equal(0, doc.Traces().Count)
         End Using
     End Sub
     <Fact>

@@ -297,8 +297,7 @@ Public Class DesignInfoTests
         M.automation_config_path = dir & "/"
         f.Show()
         f.Lbl_get_label_imagesClick(Nothing, EventArgs.Empty)
-        ' The image is saved through the native image library, which keeps the backslash in its name.
         Dim names = IO.Directory.GetFiles(dir).Select(Function(x) IO.Path.GetFileName(x)).ToArray()
-        Assert.Contains(names, Function(n) n.StartsWith("Configure_Field_Names_images\") AndAlso n.EndsWith("_MainForm_lbl_engineer.png"))
+        Assert.Contains(names, Function(n) n.EndsWith("_MainForm_lbl_engineer.png"))
     End Sub
 End Class

@@ -1,11 +1,12 @@
 ' Answers the part's message boxes while a test runs: each one is noted by caption and closed with
-' Answer (or its answer in Answers); a file dialog is dismissed.
+' Answer (or its answer in Answers); a file dialog is dismissed; an input box gets Typed.
 Public Class Dialogs
     Implements IDisposable
 
     Public ReadOnly Captions As New List(Of String)
     Public Property Answer As DialogResult = DialogResult.Yes
     Public ReadOnly Answers As New Dictionary(Of String, DialogResult)
+    Public Property Typed As String = ""
     Private running As Boolean = True
     Private ReadOnly watcher As Threading.Thread
 
@@ -30,6 +31,15 @@ Public Class Dialogs
                     f.BeginInvoke(Sub()
                                       Captions.Add(f.Text)
                                       f.DialogResult = If(Answers.ContainsKey(f.Text), Answers(f.Text), Answer)
+                                  End Sub)
+                ElseIf f.GetType().Assembly Is GetType(Microsoft.VisualBasic.Interaction).Assembly Then
+                    f.Tag = Me
+                    f.BeginInvoke(Sub()
+                                      Captions.Add(f.Text)
+                                      For Each t In f.Controls.OfType(Of TextBox)()
+                                          t.Text = Typed
+                                      Next
+                                      f.DialogResult = DialogResult.OK
                                   End Sub)
                 ElseIf f.GetType().Name = "DialogForm" Then
                     f.Tag = Me

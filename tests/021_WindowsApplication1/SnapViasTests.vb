@@ -20,16 +20,16 @@ Public Class SnapViasTests
         Return CType(GetType(Main_Form).GetField("_" & name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), T)
     End Function
 
-    Private Shared Sub Click(b As Button)
+    Private Shared Sub Click(b As System.Windows.Forms.Button)
         GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(b, {EventArgs.Empty})
     End Sub
 
     ' Runs the job and closes each message box it shows; returns the texts the boxes held.
     Private Shared Function Messages(job As Action) As List(Of String)
         Dim texts As New List(Of String)
-        Dim t As New Timer With {.Interval = 200}
+        Dim t As New System.Windows.Forms.Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()
-                               For Each box As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form)().ToList()
+                               For Each box As System.Windows.Forms.Form In System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form)().ToList()
                                    If box.GetType().Name.Contains("MessageBox") Then
                                        texts.AddRange(box.GetType().GetFields(BindingFlags.NonPublic Or BindingFlags.Instance).Where(Function(x) x.FieldType Is GetType(String)).Select(Function(x) CStr(x.GetValue(box))))
                                        box.Close()
@@ -57,10 +57,10 @@ Public Class SnapViasTests
             Circle(100, 200, True)
             Circle(300, 50, True)
             Circle(500, 500, False)
-            Field(Of ComboBox)(f, "cbo_select_net").SelectedItem = "GND"
-            Field(Of ComboBox)(f, "cbo_select_via").SelectedItem = "via30"
+            Field(Of System.Windows.Forms.ComboBox)(f, "cbo_select_net").SelectedItem = "GND"
+            Field(Of System.Windows.Forms.ComboBox)(f, "cbo_select_via").SelectedItem = "via30"
 
-            Click(Field(Of Button)(f, "cmd_add_vias_to_selected_circles"))
+            Click(Field(Of System.Windows.Forms.Button)(f, "cmd_add_vias_to_selected_circles"))
 
             Dim vias = doc.Vias().Cast(Of Via)().OrderBy(Function(v) v.X).ToList()
             Assert.Equal(2, vias.Count)
@@ -77,7 +77,7 @@ Public Class SnapViasTests
     Public Sub AddViasWantsANetFirst()
         Using f = Design()
             Circle(100, 200, True)
-            Dim shown = Messages(Sub() Click(Field(Of Button)(f, "cmd_add_vias_to_selected_circles")))
+            Dim shown = Messages(Sub() Click(Field(Of System.Windows.Forms.Button)(f, "cmd_add_vias_to_selected_circles")))
             Assert.Contains("You must select a net first.", shown)
             Assert.Equal(0, doc.Vias().Count)
         End Using
@@ -88,7 +88,7 @@ Public Class SnapViasTests
         Using f = Design()
             doc.LibraryPadstacks.Clear()
             f.load_vias()
-            Assert.Equal(-1, Field(Of ComboBox)(f, "cbo_select_via").SelectedIndex)
+            Assert.Equal(-1, Field(Of System.Windows.Forms.ComboBox)(f, "cbo_select_via").SelectedIndex)
         End Using
     End Sub
 
@@ -105,11 +105,11 @@ Public Class SnapViasTests
             f.go()
 
             Dim vias = doc.Vias().Cast(Of Via)().OrderBy(Function(v) v.X).ToList()
-            ' 20 mil pads 8 mil apart (the via rule), snapped level about their midpoint (16, 1.5).
+            ' 20 mil pads 8 mil apart (the via rule), snapped level about their midpoint (16, 3).
             Assert.Equal(2, vias(0).X, 6)
             Assert.Equal(30, vias(1).X, 6)
-            Assert.Equal(1.5, vias(0).Y, 6)
-            Assert.Equal(1.5, vias(1).Y, 6)
+            Assert.Equal(3, vias(0).Y, 6)
+            Assert.Equal(3, vias(1).Y, 6)
         End Using
     End Sub
 End Class

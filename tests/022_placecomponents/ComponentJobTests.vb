@@ -93,3 +93,67 @@ Public Class PlacementJobTests
         Assert.Equal({1100.0, 1000.0}, {c2.X, c2.Y})
     End Sub
 End Class
+
+<Collection("form")>
+Public Class NetConnectionJobTests
+    <Fact>
+    Public Sub PartsWhoseNetlinesCrossAreSwapped()
+        Dim doc = Design()
+        ' R1 (net A) and R2 (net B) side by side; their other ends on U1 are the other way round.
+        Dim r1 = Comp(doc, "R1", 0, 0), r2 = Comp(doc, "R2", 100, 0), u1 = Comp(doc, "U1", 50, 1000)
+        Dim a1 = Pin(doc, r1, "1", 0, 0, "A"), b1 = Pin(doc, r2, "1", 0, 0, "B")
+        Dim a2 = Pin(doc, u1, "1", 50, 0, "A"), b2 = Pin(doc, u1, "2", -50, 0, "B")
+        a1.Selected = True : b1.Selected = True
+        Dim messages = Click("cmd_order_comps_by_fromtos_Click", New Action(Sub()
+                                                                              a2.Selected = True
+                                                                              b2.Selected = True
+                                                                          End Sub))
+        Assert.Single(messages)
+        Assert.Equal({100.0, 0.0}, {r1.X, r2.X})
+    End Sub
+
+    <Fact>
+    Public Sub GroupsWhoseNetlinesToTheCommonPartCrossSwapPlaces()
+        Dim doc = Design()
+        ' Group A (R1) on the left wired to U9's right pin; group B (R2) on the right wired to its left pin.
+        Dim r1 = Comp(doc, "R1", 0, 0), r2 = Comp(doc, "R2", 1000, 0), u9 = Comp(doc, "U9", 500, 2000)
+        Pin(doc, r1, "1", 0, 0, "NA") : Pin(doc, r2, "1", 0, 0, "NB")
+        Pin(doc, u9, "1", 500, 0, "NA") : Pin(doc, u9, "2", -500, 0, "NB")
+        Dim unused = Form().Handle
+        Click("cmd_order_groups_by_net_connection_Click")
+        pcbapp.Gui.ActiveCommand.MouseDragWindow(-100, -100, 100, 100)
+        pcbapp.Gui.ActiveCommand.MouseDragWindow(900, -100, 1100, 100)
+        pcbapp.Gui.TerminateCommand()
+        doc.UnSelectAll()
+        r1.Selected = True : r2.Selected = True
+        Click("cmd_select_components_for_net_connection_swap_Click")
+        Assert.Equal({"R1", "R2"}, comp_groups.Select(Function(g) g.GroupName))
+        doc.FindNet("NA").Selected = True : doc.FindNet("NB").Selected = True
+        Click("cmd_continue_ordering_component_groups_Click", DialogResult.No)
+        Assert.Equal({1000.0, 0.0}, {r1.X, r2.X})
+    End Sub
+
+    <Fact>
+    Public Sub GroupsWhoseTraceEndNetlinesCrossSwapPlaces()
+        Dim doc = Design()
+        ' U9's traces run down to (1000,1000) for NA and (0,1000) for NB; netlines go on to R1 (left) and R2 (right).
+        Dim r1 = Comp(doc, "R1", 0, 0), r2 = Comp(doc, "R2", 1000, 0), u9 = Comp(doc, "U9", 500, 2000)
+        Pin(doc, r1, "1", 0, 0, "NA") : Pin(doc, r2, "1", 0, 0, "NB")
+        Pin(doc, u9, "1", 500, 0, "NA") : Pin(doc, u9, "2", -500, 0, "NB")
+        doc.Add(New Trace() With {.Net = doc.FindNet("NA"), .Geometry = New Geometry(New Object(,) {{1000.0, 1000.0}, {2000.0, 1000.0}, {0.0, 0.0}})})
+        doc.Add(New Trace() With {.Net = doc.FindNet("NB"), .Geometry = New Geometry(New Object(,) {{0.0, 0.0}, {2000.0, 1000.0}, {0.0, 0.0}})})
+        doc.Add(New FromTo() With {.Net = doc.FindNet("NA"), .X1 = 1000, .Y1 = 1000, .X2 = 0, .Y2 = 0})
+        doc.Add(New FromTo() With {.Net = doc.FindNet("NB"), .X1 = 0, .Y1 = 1000, .X2 = 1000, .Y2 = 0})
+        Dim unused = Form().Handle
+        Click("cmd_order_groups_by_net_connection_Click")
+        pcbapp.Gui.ActiveCommand.MouseDragWindow(-100, -100, 100, 100)
+        pcbapp.Gui.ActiveCommand.MouseDragWindow(900, -100, 1100, 100)
+        pcbapp.Gui.TerminateCommand()
+        doc.UnSelectAll()
+        r1.Selected = True : r2.Selected = True
+        Click("cmd_select_components_for_net_connection_swap_Click")
+        doc.FindNet("NA").Selected = True : doc.FindNet("NB").Selected = True
+        Click("cmd_t2p_continue_Click")
+        Assert.Equal({1000.0, 0.0}, {r1.X, r2.X})
+    End Sub
+End Class

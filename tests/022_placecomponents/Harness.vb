@@ -26,6 +26,7 @@ Friend Module Harness
     ' gives back the messages shown.
     Function Click(ByVal handler As String, ParamArray answers() As Object) As List(Of String)
         Using u As New User(answers)
+            Form().dlg_save = New Forms.SaveFileDialog()
             GetType(MainForm).GetMethod(handler, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).Invoke(Form(), {Nothing, EventArgs.Empty})
             Return u.Messages
         End Using
@@ -48,14 +49,15 @@ Friend Module Harness
 End Module
 
 ' Stands in for the user at the part's modal dialogs: each message box is recorded and answered with
-' the next queued DialogResult (OK when none is queued); an input box gets the next queued text; a
-' file dialog gets the next queued path.
+' the next queued DialogResult, or OK after doing the next queued Action in the design (OK when none
+' is queued); an input box gets the next queued text; a file dialog gets the next queued path.
 Friend Class User
     Implements IDisposable
     Public ReadOnly Messages As New List(Of String)
     Public ReadOnly Answers As New Queue(Of Object)
     Private WithEvents timer As New Forms.Timer() With {.Interval = 50, .Enabled = True}
     Private ReadOnly handled As New HashSet(Of Forms.Form)
+    Private ReadOnly seen As New Dictionary(Of Forms.Form, Date)
 
     Sub New(ParamArray answers() As Object)
         For Each a In answers
@@ -65,14 +67,20 @@ Friend Class User
 
     Private Sub Tick(sender As Object, e As EventArgs) Handles timer.Tick
         handled.RemoveWhere(Function(x) Not x.Visible)
-        If System.Environment.GetEnvironmentVariable("DBG") = "1" Then Console.WriteLine(String.Join(",", System.Windows.Forms.Application.OpenForms.Cast(Of Forms.Form)().Select(Function(x) x.GetType().Name & ":" & x.Visible)))
         For Each f As System.Windows.Forms.Form In System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form)().ToList()
             If f Is Form() OrElse Not f.Visible OrElse handled.Contains(f) Then Continue For
+            ' A file dialog fills its folder view in the background: give it time to settle.
+            If Not seen.ContainsKey(f) Then seen(f) = Date.Now
+            If f.GetType().Name = "DialogForm" AndAlso Date.Now < seen(f).AddMilliseconds(500) Then Continue For
+            seen.Remove(f)
             handled.Add(f)
             Dim name As String = f.GetType().Name
             If name.Contains("MessageBox") Then
                 Messages.Add(CStr(Field(f, "msgbox_text")))
-                f.DialogResult = If(Answers.Count > 0, CType(Answers.Dequeue(), DialogResult), DialogResult.OK)
+                Dim answer As Object = If(Answers.Count > 0, Answers.Dequeue(), DialogResult.OK)
+                ' An action is what the user does in the design before answering OK.
+                If TypeOf answer Is Action Then CType(answer, Action)() : answer = DialogResult.OK
+                f.DialogResult = CType(answer, DialogResult)
             ElseIf name = "DialogForm" Then
                 Dim owner As Object = Field(f, "owner")
                 CType(Field(owner, "fileNameComboBox"), Forms.Control).Text = CStr(Answers.Dequeue())

@@ -69,15 +69,15 @@ Public Class ShortcutCatalogTests
     <Fact>
     Public Sub UninstallNamesAreTheSetupKeysWithoutTheirSuffix()
         Dim root = "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall"
-        Registry.LocalMachine.CreateSubKey(root & "\SmartClient_is1").Close()
-        Registry.LocalMachine.CreateSubKey(root & "\OtherTool").Close()
+        Registry.LocalMachine.CreateSubKey(root & "\smartclient_is1").Close()
+        Registry.LocalMachine.CreateSubKey(root & "\othertool").Close()
         Try
             Dim names = S.ListUninstallNames()
-            Assert.Contains("SmartClient", names)
-            Assert.DoesNotContain("OtherTool", names)
+            Assert.Contains("smartclient", names)
+            Assert.DoesNotContain("othertool", names)
         Finally
-            Registry.LocalMachine.DeleteSubKeyTree(root & "\SmartClient_is1")
-            Registry.LocalMachine.DeleteSubKeyTree(root & "\OtherTool")
+            Registry.LocalMachine.DeleteSubKeyTree(root & "\smartclient_is1")
+            Registry.LocalMachine.DeleteSubKeyTree(root & "\othertool")
         End Try
     End Sub
 

@@ -97,7 +97,7 @@ Public Class BoardTests
                 Threading.Thread.Sleep(100)
             Next
         End Using
-        Dim ct = doc.Contours().Cast(Of Contour)().Single()
+        Dim ct = doc.Contours().Cast(Of MGCPCB.Contour)().Single()
         Assert.Equal(1000, ct.Extrema.MinX, 0)
         Assert.Equal("Rnd 20", ct.Hole.Name)
     End Sub

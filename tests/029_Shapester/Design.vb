@@ -49,8 +49,10 @@ Public Class Design
             If TypeOf reply Is Action Then CType(reply, Action)() : reply = ""
             Dim box = all.OfType(Of TextBox)().FirstOrDefault()
             If box IsNot Nothing Then box.Text = reply
-            Dim want = If(reply = "No", DialogResult.No, If(all.OfType(Of System.Windows.Forms.Button)().Any(Function(b) b.DialogResult = DialogResult.Yes), DialogResult.Yes, DialogResult.OK))
-            Dim button = all.OfType(Of System.Windows.Forms.Button)().FirstOrDefault(Function(b) b.DialogResult = want)
+            Dim buttons = all.OfType(Of System.Windows.Forms.Button)().ToList()
+            Dim yes = buttons.Any(Function(b) b.DialogResult = DialogResult.Yes OrElse b.Text.Replace("&", "") = "Yes")
+            Dim want = If(reply = "No", DialogResult.No, If(yes, DialogResult.Yes, DialogResult.OK))
+            Dim button = buttons.FirstOrDefault(Function(b) b.DialogResult = want OrElse b.Text.Replace("&", "") = want.ToString())
             If button IsNot Nothing Then button.PerformClick() Else f.DialogResult = want
         Next
     End Sub
@@ -71,7 +73,8 @@ Public Class Design
     End Sub
 
     Public Function Ctl(Of T As Control)(name As String) As T
-        Return CType(GetType(Main_Form).GetField("_" & name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.IgnoreCase).GetValue(Form), T)
+        Dim f = If(GetType(Main_Form).GetField("_" & name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.IgnoreCase), GetType(Main_Form).GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.IgnoreCase))
+        Return CType(f.GetValue(Form), T)
     End Function
 
     Public Shared Function Rect(x1 As Double, y1 As Double, x2 As Double, y2 As Double) As Object

@@ -25,7 +25,7 @@ Public Class Main_Form
   End Sub
 
   Public Function read_direction_file() As Integer
-    Dim filepath As String = Path.Combine(Application.StartupPath(), "dir.txt")
+    Dim filepath As String = Path.Combine(System.Windows.Forms.Application.StartupPath(), "dir.txt")
     Try
       ' The first line that converts to an Integer wins and lines that fail are skipped. If no
       ' line converts, the result is 0. A failed read ends the program.
