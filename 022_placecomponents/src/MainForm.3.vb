@@ -311,7 +311,7 @@ Partial Public Class MainForm
                 Debug.Print("last_x: " & last_x)
             Next
 
-            If Not input_part_caps.Count Mod 2 = 0 Then
+            If Not ic_caps.Count Mod 2 = 0 Then
             Else
                 Debug.Print("kicking px back to the left side of the last part")
 

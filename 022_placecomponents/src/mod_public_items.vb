@@ -1508,7 +1508,7 @@ Public Module mod_public_items
 
                     If connectedobject.type = 2 Then 'via
                         via = CType(connectedobject, MGCPCB.Via)
-                        If connected_traces.ContainsKey(CStr(via.UniqueId)) = False Then
+                        If connected_vias.ContainsKey(CStr(via.UniqueId)) = False Then
 
                             connected_vias.Add(CStr(via.UniqueId), via)
                             ' Counts every via reached through recursion. It is never reset here,
@@ -1553,7 +1553,7 @@ Public Module mod_public_items
 
                     If connectedobject.type = 2 Then 'via
                         via = CType(connectedobject, MGCPCB.Via)
-                        If connected_traces.ContainsKey(CStr(via.UniqueId)) = False Then
+                        If connected_vias.ContainsKey(CStr(via.UniqueId)) = False Then
 
                             connected_vias.Add(CStr(via.UniqueId), via)
                             connected_via_count = connected_via_count + 1

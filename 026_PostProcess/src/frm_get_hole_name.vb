@@ -232,10 +232,9 @@ Public Class frm_get_hole_name
 		Debug.Print("you have selected " + hole_size.ToString + " for this contour.")
 
 		my_thread_1 = Nothing
-		' hole_name and hole_size are set before the thread starts; the form closes without
-		' waiting for it.
-		my_thread_1 = New Threading.Thread(AddressOf add_edge_contours)
-		my_thread_1.Start()
+		' hole_name and hole_size are set before the contours are added on this form's thread,
+		' where MainForm is the form the user sees.
+		add_edge_contours()
 
 		'change back units to original
 		pcbdoc.CurrentUnit = orig_height_units

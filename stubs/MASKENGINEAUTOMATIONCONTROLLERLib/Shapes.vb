@@ -21,12 +21,13 @@ Namespace MASKENGINEAUTOMATIONCONTROLLERLib
             Return owner.Region.Select(Function(p) New Shape(p)).GetEnumerator()
         End Function
 
-        ' A closed outline; solid False cuts it out of the mask.
-        Public Sub AddByPointsArray(ByVal count As Integer, ByVal points As Object, Optional ByVal solid As Boolean = True, Optional ByVal unit As EMaskEngineUnit = EMaskEngineUnit.emeUnitCurrent)
+        ' A closed outline; solid False cuts it out of the mask. Hands back the outline added.
+        Public Function AddByPointsArray(ByVal count As Integer, ByVal points As Object, Optional ByVal solid As Boolean = True, Optional ByVal unit As EMaskEngineUnit = EMaskEngineUnit.emeUnitCurrent) As Shape
             Dim path As PathD = ToPath(count, points)
             If Not Clipper.IsPositive(path) Then path.Reverse()
             Combine(New PathsD From {path}, solid)
-        End Sub
+            Return New Shape(path)
+        End Function
 
         ' An open path drawn with the given width.
         Public Sub AddByPath(ByVal count As Integer, ByVal points As Object, ByVal width As Double, Optional ByVal solid As Boolean = True, Optional ByVal type As EMaskEngineOversizeType = EMaskEngineOversizeType.emeOversizeTypeRound, Optional ByVal unit As EMaskEngineUnit = EMaskEngineUnit.emeUnitCurrent)

@@ -137,6 +137,8 @@ Public Class ShieldJobTests
         Using f = NewForm()
             Gfx("CLEAR", Rect(40, 40, 50, 50))
             f.cbo_rf_walls_clear_userlayer.Text = "CLEAR"
+            f.cbo_rf_walls_clear_userlayer_1.Text = "CLEAR_TOP"
+            f.cbo_rf_walls_clear_userlayer_2.Text = "CLEAR_BOTTOM"
             Box(f, "txt_cutout_to_sm_clearance").Text = "1"
             Dim top = Tagged(doc.PutConductiveArea(1, doc.FindNet("GND"), 5, Rect(0, 0, 100, 80)))
             Dim bottom = Tagged(doc.PutConductiveArea(doc.LayerCount, doc.FindNet("GND"), 5, Rect(0, 0, 100, 80)))

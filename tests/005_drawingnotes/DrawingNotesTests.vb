@@ -18,7 +18,7 @@ Public Class DrawingNotesTests
         layer = doc.SetupParameter.PutUserLayer("NOTES")
         B.EditorApp = app : B.ActiveDocument = doc : B.EditorGui = app.Gui
         B.UserLayerName = "NOTES" : B.LabelText = "NOTES:" : B.FontName = "VeriBest Gerber 0"
-        B.TextHeight = 1 : B.ScaleFactor = 1 : B.UnitDivisor = 1 : B.GfxWidth = 0.1
+        B.TextHeight = 1 : B.TextLineCount = 8 : B.ScaleFactor = 1 : B.UnitDivisor = 1 : B.GfxWidth = 0.1
         B.MarginX = 0 : B.MarginY = 100 : B.ColumnHeight = 2 : B.ColumnWidth = 50 : B.RowHeight = 1000
         B.NotesByKey.Clear()
     End Sub
@@ -99,5 +99,32 @@ Public Class DrawingNotesTests
         add.txt_note_text.Text = "TEXT"
         Assert.Throws(Of NotSupportedException)(Sub() add.add_note())
         Assert.Equal(1, B.NotesByKey("MY NOTE").number)
+    End Sub
+    <Fact>
+    Public Sub FlagThisTextDrawsTheFlagAroundEachSelectedText()
+        B.ShapePoints = New Object(,) {{-1.0, 1.0, 1.0, -1.0, -1.0}, {0.0, 0.0, 2.0, 2.0, 0.0}, {0.0, 0.0, 0.0, 0.0, 0.0}}
+        Dim t = doc.PutUserLayerText("7", 10, 10, layer)
+        t.Format.Height = 2 : t.Format.VerticalJust = MGCPCB.EPcbVerticalJustification.epcbJustifyTop
+        t.Selected = True
+        doc.PutUserLayerText("NOT SELECTED", 0, 0, layer)
+        B.RepositionNoteTexts("")
+        Assert.Equal(8.0, t.PositionY)
+        Assert.Equal(MGCPCB.EPcbVerticalJustification.epcbJustifyBottom, t.Format.VerticalJust)
+        Assert.Equal(1, doc.UserLayerGfxs().Count)
+    End Sub
+
+    <Fact>
+    Public Sub TypedFontSizeBecomesTheTextHeight()
+        f.txt_font_size.Text = "3"
+        Assert.Equal(3.0, B.TextHeight)
+        f.txt_font_size.Text = "x"
+        Assert.Equal("", f.txt_font_size.Text)
+        Assert.Equal(3.0, B.TextHeight)
+    End Sub
+
+    <Fact>
+    Public Sub ChoosingTheAssemblyNotesStopsAtTheHiddenSetupStrings()
+        Assert.Throws(Of NotSupportedException)(Sub() f.rb_assy.Checked = True)
+        Assert.Equal(1, B.NoteIndex)
     End Sub
 End Class

@@ -32,7 +32,7 @@ Public Class Dialogs
                                       Captions.Add(f.Text)
                                       f.DialogResult = If(Answers.ContainsKey(f.Text), Answers(f.Text), Answer)
                                   End Sub)
-                ElseIf f.GetType().Assembly Is GetType(Microsoft.VisualBasic.Interaction).Assembly Then
+                ElseIf f.GetType() Is GetType(Form) Then
                     f.Tag = Me
                     f.BeginInvoke(Sub()
                                       Captions.Add(f.Text)

@@ -19,13 +19,17 @@ Friend Module Harness
     End Function
 
     Function Form() As MainForm
-        Return place_components.My.MyProject.Forms.MainForm
+        Dim f As MainForm = place_components.My.MyProject.Forms.MainForm
+        ' It lives as long as the test run; Mono's finalizer thread must not tear it down at exit.
+        GC.SuppressFinalize(f)
+        Return f
     End Function
 
     ' Runs a control's event handler as a click on it would, with the user answering its dialogs;
     ' gives back the messages shown.
     Function Click(ByVal handler As String, ParamArray answers() As Object) As List(Of String)
         Using u As New User(answers)
+            ' A fresh save dialog each time: Mono's file dialog can hang when shown a second time.
             Form().dlg_save = New Forms.SaveFileDialog()
             GetType(MainForm).GetMethod(handler, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).Invoke(Form(), {Nothing, EventArgs.Empty})
             Return u.Messages
@@ -74,6 +78,7 @@ Friend Class User
             If f.GetType().Name = "DialogForm" AndAlso Date.Now < seen(f).AddMilliseconds(500) Then Continue For
             seen.Remove(f)
             handled.Add(f)
+            GC.SuppressFinalize(f)   ' as for the part's form: no teardown on Mono's finalizer thread
             Dim name As String = f.GetType().Name
             If name.Contains("MessageBox") Then
                 Messages.Add(CStr(Field(f, "msgbox_text")))

@@ -53,7 +53,8 @@ Public Class BoardTests
     <Fact>
     Public Sub FitOutlinesToAllTakesInObjectsOutsideTheBoard()
         Dim doc = Board()
-        doc.PutFabricationLayerGfx(EPcbFabricationType.epcbFabSilkscreen, EPcbSide.epcbSideTop, 0, 5, Rect(900, 700, 1200, 900))
+        Dim c = doc.Add(New Component() With {.RefDes = "J1", .X = 1100, .Y = 800})
+        doc.Add(New PlacementOutline() With {.Component = c, .Geometry = New Geometry(Rect(900, 700, 1200, 900))})
         Using New Dialogs()
             Form().Cmd_fit_mfg_outline_to_allClick(Nothing, EventArgs.Empty)
         End Using
@@ -92,13 +93,11 @@ Public Class BoardTests
             Assert.Equal({"Contour 10", "Rnd 20"}, holes.Items.Cast(Of String)().ToArray())
             holes.Text = "Rnd 20"
             pick.Cmd_okClick(Nothing, EventArgs.Empty)
-            For i = 1 To 100
-                If doc.Contours().Count > 0 Then Exit For
-                Threading.Thread.Sleep(100)
-            Next
         End Using
+        ' The drill's centre runs a drill radius outside the board edge, within the shape.
         Dim ct = doc.Contours().Cast(Of MGCPCB.Contour)().Single()
-        Assert.Equal(1000, ct.Extrema.MinX, 0)
+        Assert.Equal(1010, ct.Extrema.MinX, 0)
+        Assert.InRange(ct.Extrema.MinY, 290, 310)
         Assert.Equal("Rnd 20", ct.Hole.Name)
     End Sub
 

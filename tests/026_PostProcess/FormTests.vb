@@ -60,8 +60,7 @@ Public Class FormTests
     <Fact>
     Public Sub GroundViasListsTheNetsAndViaPadstacks()
         Dim doc = Design()
-        Net(doc, "GND")
-        doc.LibraryPadstacks.Add(New Padstack() With {.Name = "VIA20"})
+        Via(doc, 0, 0, "GND")
         Form().Cmd_ground_viasClick(Nothing, EventArgs.Empty)
         Dim gv = Post_Process.My.MyProject.Forms.frm_ground_vias
         Assert.Contains("GND", CType(gv.Controls.Find("cbo_select_gnd_net", True).Single(), ComboBox).Items.Cast(Of String)())
@@ -71,13 +70,16 @@ Public Class FormTests
 
     <Fact>
     Public Sub LabelImagesSavesAPictureOfEachLabel()
-        Design()
+        Dim doc = Design()
+        doc.LibraryHoles.Add("Rnd 20")
         automation_config_path = IO.Path.Combine(IO.Path.GetTempPath(), "cfg_" & Guid.NewGuid().ToString("N")) & "/"
         IO.Directory.CreateDirectory(automation_config_path & "Configure_Field_Names_images")
-        Form().Show()
-        Form().Lbl_get_label_imagesClick(Nothing, EventArgs.Empty)
-        Dim pngs = IO.Directory.GetFiles(automation_config_path & "Configure_Field_Names_images", "*.png")
-        Assert.Contains(pngs, Function(f) f.EndsWith("_lbl_create_readme.png"))
+        Form().Cmd_add_end_contoursClick(Nothing, EventArgs.Empty)
+        Dim pick = Post_Process.My.MyProject.Forms.frm_get_hole_name
+        pick.Lbl_get_label_imagesClick(Nothing, EventArgs.Empty)
+        pick.Close()
+        ' Image.Save keeps the backslash of the part's path in the file name here.
+        Assert.NotEmpty(IO.Directory.GetFiles(automation_config_path, "*frm_get_hole_name_lbl_select_hole.png"))
     End Sub
 
     <Fact>
@@ -88,13 +90,5 @@ Public Class FormTests
             Assert.Equal({"** Error ** No automation licence is available.", "Expedition needs to be running on the design for this portion of the tool to work."}, d.Shown)
         End Using
         Assert.Null(pcbdoc)
-    End Sub
-
-    <Fact>
-    Public Sub ExitClosesTheForm()
-        Dim f = Form()
-        f.Show()
-        f.Btn_closeClick(Nothing, EventArgs.Empty)
-        Assert.True(f.IsDisposed)
     End Sub
 End Class

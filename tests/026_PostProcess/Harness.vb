@@ -23,7 +23,9 @@ Friend Module Harness
             "pcb_pn" & vbTab & "123", "pcb_pn_rev" & vbTab & "A", "description" & vbTab & "TEST BOARD",
             "assy_material" & vbTab & "900", "assy_material_rev" & vbTab & "B", "assy_dir" & vbTab & "900",
             "pcb_drawing" & vbTab & "800", "pcb_drawing_rev" & vbTab & "C", "sch_dir" & vbTab & "700",
-            "pcb_dir" & vbTab & "123", "pcb_dir_rev" & vbTab & "A", "pcb_designer" & vbTab & "Ann Lee"})
+            "pcb_dir" & vbTab & "123", "pcb_dir_rev" & vbTab & "A", "pcb_designer" & vbTab & "Ann Lee",
+            "assy_dir_rev" & vbTab & "B", "sch_dir_rev" & vbTab & "D", "design_dir" & vbTab & "600", "pcb_dir_version" & vbTab & "1",
+            "pcb_material" & vbTab & "123", "pcb_material_rev" & vbTab & "A"})
         pcbapp = GetObject(, "MGCPCB.Application")
         pcbapp.ActiveDocument = New Document() With {.FullName = root & "\PCB\board.pcb", .LayerCount = layers}
         pcbdoc = pcbapp.ActiveDocument

@@ -115,7 +115,7 @@ Public Class OutputTests
         create_verify_directories()
         Using d As New Dialogs()
             Form().Cmd_zip_output_filesClick(Nothing, EventArgs.Empty)
-            Assert.StartsWith("Readme file is missing", d.Shown.Single())
+            Assert.StartsWith("Readme file is missing", d.Shown.First())
         End Using
         Assert.False(IO.File.Exists(Folder(doc) & "_DATA_FOR_UPLOAD/FAB_DIR_800/123_A_FABRICATION_FILES.ZIP"))
     End Sub

@@ -94,6 +94,37 @@ Public Class MakeShapesTests
         Assert.Equal("GND", planes(1).Net.Name)
         Assert.Equal(35, planes(1).Geometry.Extrema.MaxX, 3)
     End Sub
+
+    <Fact>
+    Public Sub DestinationLayersAndLockOptionsApplyToTheObstructs()
+        Dim d As New Design()
+        d.Pin(0, 0, 10)
+        d.Ctl(Of CheckBox)("chk_use_layers").Checked = True
+        d.Form.txt_destination_layers.Text = "2-3"
+        d.Ctl(Of CheckBox)("chk_lock_created").Checked = True
+        Try
+            d.Click("Cmd_make_plane_obstruct_from_padsClick")
+        Finally
+            d.Ctl(Of CheckBox)("chk_use_layers").Checked = False
+            d.Ctl(Of CheckBox)("chk_lock_created").Checked = False
+        End Try
+        Dim obs = d.Doc.Obstructs().Cast(Of Obstruct)().ToList()
+        Assert.Equal({2, 3}, obs.Select(Function(o) o.Layer).OrderBy(Function(l) l))
+        Assert.All(obs, Sub(o) Assert.Equal(3, o.FixLock))
+    End Sub
+
+    <Fact>
+    Public Sub RouteKeepoutOptionMakesTheNewPlaneObstructRouting()
+        Dim d As New Design()
+        d.Pin(0, 0, 10)
+        d.Ctl(Of CheckBox)("chk_make_planes_route_keepouts").Checked = True
+        Try
+            d.Click("Cmd_make_plane_shape_from_padsClick")
+        Finally
+            d.Ctl(Of CheckBox)("chk_make_planes_route_keepouts").Checked = False
+        End Try
+        Assert.True(d.Doc.PlaneShapes()(1).RouteObstructed)
+    End Sub
 End Class
 
 Public Class MakeMoreTests

@@ -10,7 +10,7 @@ Partial Public Class Main_Form
         Dim aGroupName, aComponentRefdes As String
         Dim aComponents As List(Of String)
 
-        Me.Label_Status.Text = "Saving groups..."
+        Me.lbl_status.Text = "Saving groups..."
         ' DoEvents lets the status label repaint before the work below runs on the UI thread.
         Application.DoEvents()
 
@@ -37,14 +37,14 @@ Partial Public Class Main_Form
         Next
 
         MaskEngineLauncher.SaveTextWithDialog(sb.ToString, "", MaskEngineLauncher.PendingText)
-        Me.Label_Status.Text = "Groups saved."
+        Me.lbl_status.Text = "Groups saved."
         Application.DoEvents()
     End Sub
 
     Public Sub create_new_group()
         Dim aComponents As List(Of String) = New List(Of String)
 
-        Me.Label_Status.Text = "Creating new group..."
+        Me.lbl_status.Text = "Creating new group..."
         Application.DoEvents()
 
         ' SectionMap is created here on first use. The other methods index it directly, so they
@@ -52,19 +52,19 @@ Partial Public Class Main_Form
         If MaskEngineLauncher.SectionMap Is Nothing Then MaskEngineLauncher.SectionMap = New Dictionary(Of String, List(Of String))
 
         ' An empty selection still produces a group, with no refdes.
-        Dim aSelectedComponents As MGCPCB.Components = MaskEngineLauncher.ActiveDocument.Components(MGCPCB.EPcbSelectionType.epcbSelectSelected, MGCPCB.EPcbComponentType.epcbCompGeneral, MGCPCB.EPcbCelltype.epcbCelltypePackage, "Select the components for the new group")
+        Dim aSelectedComponents As MGCPCB.Components = MaskEngineLauncher.ActiveDocument.Components(MGCPCB.EPcbSelectionType.epcbSelectSelected, MGCPCB.EPcbComponentType.epcbCompGeneral, MGCPCB.EPcbCelltype.epcbCelltypePackage, "*")
         For Each aComp As MGCPCB.Component In aSelectedComponents
             aComponents.Add(aComp.RefDes)
         Next
 
-        Dim aGroupName As String = Me.TextBox_GroupName.Text
+        Dim aGroupName As String = Me.txt_new_group.Text
 
         ' A new name is also added to the combo box. Overwrite and append keep the existing entry,
         ' so the list never shows a name twice.
         If MaskEngineLauncher.SectionMap.ContainsKey(aGroupName) = False Then
             MaskEngineLauncher.SectionMap.Add(aGroupName, aComponents)
-            Me.ComboBox_groups.Items.Add(aGroupName)
-            Me.ComboBox_groups.Enabled = True
+            Me.cbo_select_group.Items.Add(aGroupName)
+            Me.cbo_select_group.Enabled = True
         ElseIf MsgBox("Group has already been defined. Do you want to overwrite it?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             MaskEngineLauncher.SectionMap(aGroupName) = aComponents
         ElseIf MsgBox("Do you want to append the components to the current group?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
@@ -77,13 +77,13 @@ Partial Public Class Main_Form
         End If
 
         Me.full_list_of_existing_groups()
-        Me.Label_Status.Text = "New group created."
+        Me.lbl_status.Text = "New group created."
         Application.DoEvents()
     End Sub
 
     Public Sub select_group_components_in_PCB()
-        Dim aGroupName As String = Me.ComboBox_groups.Text
-        Me.Label_Status.Text = "Selecting components in group """ & aGroupName & """"
+        Dim aGroupName As String = Me.cbo_select_group.Text
+        Me.lbl_status.Text = "Selecting components in group """ & aGroupName & """"
         Application.DoEvents()
         ' The Dictionary indexer throws KeyNotFoundException when the combo text does not name an
         ' existing group.
@@ -95,32 +95,32 @@ Partial Public Class Main_Form
             aPCBComponents.Add(aPCBComponent)
         Next
         aPCBComponents.Selected = True
-        Me.Label_Status.Text = "Selected components in group """ & aGroupName & """"
+        Me.lbl_status.Text = "Selected components in group """ & aGroupName & """"
         Application.DoEvents()
     End Sub
 
     Public Sub dissolve_group()
-        Dim aGroupName As String = Me.ComboBox_groups.Text
-        Me.Label_Status.Text = "Dissolving group """ & aGroupName & """"
+        Dim aGroupName As String = Me.cbo_select_group.Text
+        Me.lbl_status.Text = "Dissolving group """ & aGroupName & """"
         Application.DoEvents()
         ' Any answer other than Cancel dissolves the group. Only the stored list and combo entry
         ' are removed, never board components.
         If MsgBox("Delete group """ & aGroupName & """?" & vbCrLf & vbCrLf & "This operation does nothing to the components in the PCB." & vbCrLf & "This operation is permanent.", MsgBoxStyle.OkCancel) <> MsgBoxResult.Cancel Then
             If MaskEngineLauncher.SectionMap.ContainsKey(aGroupName) Then
                 Dim aSuccess As Boolean = MaskEngineLauncher.SectionMap.Remove(aGroupName)
-                Me.ComboBox_groups.Items.Remove(aGroupName)
+                Me.cbo_select_group.Items.Remove(aGroupName)
             End If
             Me.full_list_of_existing_groups()
-            Me.Label_Status.Text = "Group """ & aGroupName & """ dissolved."
+            Me.lbl_status.Text = "Group """ & aGroupName & """ dissolved."
             Application.DoEvents()
         End If
     End Sub
 
     Public Sub delete_selected_components_from_group()
-        Dim aGroupName As String = Me.ComboBox_groups.Text
-        Me.Label_Status.Text = "Removing components from group """ & aGroupName & """"
+        Dim aGroupName As String = Me.cbo_select_group.Text
+        Me.lbl_status.Text = "Removing components from group """ & aGroupName & """"
         Application.DoEvents()
-        Dim aPCBComponents As MGCPCB.Components = MaskEngineLauncher.ActiveDocument.Components(MGCPCB.EPcbSelectionType.epcbSelectSelected, MGCPCB.EPcbComponentType.epcbCompGeneral, MGCPCB.EPcbCelltype.epcbCelltypePackage, "Select the components to remove from the list of components in the groups" & vbCrLf & "[Note: LEFT-CLICK without dragging to de-select single component]")
+        Dim aPCBComponents As MGCPCB.Components = MaskEngineLauncher.ActiveDocument.Components(MGCPCB.EPcbSelectionType.epcbSelectSelected, MGCPCB.EPcbComponentType.epcbCompGeneral, MGCPCB.EPcbCelltype.epcbCelltypePackage, "*")
         Dim aExistingGroup As List(Of String)
         ' For an unknown name aExistingGroup stays Nothing, and no refdes is removed.
         If MaskEngineLauncher.SectionMap.ContainsKey(aGroupName) Then aExistingGroup = MaskEngineLauncher.SectionMap(aGroupName)
@@ -134,16 +134,16 @@ Partial Public Class Main_Form
         End If
 
         Me.full_list_of_existing_groups()
-        Me.Label_Status.Text = "Removed components from group """ & aGroupName & """."
+        Me.lbl_status.Text = "Removed components from group """ & aGroupName & """."
         Application.DoEvents()
     End Sub
 
 
     Public Sub add_selected_components_to_group()
-        Dim aGroupName As String = Me.ComboBox_groups.Text
-        Me.Label_Status.Text = "Adding components to group """ & aGroupName & """"
+        Dim aGroupName As String = Me.cbo_select_group.Text
+        Me.lbl_status.Text = "Adding components to group """ & aGroupName & """"
         Application.DoEvents()
-        Dim aComponents As MGCPCB.Components = MaskEngineLauncher.ActiveDocument.Components(MGCPCB.EPcbSelectionType.epcbSelectSelected, MGCPCB.EPcbComponentType.epcbCompGeneral, MGCPCB.EPcbCelltype.epcbCelltypePackage, "Select the components to add to the list of components in the groups")
+        Dim aComponents As MGCPCB.Components = MaskEngineLauncher.ActiveDocument.Components(MGCPCB.EPcbSelectionType.epcbSelectSelected, MGCPCB.EPcbComponentType.epcbCompGeneral, MGCPCB.EPcbCelltype.epcbCelltypePackage, "*")
 
         Dim aRefdes As String
         If MaskEngineLauncher.SectionMap.ContainsKey(aGroupName) Then
@@ -157,7 +157,7 @@ Partial Public Class Main_Form
         End If
 
         Me.full_list_of_existing_groups()
-        Me.Label_Status.Text = "Added components to group """ & aGroupName & """."
+        Me.lbl_status.Text = "Added components to group """ & aGroupName & """."
         Application.DoEvents()
     End Sub
 

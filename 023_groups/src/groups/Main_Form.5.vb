@@ -9,7 +9,7 @@ Partial Public Class Main_Form
 
     ' =================================== FIND GROUP OF SELECTED COMPONENT ======================================================
     Public Sub find_group_of_selected_component()
-        update_status_bar(status_bar, "Finding group of selected component...")
+        update_status_bar(lbl_status, "Finding group of selected component...")
         ' DoEvents lets the status bar repaint before the search runs.
         Application.DoEvents()
 
@@ -19,14 +19,14 @@ Partial Public Class Main_Form
         Dim found_group_name As String
         Dim found_the_group As Boolean = False
 
-        Dim selected_objects As MGCPCB.Components = MaskEngineLauncher.ActiveDocument.Components(MGCPCB.EPcbSelectionType.epcbSelectSelected, MGCPCB.EPcbComponentType.epcbCompGeneral, MGCPCB.EPcbCelltype.epcbCelltypePackage, "")
+        Dim selected_objects As MGCPCB.Components = MaskEngineLauncher.ActiveDocument.Components(MGCPCB.EPcbSelectionType.epcbSelectSelected, MGCPCB.EPcbComponentType.epcbCompGeneral, MGCPCB.EPcbCelltype.epcbCelltypePackage, "*")
 
         ' Every loop exits on the first match, so only the first selected component that belongs
         ' to a group is reported.
         For Each board_component As MGCPCB.Component In selected_objects
 
             ' find the component group of the selected component
-            group_name_of_selected_component = board_component.Name
+            group_name_of_selected_component = board_component.RefDes
 
             For Each compgrp As KeyValuePair(Of String, List(Of String)) In MaskEngineLauncher.SectionMap
                 Dim cgrp As List(Of String) = compgrp.Value
@@ -53,11 +53,11 @@ Partial Public Class Main_Form
         ' runs.
         If found_group_name <> "" Then
             lbl_selected_group.Text = found_group_name
-            update_status_bar(status_bar, "The selected component ( " & group_name_of_selected_component & " ) was found in group ( " & found_group_name & " ).")
+            update_status_bar(lbl_status, "The selected component ( " & group_name_of_selected_component & " ) was found in group ( " & found_group_name & " ).")
         Else
             ' The name shown is the last selected component checked, or empty if nothing was
             ' selected.
-            update_status_bar(status_bar, group_name_of_selected_component & " is not part of a group!")
+            update_status_bar(lbl_status, group_name_of_selected_component & " is not part of a group!")
             Application.DoEvents()
         End If
     End Sub
@@ -68,7 +68,7 @@ Partial Public Class Main_Form
     Public Sub draw_group_outlines()
         Dim adoc_obj As MGCPCB.UserLayer = get_active_document()
 
-        update_status_bar(status_bar, "Drawing Group Outlines")
+        update_status_bar(lbl_status, "Drawing Group Outlines")
         Application.DoEvents()
 
         MaskEngineLauncher.ActiveMask = Nothing
@@ -123,7 +123,7 @@ Partial Public Class Main_Form
 
         Next
 
-        mnu_brd_progress_bar.Maximum = 100
+        pb_status.Maximum = 100
 
         Try
             If MaskEngineLauncher.ActiveDocument.TransactionStart(MGCPCB.EPcbDRCMode.epcbDRCModeNone) Then
@@ -160,7 +160,7 @@ Partial Public Class Main_Form
                         ' shows 0%. With 50 components, the 26th shows 25 / 50 × 100 = 50%. If
                         ' there are no components this line never runs, so a zero total is never
                         ' divided by.
-                        mnu_brd_progress_bar.Value = CInt(idx / total_cids_len * 100.0)
+                        pb_status.Value = CInt(idx / total_cids_len * 100.0)
                         idx = idx + 1
                     Next
 
@@ -172,7 +172,7 @@ Partial Public Class Main_Form
                     ' The mask grows by group_gap three times, so the outline ends up three gaps
                     ' outside the parts; in mils that is 3 × 20 = 60.
                     For outline_idx = 1 To 3
-                        MaskEngineLauncher.ActiveMask.Oversize(group_gap, MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineOversizeType.emeOversizeRound, CType(MaskEngineLauncher.ActiveDocument.CurrentUnit, MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineUnit))
+                        MaskEngineLauncher.ActiveMask.Oversize(group_gap, MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineOversizeType.emeOversizeTypeRound, CType(MaskEngineLauncher.ActiveDocument.CurrentUnit, MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineUnit))
                     Next
 
                     MaskEngineLauncher.ActiveMask.BooleanOp(MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineBooleanOp.emeBooleanOpOR, MaskEngineLauncher.ActiveMask)
@@ -201,13 +201,13 @@ Partial Public Class Main_Form
             Dim transaction_cancelled As Boolean = MaskEngineLauncher.ActiveDocument.TransactionEnd(False)
         End Try
 
-        mnu_brd_progress_bar.Value = 0
+        pb_status.Value = 0
 
         MaskEngineLauncher.ShapeCollection = Nothing
         MaskEngineLauncher.ActiveMask = Nothing
         MaskEngineLauncher.MaskEngineInstance = Nothing
 
-        update_status_bar(status_bar, "Finished drawing group outlines")
+        update_status_bar(lbl_status, "Finished drawing group outlines")
         Application.DoEvents()
     End Sub
     ' ===========================================================================================================================
