@@ -19,7 +19,7 @@ Public Class DrawingNotesTests
         B.EditorApp = app : B.ActiveDocument = doc : B.EditorGui = app.Gui
         B.UserLayerName = "NOTES" : B.LabelText = "NOTES:" : B.FontName = "VeriBest Gerber 0"
         B.TextHeight = 1 : B.TextLineCount = 8 : B.ScaleFactor = 1 : B.UnitDivisor = 1 : B.GfxWidth = 0.1
-        B.MarginX = 0 : B.MarginY = 100 : B.ColumnHeight = 2 : B.ColumnWidth = 50 : B.RowHeight = 1000
+        B.LeaderLength = 0 : B.MarginX = 0 : B.MarginY = 100 : B.ColumnHeight = 2 : B.ColumnWidth = 50 : B.RowHeight = 1000
         B.NotesByKey.Clear()
     End Sub
 
@@ -70,6 +70,7 @@ Public Class DrawingNotesTests
         B.NoteCount = 0
         f.add_leader()
         f.cmd.MouseClick(0, 0)
+        doc.ActiveView.MousePositionX = 10 : doc.ActiveView.MousePositionY = 5
         f.cmd.MouseMove(10, 5)
         f.cmd.MouseClick(10, 5)
         ' The arrow head and the two legs of the leader.
@@ -84,12 +85,14 @@ Public Class DrawingNotesTests
         dialogs.Typed = "SEE NOTE 4"
         f.add_leader()
         f.cmd.MouseClick(0, 0)
+        doc.ActiveView.MousePositionX = -10 : doc.ActiveView.MousePositionY = 5
+        f.cmd.MouseMove(-10, 5)
         f.cmd.MouseMove(-10, 5)
         f.cmd.MouseClick(-10, 5)
         Dim t = doc.UserLayerTexts().Cast(Of MGCPCB.UserLayerText)().Single()
         Assert.Equal("SEE NOTE 4", t.TextString)
-        ' Left of its knee the text is nudged right by NudgeDistance.
-        Assert.Equal(-8.0, t.PositionX)
+        ' A leader drawn to the left ends in right-side text, pulled back by NudgeDistance.
+        Assert.Equal(-12.0, t.PositionX)
     End Sub
 
     <Fact>
@@ -126,5 +129,36 @@ Public Class DrawingNotesTests
     Public Sub ChoosingTheAssemblyNotesStopsAtTheHiddenSetupStrings()
         Assert.Throws(Of NotSupportedException)(Sub() f.rb_assy.Checked = True)
         Assert.Equal(1, B.NoteIndex)
+    End Sub
+    <Fact>
+    Public Sub ChoosingAFlagSymbolMakesItTheCurrentShape()
+        Dim square As New flag() With {.ptary = New Object(,) {{0.0, 1.0}, {0.0, 1.0}, {0.0, 0.0}}}
+        B.FlagsByKey("3") = square
+        Dim sel = drawing_notes.My.MyProject.Forms.frm_select_flag
+        sel.eval = True
+        sel.evaluate_radio_buttons(sel.rb_flag_square_sharp.Name)
+        Assert.Equal(3, B.FlagId)
+        Assert.Same(square, B.CurrentFlag)
+        Assert.Same(square.ptary, B.ShapePoints)
+    End Sub
+
+    <Fact>
+    Public Sub LeaderWithFlagCalloutPutsTheFlagAtTheLeaderEnd()
+        Dim square As New flag() With {.ptary = New Object(,) {{0.0, 2.0, 2.0, 0.0, 0.0}, {0.0, 0.0, 2.0, 2.0, 0.0}, {0.0, 0.0, 0.0, 0.0, 0.0}},
+                                       .left_leader_point = New pt_dbl() With {.x = 0, .y = 1}, .right_leader_point = New pt_dbl() With {.x = 2, .y = 1}}
+        B.FlagsByKey("3") = square : B.FlagId = 3 : B.ShapePoints = square.ptary
+        B.NoteCount = 2
+        dialogs.Typed = "4"
+        f.add_leader()
+        f.cmd.MouseClick(0, 0)
+        doc.ActiveView.MousePositionX = 10 : doc.ActiveView.MousePositionY = 5
+        f.cmd.MouseMove(10, 5)
+        f.cmd.MouseMove(10, 5)
+        f.cmd.MouseClick(10, 5)
+        Assert.Equal({"4"}, Texts())
+        ' A leader drawn to the right takes the flag by its left leader point, at the leader's end.
+        Dim flagGfx = doc.UserLayerGfxs().Cast(Of MGCPCB.UserLayerGfx)().Last()
+        Assert.Equal(10.0, CDbl(flagGfx.Geometry.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)(0, 0)))
+        Assert.Equal(4.0, CDbl(flagGfx.Geometry.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)(1, 0)))
     End Sub
 End Class

@@ -1015,10 +1015,9 @@ ExitHere:
             Dim secondParts() As String = Regex.Split(second, ";")
 
             Dim index As Integer
-            ' Each UBound is reduced by one, so the last segment of either string is never
-            ' compared. Example: "1;2;x" against "1;3;y" compares segments 0 and 1 and returns
-            ' False at 2 < 3. A string with no ";" compares nothing and yields True.
-            For index = 0 To (Math.Min(UBound(firstParts) - 1, UBound(secondParts) - 1))
+            ' Segments are compared in order up to the shorter string's last. Example: "1;2;x"
+            ' against "1;3;y" returns False at 2 < 3, and "1" against "2" returns False.
+            For index = 0 To (Math.Min(UBound(firstParts), UBound(secondParts)))
 
                 If firstParts(index) <> secondParts(index) Then
                     ' Only first's segment is tested with IsNumeric, so CDbl raises if second's

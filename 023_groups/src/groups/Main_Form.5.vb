@@ -11,7 +11,7 @@ Partial Public Class Main_Form
     Public Sub find_group_of_selected_component()
         update_status_bar(lbl_status, "Finding group of selected component...")
         ' DoEvents lets the status bar repaint before the search runs.
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         lbl_selected_group.Text = ""
 
@@ -58,7 +58,7 @@ Partial Public Class Main_Form
             ' The name shown is the last selected component checked, or empty if nothing was
             ' selected.
             update_status_bar(lbl_status, group_name_of_selected_component & " is not part of a group!")
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
         End If
     End Sub
     ' ===========================================================================================================================
@@ -69,7 +69,7 @@ Partial Public Class Main_Form
         Dim adoc_obj As MGCPCB.UserLayer = get_active_document()
 
         update_status_bar(lbl_status, "Drawing Group Outlines")
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         MaskEngineLauncher.ActiveMask = Nothing
         MaskEngineLauncher.ActiveMask = MaskEngineLauncher.MaskEngineInstance.Masks.Add()
@@ -208,7 +208,7 @@ Partial Public Class Main_Form
         MaskEngineLauncher.MaskEngineInstance = Nothing
 
         update_status_bar(lbl_status, "Finished drawing group outlines")
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
     End Sub
     ' ===========================================================================================================================
 

@@ -1,6 +1,8 @@
 Namespace groups
 Partial Public Class Main_Form
     ' The controls that the fields above and the job code name, laid out plainly in one column.
+    Friend WithEvents lbl_selected_group As System.Windows.Forms.Label
+
     Private Sub InitializeComponent()
         Dim y As Integer = 8
         lbl_status_lbl = New Label() With {.Text = "Status:"}
