@@ -57,9 +57,9 @@ Public Class frm_choose_differential_impedance
                     EditorBridge.NoteRows.Add(newrow)
                 End If
             Next
-            ' Layers are merged without duplicates and sorted as text, e.g. "1,3" and "3,2" give
-            ' "1,2,3", though "10" sorts before "2".
-            newrow_string = newrow_string.Replace(vbCrLf, "")
+            ' Layer lists ("2-5" as loaded, "1,3" once combined) are merged without duplicates and
+            ' sorted as numbers, e.g. "1,3" and "3-2" give "1,2,3".
+            newrow_string = newrow_string.Replace(vbCrLf, "").Replace("-", ",")
             tmp_char_array = Split(newrow_string, ",")
             For i = 0 To UBound(tmp_char_array)
                 If Not tmp_list.Contains(tmp_char_array(i)) Then

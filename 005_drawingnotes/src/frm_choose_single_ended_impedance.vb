@@ -75,7 +75,7 @@ Public Class frm_choose_single_ended_impedance
         Next
 
 
-        new_entry = new_entry.Replace(" ", "")
+        new_entry = new_entry.Replace(" ", "").Replace("-", ",")
         my_array = Split(new_entry, ",")
 
         ' Layers are added to an Integer list, so each entry is converted to a number: " 3" and

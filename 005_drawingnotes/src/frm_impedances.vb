@@ -246,8 +246,8 @@ Public Class frm_impedances
     End Sub
 
     ''' <summary>
-    ''' Splits the groups into the two grids. Each row is the group key, then its layers, then the
-    ''' same text with tabs removed as a row id.
+    ''' Splits the groups into the two grids. Each row is an unticked box, the group's values, its
+    ''' layers and impedance, then the same text with tabs removed as a row id.
     ''' </summary>
     Sub load_grids()
         Dim my_impedance As impedance
@@ -284,7 +284,7 @@ Public Class frm_impedances
                 layers_string = layers_string & "-" & layers(i)
             Next
 
-            Dim s As String = i1.Key & vbTab & layers_string
+            Dim s As String = i1.Key.Insert(1, vbTab) & vbTab & layers_string & vbTab & my_impedance.TargetImpedance
             ' Removing the tabs gives one string per group. The delete_combined_* subs match rows
             ' on this id.
             row_tag = s.Replace(vbTab, "")
@@ -315,7 +315,7 @@ Public Class frm_impedances
             For i = 1 To layers.Count - 1
                 layers_string = layers_string & "-" & layers(i)
             Next
-            Dim s As String = i1.Key & vbTab & layers_string
+            Dim s As String = i1.Key.Insert(1, vbTab) & vbTab & layers_string & vbTab & my_impedance.TargetImpedance
             row_tag = s.Replace(vbTab, "")
             parts = Split(s & vbTab & row_tag, vbTab)
             parts(0) = CStr(False)
@@ -664,6 +664,7 @@ Public Class frm_impedances
 
                 'some checking
                 If start_layer < 2 Or end_layer > (EditorBridge.LeaderXValues.Count - 2) Then
+                    EditorBridge.ActiveDocument.CurrentUnit = original_unit
                     MsgBox("Out of bounds")
                     Exit Sub
                 End If
@@ -673,9 +674,9 @@ Public Class frm_impedances
                 For layer = start_layer + 1 To end_layer - 1
                     d = d + EditorBridge.LeaderXValues(layer)
                 Next
-                EditorBridge.ActiveDocument.CurrentUnit = original_unit
             End If
         End If
+        EditorBridge.ActiveDocument.CurrentUnit = original_unit
     End Sub
 
     ''' <summary>

@@ -1371,7 +1371,8 @@ startover:
         'Gerber PDF
         '=============================================
 
-        Shell(args, AppWinStyle.MinimizedFocus)
+        ' 7za is a native program: it gets the paths with this system's directory separator.
+        Shell(args.Replace("\", IO.Path.DirectorySeparatorChar), AppWinStyle.MinimizedFocus)
 
         ' Shell returns before 7za finishes, so the wait first gives 7za time to create the
         ' archive, then polls each second while it is locked; FileInUse returns False for a file

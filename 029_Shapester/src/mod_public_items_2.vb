@@ -1814,7 +1814,7 @@ CHECK_DISTANCE:
                 End If
 
             Case 3 'square round
-                ' Square-round mode uses steps a quarter of the usual size.
+                ' Square-round mode uses steps a quarter of the usual size for this call.
                 ovs_factor = ovs_factor / 4
                 qty = 2
                 qty = qty * pad_hug_coefficient
@@ -1842,6 +1842,7 @@ CHECK_DISTANCE:
                     msk.BooleanOp(EMaskEngineBooleanOp.emeBooleanOpOR, msk)
                 Next
                 msk.Oversize(-ovs_factor, EMaskEngineOversizeType.emeOversizeTypeRound)
+                ovs_factor = ovs_factor * 4
 
             ' Chamfered mode (2) also lands here. Its chamfers are made afterwards by
             ' convert_ptary_to_chamfers, which drops the arc centres so each rounded corner

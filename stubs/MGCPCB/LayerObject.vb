@@ -5,9 +5,12 @@ Namespace MGCPCB
         Public Property Type As Integer
         Public Thickness As Double
 
+        ' One set of properties per layer, so a value put on it (the dielectric constant) stays.
+        Private props As LayerProperties
         Public ReadOnly Property LayerProperties As LayerProperties
             Get
-                Return New LayerProperties() With {.Layer = Me}
+                If props Is Nothing Then props = New LayerProperties() With {.Layer = Me}
+                Return props
             End Get
         End Property
 

@@ -25,6 +25,8 @@ Public Class DrawingNotesTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         dialogs.Dispose()
+        drawing_notes.My.MyProject.Forms.frm_choose_single_ended_impedance = Nothing
+        drawing_notes.My.MyProject.Forms.frm_impedances = Nothing
         drawing_notes.My.MyProject.Forms.Main_Form = Nothing
     End Sub
 
@@ -34,6 +36,170 @@ Public Class DrawingNotesTests
 
     Private Sub AddNote(number As Integer, text As String, Optional flagged As Boolean = False)
         B.NotesByKey.Add("N" & number, New NoteEntry() With {.number = number, .used = True, .flag = flagged, .justified_text = text, .name = "N" & number})
+    End Sub
+
+    ' Clicks a button through its Click wiring, as the user would.
+    Private Shared Sub Click(b As Button)
+        GetType(Button).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(b, {EventArgs.Empty})
+    End Sub
+
+    ' A four-layer stack-up (signal layer n at index 2n) and one trace of the given width on a layer.
+    Private Sub AddTrace(layer As Integer, width As Double, zo As Double, Optional diff As Boolean = False, Optional length As Double = 200)
+        If doc.LayerStackList.Count = 0 Then
+            For Each t In {1.0, 1.4, 4.0, 1.4, 10.0, 1.4, 4.0, 1.4, 1.0}
+                Dim o As New MGCPCB.LayerObject() With {.Thickness = t, .Type = If(doc.LayerStackList.Count Mod 2 = 1, MGCPCB.EPcbLayerType.epcbLayerTypeSignal, MGCPCB.EPcbLayerType.epcbLayerTypeInsulation)}
+                o.LayerProperties.DielectricConstant = If(t = 10.0, 4.2, 3.8)
+                doc.LayerStackList.Add(o)
+            Next
+        End If
+        Dim net As New MGCPCB.Net() With {.DiffPair = If(diff, New MGCPCB.Net(), Nothing)}
+        net.NetClass.RuleValues(layer & "_Undefined") = 4
+        doc.Add(New MGCPCB.Trace() With {.Layer = layer, .Net = net, .Zo = zo, .Geometry = New MGCPCB.Geometry(New Object(,) {{0.0, length}, {0.0, 0.0}, {0.0, 0.0}}, width, False)})
+    End Sub
+
+    Private Function LoadedImpedances() As frm_impedances
+        Dim imp = drawing_notes.My.MyProject.Forms.frm_impedances
+        B.NoteRowCount = MGCPCB.EPcbUnit.epcbUnitMils
+        imp.txt_min_trace_length.Text = "100"
+        imp.load_traces()
+        imp.load_grids()
+        Return imp
+    End Function
+
+    ' The shown cells of each row, check box and hidden id left out.
+    Private Shared Function Rows(g As DataGridView) As String()
+        Return g.Rows.Cast(Of DataGridViewRow)().Select(Function(r) String.Join(" ", r.Cells.Cast(Of DataGridViewCell)().Skip(1).Take(r.Cells.Count - 2).Select(Function(c) CStr(c.Value)))).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub LoadTracesGroupsThemIntoImpedanceRows()
+        AddTrace(2, 5, 100, True)
+        AddTrace(3, 5, 100, True)
+        AddTrace(2, 6, 50)
+        AddTrace(2, 6, 50, length:=50)
+        Dim imp = LoadedImpedances()
+        ' Layer 3 sees the dielectrics of layer 2 upside down, so it joins that row.
+        Assert.Equal({"5 4 4 3.8 10 4.2 2-3 100"}, Rows(imp.dgv_differential_impedances))
+        Assert.Equal({"6 4 3.8 10 4.2 2 50"}, Rows(imp.dgv_single_ended_impedances))
+        Assert.Equal(1, B.ImpedancesByKey.Values.Single(Function(i) Not i.IsDifferential).count)
+    End Sub
+
+    <Fact>
+    Public Sub OutputUnitConvertsTheMinimumLength()
+        Dim imp = drawing_notes.My.MyProject.Forms.frm_impedances
+        imp.load_unit_combobox()
+        imp.cbo_output_unit.SelectedIndex = 2
+        Assert.Equal(CInt(MGCPCB.EPcbUnit.epcbUnitMM), B.NoteRowCount)
+        Assert.Equal("2.54", imp.txt_min_trace_length.Text)
+    End Sub
+
+    <Fact>
+    Public Sub DeleteRemovesTheTickedRowsOnceConfirmed()
+        AddTrace(2, 5, 50)
+        AddTrace(2, 6, 50)
+        Dim imp = LoadedImpedances()
+        imp.dgv_single_ended_impedances.Rows(0).Cells(0).Value = True
+        imp.delete_selected_rows()
+        Assert.Equal({"6 4 3.8 10 4.2 2 50"}, Rows(imp.dgv_single_ended_impedances))
+        Assert.Single(dialogs.Captions)
+    End Sub
+
+    <Fact>
+    Public Sub CombineKeepsOneRowWithTheLayersOfAll()
+        AddTrace(2, 6, 50)
+        AddTrace(3, 6, 50)
+        AddTrace(1, 7, 50)
+        Dim imp = LoadedImpedances()
+        For Each r As DataGridViewRow In imp.dgv_single_ended_impedances.Rows
+            r.Cells(0).Value = True
+        Next
+        imp.combine_selected_rows()
+        Dim choose = drawing_notes.My.MyProject.Forms.frm_choose_single_ended_impedance
+        Assert.Equal(2, choose.dgv_single_ended_impedances_2.Rows.Count)
+        choose.dgv_single_ended_impedances_2.Rows(0).Cells(0).Value = True
+        choose.combine_rows()
+        Assert.Equal({"6 4 3.8 10 4.2 1,2,3 50"}, Rows(imp.dgv_single_ended_impedances))
+    End Sub
+
+    <Fact>
+    Public Sub UpdateNotesWritesOneImpedanceLinePerRow()
+        AddTrace(2, 5, 100, True)
+        AddTrace(2, 6, 50)
+        LoadedImpedances().update_notes()
+        Dim nl = Environment.NewLine
+        Assert.Equal("5-Mils_4-Mils_2=100 ohms" & nl & "6-Mils_2=50 ohms" & nl, B.ImpedanceKey)
+        Assert.Equal(B.ImpedanceKey, B.TextByKey("{idf_impedance}"))
+    End Sub
+
+    <Fact>
+    Public Sub LayerDistanceReadsTheStackUpAndRefusesLayersOffIt()
+        AddTrace(2, 5, 50)
+        Dim imp = drawing_notes.My.MyProject.Forms.frm_impedances
+        B.NoteRowCount = MGCPCB.EPcbUnit.epcbUnitMM
+        imp.txt_start_layer.Text = "3" : imp.text_end_layer.Text = "1"
+        imp.get_distance_between_layers()
+        Assert.Equal(10.0, B.LeaderXValues(5))
+        Assert.Empty(dialogs.Captions)
+        imp.text_end_layer.Text = "5"
+        imp.get_distance_between_layers()
+        Assert.Single(dialogs.Captions)
+        Assert.Equal(MGCPCB.EPcbUnit.epcbUnitMils, doc.CurrentUnit)
+    End Sub
+
+    <Fact>
+    Public Sub ExportFlagNotesWritesTheOutlinesOfTheirLayers()
+        Dim flags = doc.SetupParameter.PutUserLayer("FLAG_NOTES_POWER_RAIL")
+        doc.PutUserLayerGfx(flags, 0.1, 2, New Object(,) {{1.0, 2.0}, {3.0, 4.0}, {0.0, 0.0}}, False, Nothing)
+        doc.PutUserLayerGfx(layer, 0.1, 2, New Object(,) {{5.0, 6.0}, {7.0, 8.0}, {0.0, 0.0}}, False, Nothing)
+        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "flag_notes_" & Guid.NewGuid().ToString("N") & ".txt")
+        ' The save dialog is answered with the file's name.
+        dialogs.Dispose()
+        Dim answer As New Timer() With {.Interval = 100, .Enabled = True}
+        AddHandler answer.Tick, Sub()
+                                    Dim d = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(o) o.Text = "flag notes")
+                                    If d Is Nothing Then Return
+                                    answer.Stop()
+                                    Try
+                                        Dim all = d.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(c.Controls.Cast(Of Control)()))
+                                        all.OfType(Of ComboBox)().First(Function(c) c.Visible AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
+                                        all.OfType(Of Button)().First(Function(c) c.Text.Contains("Save")).PerformClick()
+                                    Catch ex As InvalidOperationException
+                                        d.DialogResult = DialogResult.Cancel
+                                    End Try
+                                End Sub
+        Click(f.cmd_write_flag_notes)
+        answer.Dispose()
+        Dim nl = Environment.NewLine
+        Assert.Equal("BEGIN NOTE" & nl & "POINT_TYPE:POWER RAIL:" & nl & nl & "1 3 0" & nl & "2 4 0" & nl & "END NOTE" & nl & nl & nl & nl, IO.File.ReadAllText(file))
+        IO.File.Delete(file)
+    End Sub
+
+    <Fact>
+    Public Sub TerminateEndsTheLeaderCommandAndClearsItsGraphics()
+        B.NoteCount = 0
+        f.add_leader()
+        f.cmd.MouseClick(0, 0)
+        f.cmd.MouseMove(10, 5)
+        Assert.NotEmpty(doc.ActiveView.MotionGfx)
+        Click(f.cmd_terminate_gui_process)
+        Assert.Null(app.Gui.ActiveCommand)
+        Assert.Empty(doc.ActiveView.MotionGfx)
+    End Sub
+
+    <Fact>
+    Public Sub ChosenFontBecomesTheNoteFont()
+        f.cbo_select_font.Items.Add("Arial")
+        f.cbo_select_font.SelectedIndex = 0
+        Assert.Equal("Arial", B.FontName)
+    End Sub
+
+    <Fact>
+    Public Sub TypedColumnWidthBecomesTheNoteColumnWidth()
+        f.txt_note_column_width.Text = "40"
+        Assert.Equal(40.0, B.ColumnWidth)
+        f.txt_note_column_width.Text = "x"
+        Assert.Equal("", f.txt_note_column_width.Text)
+        Assert.Equal(40.0, B.ColumnWidth)
     End Sub
 
     <Fact>

@@ -35,6 +35,8 @@ Public Class DesignInfoTests
         dialogs.Dispose()
         Design_Info.My.MyProject.Forms.MainForm = Nothing
         IO.Directory.Delete(dir, True)
+        ' Forms left for the finalizer are torn down now, while the test domain still stands.
+        GC.Collect() : GC.WaitForPendingFinalizers()
     End Sub
 
     Private Function P(rel As String) As String

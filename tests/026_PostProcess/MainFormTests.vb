@@ -28,6 +28,31 @@ Public Class MainFormTests
         Assert.Contains("X+001000Y+002000", via_line)
         Assert.Equal("999", lines.Last())
     End Sub
+
+    <Fact>
+    Public Sub ZipEntireDesignPacksTheDesignFolder()
+        Dim doc = Design()
+        ' The part runs 7za from its exe's folder, here the test runner's.
+        Dim exe = IO.Path.Combine(System.Windows.Forms.Application.StartupPath, "7za")
+        If Not IO.File.Exists(exe) Then IO.File.Copy("/usr/bin/7za", exe)
+        IO.File.WriteAllText(Folder(doc) & "PCB/board.pcb", "design")
+        Using New Dialogs()
+            Form().Cmd_zip_designClick(Nothing, EventArgs.Empty)
+        End Using
+        Assert.Equal("Zip All Design Files is complete.", Form().lbl_status.Text)
+        Using zip = Ionic.Zip.ZipFile.Read(Folder(doc) & "_DATA_FOR_UPLOAD/DESIGN_DIR_123/123-999_A_DESIGN_FILES.ZIP")
+            Assert.Contains("PCB/board.pcb", zip.EntryFileNames)
+            Assert.Contains("Support_Documents/123_Design_Info.txt", zip.EntryFileNames)
+        End Using
+        Assert.Null(pcbdoc)
+    End Sub
+
+    <Fact>
+    Public Sub ExitClosesTheMainForm()
+        Dim f = Form()
+        f.Btn_closeClick(Nothing, EventArgs.Empty)
+        Assert.True(f.IsDisposed)
+    End Sub
 End Class
 
 Public Class OutputTests

@@ -154,3 +154,16 @@ Public Class FormJobTests
         Assert.Equal(2, mod_public_items.pad_hug_coefficient)
     End Sub
 End Class
+
+Public Class SquareRoundTests
+    <Fact>
+    Public Sub SquareRoundStepsLeaveTheOversizeFactorAsItWas()
+        Dim d As New Design()
+        mod_public_items.corner_mode = 3
+        mod_public_items.pad_hug_coefficient = 1
+        mod_public_items.ovs_factor = 8
+        mod_public_items.do_the_magic_2(mod_public_items.mskeng.Masks.Add(), 0)
+        mod_public_items.do_the_magic_2(mod_public_items.mskeng.Masks.Add(), 0)
+        Assert.Equal(8, mod_public_items.ovs_factor)
+    End Sub
+End Class

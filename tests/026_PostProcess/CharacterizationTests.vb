@@ -1,0 +1,69 @@
+Imports MGCPCB
+Imports Post_Process
+
+' The quote sheet's jobs, run on the form without its Load: Load reconnects to the CAD program in its
+' own code and stops at the licence.
+Public Class CharacterizationTests
+    Private Shared Function Sheet() As frm_characterization_input
+        Return Post_Process.My.MyProject.Forms.frm_characterization_input
+    End Function
+
+    Private Shared Function Box(ByVal name As String) As Control
+        Return Sheet().Controls.Find(name, True).Single()
+    End Function
+
+    <Fact>
+    Public Sub ProcessFillsTheTemplateAndSavesTheDocAndPdf()
+        Design()
+        create_verify_directories()
+        ' The template as Load downloads it into the fab folder.
+        IO.File.WriteAllText(fab_dir_path & "123_A_PCB_CHARACTERIZATION.doc", "")
+        Box("txt_designer").Text = "Ann Lee"
+        Box("txt_fab_dir").Text = "123"
+        Using New Dialogs()
+            Sheet().Cmd_process_form_to_documentClick(Nothing, EventArgs.Empty)
+        End Using
+        For Each ext In {"doc", "pdf"}
+            Dim lines = IO.File.ReadAllLines(fab_dir_path & "123_A_PCB_CHARACTERIZATION." & ext)
+            Assert.Contains("designer" & vbTab & "Ann Lee", lines)
+            Assert.Contains("dir" & vbTab & "123", lines)
+        Next
+        Assert.Equal("Fab drawing PDF does not exist and has not been added to the Characterizaion PDF file.", Form().lbl_status.Text)
+    End Sub
+
+    <Fact>
+    Public Sub MinTraceIsTheNarrowestTraceInInches()
+        Dim doc = Design()
+        doc.CurrentUnit = EPcbUnit.epcbUnitMils
+        For Each w In {8.0, 5.0, 12.0}
+            doc.Add(New Trace() With {.Layer = 1, .Net = Net(doc, "N1"), .Geometry = New Geometry(New Object(,) {{0.0, 100.0}, {0.0, 0.0}, {0.0, 0.0}}, w)})
+        Next
+        Sheet().Cmd_get_min_traceClick(Nothing, EventArgs.Empty)
+        Assert.Equal("0.005", Box("txt_smallest_trace").Text)
+        Assert.Equal("Get minimum trace", Box("lbl_get_min_trace").Text)
+    End Sub
+
+    <Fact>
+    Public Sub DrillDataCountsHolesAndToolsBySize()
+        Dim doc = Design()
+        For Each name In {"Rnd 10", "Rnd 10", "Rnd 12"}
+            doc.PutHole(name)
+        Next
+        doc.Add(New Hole() With {.Name = "Rnd 125", .DiameterValue = 125, .Plated = False})
+        Sheet().Cmd_get_drill_dataClick(Nothing, EventArgs.Empty)
+        Assert.Equal("3", Box("txt_pth_qty").Text)
+        Assert.Equal("2", Box("txt_pth_tool_qty").Text)
+        Assert.Equal("1", Box("txt_npth_qty").Text)
+        Assert.Equal(".01", Box("txt_min_hole_size").Text)
+        Assert.Equal("N/A", Box("txt_pl_slot_sizes").Text)
+    End Sub
+
+    <Fact>
+    Public Sub LoadSavedDataPutsTheValuesBackByControlName()
+        Design()
+        IO.File.WriteAllLines(characterization_data_path, {"txt_designer" & vbTab & "Bob", "txt_smallest_trace" & vbTab & "0.004"})
+        Sheet().Cmd_load_saved_dataClick(Nothing, EventArgs.Empty)
+        Assert.Equal("Bob", Box("txt_designer").Text)
+        Assert.Equal("0.004", Box("txt_smallest_trace").Text)
+    End Sub
+End Class
