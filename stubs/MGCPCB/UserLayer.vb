@@ -1,7 +1,8 @@
 ' Stand-in for the CAD program's UserLayer object.
 Namespace MGCPCB
     Public Class UserLayer
-        Public Property Name As String
+        Implements IMGCPCBUserLayer
+        Public Property Name As String Implements IMGCPCBUserLayer.Name
         Friend Doc As Document
         Public Sub Delete()
             If Doc IsNot Nothing Then Doc.RemoveUserLayer(Me)

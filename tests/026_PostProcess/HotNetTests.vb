@@ -15,19 +15,111 @@ Public Class HotNetTests
         Return Post_Process.My.MyProject.Forms.frm_create_hot_net_data
     End Function
 
+    Private Shared Sub Click(ByVal f As Form, ByVal name As String)
+        CType(f.Controls.Find(name, True).Single(), System.Windows.Forms.Button).PerformClick()
+    End Sub
+
     <Fact>
     Public Sub CreateModelsWritesADxfForEachSelectedOutput()
         Dim doc = Design(layers:=2)
         Dim hn = Models(doc)
         Try
+            ' The RF walls ask for their user layer in an input box.
+            For Each name In {"chk_rf_walls_1", "chk_rf_walls_2"}
+                CType(hn.Controls.Find(name, True).Single(), CheckBox).Checked = False
+            Next
             Using d As New Dialogs(DialogResult.Yes)
                 hn.Cmd_create_hot_net_dataClick(Nothing, EventArgs.Empty)
-                Console.WriteLine(String.Join("|", d.Shown))
+                Assert.Equal({"Are you sure the selected Chassis Connection Net is correct?"}, d.Shown)
             End Using
-            Console.WriteLine(String.Join(vbLf, IO.Directory.GetFiles(support_docs_path)))
-            Console.WriteLine(hn.Controls.Find("lbl_status", True).Single().Text)
         Finally
             hn.Close()
         End Try
+        ' Each output of a layer is written to that layer's one file; the last, the soldermask, is the board.
+        For Each n In {1, 2}
+            Dim dxf = IO.File.ReadAllText(support_docs_path & "dxf_all_copper_layer_" & n & ".dxf")
+            Assert.Contains("POLYLINE", dxf)
+            Assert.Contains(vbLf & "10" & vbLf & "1000" & vbLf & "20" & vbLf & "800" & vbLf, dxf.Replace(vbCr, ""))
+        Next
+        Assert.NotNull(doc.FindUserLayer("ARX_SANDBOX"))
+    End Sub
+
+    <Fact>
+    Public Sub ExportIdfWritesTheBoardAndLibraryFiles()
+        Dim doc = Design(layers:=2)
+        flow = "SSP"
+        doc.PutComponent("CELL_A", 0, 100, 100, 0, "U1", "PN1")
+        Dim hn = Models(doc)
+        Using d As New Dialogs()
+            Click(hn, "cmd_export_IDF")
+            Assert.Empty(d.Shown)
+        End Using
+        hn.Close()
+        Assert.Equal("Export IDF is complete.", Form().lbl_status.Text)
+        Assert.Contains("U1", IO.File.ReadAllText(assy_dir_path & "900_B.emn"))
+        Assert.True(IO.File.Exists(assy_dir_path & "900_B.emp"))
+    End Sub
+
+    <Fact>
+    Public Sub TestWritesTheSelectedPlaneShapes()
+        Dim doc = Design(layers:=2)
+        Dim hn = Models(doc)
+        Dim plane = doc.Add(New PlaneShape() With {.Layer = 1, .Net = Net(doc, "GND"), .Selected = True, .Geometry = New Geometry(Rect(0, 0, 300, 200))})
+        plane.GeneratedPlaneList.Add(New GeneratedPlane() With {.Geometry = New Geometry(Rect(10, 10, 290, 190))})
+        Using New Dialogs()
+            Click(hn, "cmd_test")
+        End Using
+        hn.Close()
+        ' The poured plane, not the drawn outline, goes to the plane layer.
+        Dim dxf = IO.File.ReadAllText(support_docs_path & "test_b.dxf").Replace(vbCr, "")
+        Assert.Contains("POLYLINE" & vbLf & "8" & vbLf & "plane", dxf)
+        Assert.Contains(vbLf & "10" & vbLf & "290" & vbLf & "20" & vbLf & "190" & vbLf, dxf)
+        Assert.DoesNotContain(vbLf & "300" & vbLf, dxf)
+    End Sub
+
+    <Fact>
+    Public Sub InnerLayersTakeTheTotalBoardThicknessAway()
+        Dim hn = Models(Design(layers:=2))
+        Dim chk = Function(n As String) CType(hn.Controls.Find(n, True).Single(), CheckBox)
+        ' Load turns all outputs on, the inner layers with them.
+        Assert.False(chk("chk_use_total_board_thickness").Enabled)
+        chk("chk_all_on_off").Checked = False
+        Assert.True(chk("chk_use_total_board_thickness").Enabled)
+        Assert.True(use_total_board_thickness)
+        chk("chk_dielectric_layers").Checked = True
+        Assert.False(use_total_board_thickness)
+        chk("chk_flip_output").Checked = True
+        Assert.True(mirrored_output)
+        hn.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ExportIdfInTheDxFlowMarksTheVariantsUnplacedParts()
+        Dim doc = Design(layers:=2)
+        flow = "DX"
+        doc.PutComponent("CELL_A", 0, 100, 100, 0, "U1", "PN1")
+        Dim vm = CType(pcbapp.Addins.Item("Variant Manager").Control, MGCVARIANTGUI.AddinControl).VariantGUIApplication
+        doc.PutComponent("CELL_A", 0, 300, 100, 0, "U2", "PN1")
+        ' The running program's Variant Manager holds only this variant while the export runs.
+        Dim others = vm.VMDocument.Variants().Cast(Of MGCVARIANTGUI.IMGCVMVariant)().ToList()
+        others.ForEach(Sub(o) vm.VMDocument.DeleteVariant(o))
+        Dim v = vm.VMDocument.PutVariant("900", "", "")
+        Dim unplace As New MGCVARIANTGUI.VMComponentModification() With {.Operation = MGCVARIANTGUI.EVMOperation.eVMOperUnplace, .variant = v, .Component = New MGCVARIANTGUI.VMComponent() With {.Name = "U1"}}
+        vm.VMDocument.Modifications.Add(unplace)
+        Dim hn = Models(doc)
+        Try
+            Using d As New Dialogs()
+                Click(hn, "cmd_export_IDF")
+                Assert.Empty(d.Shown)
+            End Using
+        Finally
+            hn.Close()
+            vm.VMDocument.DeleteVariant(v)
+            vm.VMDocument.Modifications.Remove(unplace)
+        End Try
+        ' The variant's unplaced parts are marked in its board file.
+        Dim emn = IO.File.ReadAllLines(assy_dir_path & "900_B.emn")
+        Assert.EndsWith("UNPLACED", emn(Array.IndexOf(emn, """CELL_A"" ""PN1"" U1") + 1))
+        Assert.EndsWith(" PLACED", emn(Array.IndexOf(emn, """CELL_A"" ""PN1"" U2") + 1))
     End Sub
 End Class

@@ -159,11 +159,17 @@ Public Class SquareRoundTests
     <Fact>
     Public Sub SquareRoundStepsLeaveTheOversizeFactorAsItWas()
         Dim d As New Design()
-        mod_public_items.corner_mode = 3
-        mod_public_items.pad_hug_coefficient = 1
-        mod_public_items.ovs_factor = 8
-        mod_public_items.do_the_magic_2(mod_public_items.mskeng.Masks.Add(), 0)
-        mod_public_items.do_the_magic_2(mod_public_items.mskeng.Masks.Add(), 0)
-        Assert.Equal(8, mod_public_items.ovs_factor)
+        Dim mode = mod_public_items.corner_mode, hug = mod_public_items.pad_hug_coefficient
+        Try
+            mod_public_items.corner_mode = 3
+            mod_public_items.pad_hug_coefficient = 1
+            mod_public_items.ovs_factor = 8
+            mod_public_items.do_the_magic_2(mod_public_items.mskeng.Masks.Add(), 0)
+            mod_public_items.do_the_magic_2(mod_public_items.mskeng.Masks.Add(), 0)
+            Assert.Equal(8, mod_public_items.ovs_factor)
+        Finally
+            mod_public_items.corner_mode = mode : mod_public_items.pad_hug_coefficient = hug
+            d.Form.fill_start_values()
+        End Try
     End Sub
 End Class
