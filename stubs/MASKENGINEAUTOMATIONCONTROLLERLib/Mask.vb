@@ -16,7 +16,9 @@ Namespace MASKENGINEAUTOMATIONCONTROLLERLib
         ' Grows (positive) or shrinks (negative) every outline by amount.
         Public Sub Oversize(ByVal amount As Double, Optional ByVal type As EMaskEngineOversizeType = EMaskEngineOversizeType.emeOversizeTypeRound, Optional ByVal unit As EMaskEngineUnit = EMaskEngineUnit.emeUnitCurrent)
             Dim join As JoinType = If(type = EMaskEngineOversizeType.emeOversizeTypeRound, JoinType.Round, JoinType.Miter)
-            Region = Clipper.Union(Clipper.InflatePaths(Region, amount, join, EndType.Polygon, 2.0, Precision, ArcTolerance(amount)), New PathsD(), FillRule.NonZero, Precision)
+            ' Points left within the arc tolerance of their neighbours' line are dropped, so repeated round steps
+            ' do not double the outline's points each time.
+            Region = Clipper.SimplifyPaths(Clipper.Union(Clipper.InflatePaths(Region, amount, join, EndType.Polygon, 2.0, Precision, ArcTolerance(amount)), New PathsD(), FillRule.NonZero, Precision), ArcTolerance(amount))
         End Sub
 
         ' Round corners drawn with about 50 steps a full circle.

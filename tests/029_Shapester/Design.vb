@@ -16,6 +16,16 @@ Public Class Design
         Doc = app.ActiveDocument
         mod_public_items.mskeng = CreateObject("MGCPCBEngines.MaskEngine")
         Form = Global.Shapester.My.MyProject.Forms.Main_Form
+        ' The shared form's check boxes, corner mode and slider go back to how the form opened.
+        If opened.Count = 0 Then
+            For Each c In Controls(Form).Where(Function(k) TypeOf k Is CheckBox OrElse TypeOf k Is RadioButton)
+                opened(c) = CType(c, Object).Checked
+            Next
+        End If
+        For Each kv In opened
+            CType(kv.Key, Object).Checked = kv.Value
+        Next
+        mod_public_items.corner_mode = 0 : Form.PadHugTrackBar.Value = 1
         Form.fill_start_values()
         Shown.Clear() : replies.Clear()
         dialogTimer.Start()
@@ -23,6 +33,7 @@ Public Class Design
 
     ' The dialogs the job showed (their text), answered with the replies given to Answer in turn
     ' (an InputBox gets the reply typed in; "No" picks No), else with OK / Yes.
+    Private Shared ReadOnly opened As New Dictionary(Of Control, Boolean)
     Public Shared ReadOnly Shown As New List(Of String)
     Private Shared ReadOnly replies As New Queue(Of Object)
     Private Shared WithEvents dialogTimer As New Timer() With {.Interval = 100}

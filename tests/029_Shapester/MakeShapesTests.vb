@@ -32,6 +32,7 @@ Public Class MakeShapesTests
     Public Sub SolderMaskClearanceIsGrownByTheOversizeOnTheActiveSide()
         Dim d As New Design()
         d.Pin(0, 0, 10)
+        d.Form.PadHugTrackBar.Value = 300 : d.Click("Tb_1Scroll")
         d.Ctl(Of TextBox)("txt_oversize_value").Text = "2"
         Automation_Module.app.Gui.ActiveRouteLayer = d.Doc.LayerCount
         d.Click("Cmd_sm_clearanceClick")
