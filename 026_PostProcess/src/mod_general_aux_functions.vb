@@ -425,10 +425,8 @@ Public Module mod_general_aux_functions
 
         panel_setup_file_path = setup_path & "panel_setup_form.txt"
         If File.Exists(panel_setup_file_path) Then
-            ' Overwrite is on, so the template replaces any edited copy in Support_Documents on
-            ' every call.
-            File.Copy(panel_setup_file_path, support_docs_path & "panel_setup_form.txt", True)
-            ' The path points at the Support_Documents copy only when the copy succeeded;
+            If ff.Count = 0 Then File.Copy(panel_setup_file_path, support_docs_path & "panel_setup_form.txt", True)
+            ' The path points at the Support_Documents copy only when the template exists;
             ' otherwise it still names the missing template and the check below reports it.
             panel_setup_file_path = support_docs_path & "panel_setup_form.txt"
         Else

@@ -9,6 +9,7 @@ Public Class Dialogs
     Public Property Typed As String = ""
     Private running As Boolean = True
     Private ReadOnly watcher As Threading.Thread
+    Private ReadOnly answered As New List(Of Form)
 
     Public Sub New()
         watcher = New Threading.Thread(AddressOf Watch) With {.IsBackground = True}
@@ -48,6 +49,7 @@ Public Class Dialogs
                                       f.DialogResult = DialogResult.Cancel
                                   End Sub)
                 End If
+                If f.Tag Is Me Then answered.Add(f)
             Next
         End While
     End Sub
@@ -55,5 +57,10 @@ Public Class Dialogs
     Public Sub Dispose() Implements IDisposable.Dispose
         running = False
         watcher.Join()
+        ' The answered boxes stay owned by the form that was active; they are torn down here, not by
+        ' the finalizer once the test domain is going.
+        For Each f In answered
+            f.Dispose()
+        Next
     End Sub
 End Class

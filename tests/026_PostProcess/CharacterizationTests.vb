@@ -8,8 +8,8 @@ Public Class CharacterizationTests
         Return Post_Process.My.MyProject.Forms.frm_characterization_input
     End Function
 
-    Private Shared Function Box(ByVal name As String) As Control
-        Return Sheet().Controls.Find(name, True).Single()
+    Private Shared Function Box(ByVal name As String, Optional ByVal f As Form = Nothing) As Object
+        Return If(f, Sheet()).Controls.Find(name, True).Single()
     End Function
 
     <Fact>
@@ -65,5 +65,50 @@ Public Class CharacterizationTests
         Sheet().Cmd_load_saved_dataClick(Nothing, EventArgs.Empty)
         Assert.Equal("Bob", Box("txt_designer").Text)
         Assert.Equal("0.004", Box("txt_smallest_trace").Text)
+    End Sub
+
+    <Fact>
+    Public Sub SaveDataWritesTheControlsLoadListed()
+        Design()
+        Using f As New frm_characterization_input()
+            ' Load lists the controls to save from characterization_setup_data.txt.
+            Dim names = CType(GetType(frm_characterization_input).GetField("control_names", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), ArrayList)
+            names.AddRange({"txt_designer", "chk_smt", "cbo_board_material"})
+            Box("txt_designer", f).Text = "Ann"
+            Box("chk_smt", f).Checked = True
+            Box("cbo_board_material", f).Text = "FR4"
+            Box("txt_date", f).Text = "01JAN26"
+            f.Cmd_save_dataClick(Nothing, EventArgs.Empty)
+        End Using
+        Dim lines = IO.File.ReadAllLines(characterization_data_path)
+        Assert.Equal({"cbo_board_material" & vbTab & "FR4", "chk_smt" & vbTab & "1", "txt_designer" & vbTab & "Ann"}, lines.OrderBy(Function(l) l))
+    End Sub
+
+    <Fact>
+    Public Sub FieldHandlersStoreLockCheckAndHighlight()
+        Design()
+        Using d As New Dialogs(), f As New frm_characterization_input()
+            Box("cbo_cu_thk_all", f).Items.Add("1 oz")
+            Box("cbo_cu_thk_all", f).SelectedIndex = 0
+            Assert.Equal({"1 oz", "1 oz", "1 oz"}, {f.cu_all, Box("cbo_cu_thk_outer", f).Text, Box("cbo_cu_thk_inner", f).Text})
+            Assert.False(Box("cbo_cu_thk_outer", f).Enabled)
+            Box("cbo_board_material", f).Items.AddRange({"FR4", "Teflon"})
+            Box("cbo_board_material", f).SelectedIndex = 1
+            Assert.True(Box("cbo_teflon_material", f).Enabled)
+            Assert.Equal("Teflon", f.board_material)
+            Box("chk_soldermask", f).Checked = True
+            Assert.Equal("None", Box("cbo_soldermask_sides", f).Text)
+            Assert.False(Box("cbo_soldermask_sides", f).Enabled)
+            ' An empty box turns red, a filled one white, once a handler runs.
+            Box("txt_smallest_space", f).Text = "abc"
+            Assert.Equal("abc is not a numeric value" & vbCrLf & vbCrLf & "Please input a numeric value.", d.Shown.Single())
+            Assert.Equal(Drawing.Color.White, Box("txt_smallest_space", f).BackColor)
+            Assert.Equal(Drawing.Color.IndianRed, Box("txt_pth_qty", f).BackColor)
+            f.Cmd_min_space_helpClick(Nothing, EventArgs.Empty)
+            Assert.StartsWith("There is currently no facility", d.Shown.Last())
+            f.Show()
+            f.Btn_closeClick(Nothing, EventArgs.Empty)
+            Assert.True(f.IsDisposed)
+        End Using
     End Sub
 End Class

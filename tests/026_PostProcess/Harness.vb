@@ -76,11 +76,12 @@ Friend Module Harness
 End Module
 
 ' Answers the part's message boxes while a test runs: each one's text is noted and it is closed with
-' the next queued answer (Answer when none is queued).
+' the next queued answer (Answer when none is queued); an input box gets the next of Inputs typed in.
 Friend Class Dialogs
     Implements IDisposable
     Public ReadOnly Shown As New List(Of String)
     Public ReadOnly Queue As New Queue(Of DialogResult)
+    Public ReadOnly Inputs As New Queue(Of String)
     Public Property Answer As DialogResult = DialogResult.OK
     Private WithEvents ticker As New Timer() With {.Interval = 50}
 
@@ -97,6 +98,9 @@ Friend Class Dialogs
                 Dim text = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                 Shown.Add(If(text Is Nothing, f.Text, CStr(text.GetValue(f))))
                 f.DialogResult = If(Queue.Count > 0, Queue.Dequeue(), Answer)
+            ElseIf f.Modal AndAlso Inputs.Count > 0 AndAlso f.DialogResult = DialogResult.None Then
+                f.Controls.OfType(Of TextBox)().First().Text = Inputs.Dequeue()
+                f.DialogResult = DialogResult.OK
             End If
         Next
     End Sub

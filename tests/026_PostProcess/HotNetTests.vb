@@ -122,4 +122,23 @@ Public Class HotNetTests
         Assert.EndsWith("UNPLACED", emn(Array.IndexOf(emn, """CELL_A"" ""PN1"" U1") + 1))
         Assert.EndsWith(" PLACED", emn(Array.IndexOf(emn, """CELL_A"" ""PN1"" U2") + 1))
     End Sub
+
+    <Fact>
+    Public Sub RfWallsComeFromTheUserLayerNamedInTheInputBox()
+        Dim doc = Design(layers:=2)
+        doc.PutUserLayerGfx(doc.SetupParameter.PutUserLayer("RF_TOP"), 1, 5, Rect(200, 300, 700, 650), False)
+        Dim hn = Models(doc)
+        Try
+            CType(hn.Controls.Find("chk_rf_walls_2", True).Single(), CheckBox).Checked = False
+            Using d As New Dialogs(DialogResult.Yes)
+                d.Inputs.Enqueue("NOPE") : d.Inputs.Enqueue("RF_TOP")
+                hn.Cmd_create_hot_net_dataClick(Nothing, EventArgs.Empty)
+                Assert.Contains("NOPE is not a valid userlayer.  Try again.", d.Shown)
+            End Using
+        Finally
+            hn.Close()
+        End Try
+        Dim dxf = IO.File.ReadAllText(support_docs_path & "dxf_all_copper_layer_1.dxf").Replace(vbCr, "")
+        Assert.Contains(vbLf & "10" & vbLf & "700" & vbLf & "20" & vbLf & "650" & vbLf, dxf)
+    End Sub
 End Class

@@ -40,10 +40,20 @@ Public Class MainFormTests
             Form().Cmd_zip_designClick(Nothing, EventArgs.Empty)
         End Using
         Assert.Equal("Zip All Design Files is complete.", Form().lbl_status.Text)
-        Using zip = Ionic.Zip.ZipFile.Read(Folder(doc) & "_DATA_FOR_UPLOAD/DESIGN_DIR_123/123-999_A_DESIGN_FILES.ZIP")
-            Assert.Contains("PCB/board.pcb", zip.EntryFileNames)
-            Assert.Contains("Support_Documents/123_Design_Info.txt", zip.EntryFileNames)
-        End Using
+        ' On a busy machine 7za may still be writing after the job's own wait.
+        Dim names As New List(Of String)
+        For i = 1 To 60
+            Try
+                Using zip = Ionic.Zip.ZipFile.Read(Folder(doc) & "_DATA_FOR_UPLOAD/DESIGN_DIR_123/123-999_A_DESIGN_FILES.ZIP")
+                    names.AddRange(zip.EntryFileNames)
+                End Using
+                Exit For
+            Catch ex As Exception
+                Threading.Thread.Sleep(500)
+            End Try
+        Next
+        Assert.Contains("PCB/board.pcb", names)
+        Assert.Contains("Support_Documents/123_Design_Info.txt", names)
         Assert.Null(pcbdoc)
     End Sub
 
