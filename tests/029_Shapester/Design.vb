@@ -31,9 +31,11 @@ Public Class Design
         dialogTimer.Start()
     End Sub
 
+    ' Each check box's and radio button's state when the form opened.
+    Private Shared ReadOnly opened As New Dictionary(Of Control, Boolean)
+
     ' The dialogs the job showed (their text), answered with the replies given to Answer in turn
     ' (an InputBox gets the reply typed in; "No" picks No), else with OK / Yes.
-    Private Shared ReadOnly opened As New Dictionary(Of Control, Boolean)
     Public Shared ReadOnly Shown As New List(Of String)
     Private Shared ReadOnly replies As New Queue(Of Object)
     Private Shared WithEvents dialogTimer As New Timer() With {.Interval = 100}
