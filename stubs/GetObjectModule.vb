@@ -1,7 +1,8 @@
 ' Stand-in for Visual Basic's GetObject(, "ProgID"), which under Mono throws "Cannot create ActiveX
 ' component". Unqualified GetObject calls in the parts find this module first. It hands back the one
-' running instance for a ProgID (a trailing version number such as ".7" ignored), made the way
-' CreateObject makes it on the first call; ProgIDs of one program (a class and its subclass) share it.
+' running instance of the class a ProgID names (a trailing version number such as ".7" ignored), made
+' the way CreateObject makes it on the first call; a running instance of a subclass also serves, so
+' MGCPCB.Application finds the running ExpeditionPCBApplication, but not the other way round.
 Public Module GetObjectModule
     Private ReadOnly running As New List(Of Object)
 
@@ -10,7 +11,7 @@ Public Module GetObjectModule
         Dim made As Object = Interaction.CreateObject(progId)
         SyncLock running
             For Each instance In running
-                If instance.GetType().IsInstanceOfType(made) OrElse made.GetType().IsInstanceOfType(instance) Then Return instance
+                If made.GetType().IsInstanceOfType(instance) Then Return instance
             Next
             running.Add(made)
             Return made

@@ -27,6 +27,14 @@ Partial Public Class Main_Form
         Me.Close()
     End Sub
 
+    Private Sub chk_topmost_CheckedChanged(sender As Object, e As EventArgs) Handles chk_topmost.CheckedChanged
+        If chk_topmost.Checked Then
+            Me.TopMost = True
+        Else
+            Me.TopMost = False
+        End If
+    End Sub
+
     Public Sub set_shield_mode()
         shield_mode = If(rb_shields_go_through.Checked, 1, 0)
     End Sub

@@ -73,7 +73,11 @@ Module pcb_routines
         Dim disc As Double = qb * qb - 4 * qa * (fx * fx + fy * fy - a.Radius * a.Radius)
         If qa = 0 Or disc < 0 Then Return Nothing
         Dim ts As Double() = If(disc = 0, {-qb / (2 * qa)}, {(-qb - Math.Sqrt(disc)) / (2 * qa), (-qb + Math.Sqrt(disc)) / (2 * qa)})
-        Return ts.Select(Function(t) New Point2D With {.X = l.X1 + t * dx, .Y = l.Y1 + t * dy}).ToArray()
+        Dim pts(UBound(ts)) As Point2D
+        For i As Integer = 0 To UBound(ts)
+            pts(i) = New Point2D With {.X = l.X1 + ts(i) * dx, .Y = l.Y1 + ts(i) * dy}
+        Next
+        Return pts
     End Function
 
     ''' <summary>

@@ -27,7 +27,7 @@ Partial Public Class Main_Form
     Const new_paragraph As String = "<n>"
     Const bullet As String = "<b>"
     Const tab As String = "<t>"
-    Const line_break As String = "<br>"
+    Const line_break As String = vbCr
     ' The user layers searched when placed notes are deleted: all of them.
     Const silkscreen_layer As String = "*"
     ' Parts of the names of the controls made for each setup note.

@@ -450,19 +450,24 @@ Partial Public Class Main_Form
         End If
         order_comps_by_size(cs)
 
-        Dim thread1 As New System.Threading.Thread(Sub()
-                                                       process_assy_designators()
-                                                       If one_comp = False AndAlso Not terminate Then
-                                                           side = 2
-                                                           setup_layers()
-                                                           process_assy_designators()
-                                                       End If
-                                                       doc.CurrentUnit = current_unit
-                                                   End Sub)
+        Dim thread1 As New System.Threading.Thread(AddressOf place_assy_refdes)
         thread1.IsBackground = True
         thread1.Start()
         Return True
     End Function
+
+    ''' <summary>
+    ''' The thread of place_assy_refdes_starter: the top side, then the bottom side on a full run.
+    ''' </summary>
+    Public Sub place_assy_refdes()
+        process_assy_designators()
+        If one_comp = False AndAlso Not terminate Then
+            side = 2
+            setup_layers()
+            process_assy_designators()
+        End If
+        doc.CurrentUnit = current_unit
+    End Sub
 
     ''' <summary>
     ''' Same setup as place_silk_refdes_starter. Only the thread target differs.

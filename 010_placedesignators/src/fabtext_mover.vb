@@ -16,7 +16,7 @@ Public Class fabtext_mover
 				' Coordinates and sizes use the layout's current units.
 				ftxt.Move(item.x, item.y, MGCPCB.EPcbUnit.epcbUnitCurrent)
 				ftxt.Format.Height(MGCPCB.EPcbUnit.epcbUnitCurrent) = item.ht
-				ftxt.Format.StrokeWidth(MGCPCB.EPcbUnit.epcbUnitCurrent) = item.w
+				ftxt.Format.Width(MGCPCB.EPcbUnit.epcbUnitCurrent) = item.w
 			Next
 
 			Automation_Module.doc.TransactionEnd(True)

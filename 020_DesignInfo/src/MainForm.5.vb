@@ -713,7 +713,11 @@ Partial Public Class MainForm
 
                     Try
                         Dim sa As String()
-                        sa = .ItemArray.Cast(Of String)().ToArray()
+                        Dim i As Integer
+                        ReDim sa(.ItemArray.Length - 1)
+                        For i = 0 To .ItemArray.Length - 1
+                            sa(i) = DirectCast(.ItemArray(i), String)
+                        Next
 
                     Catch ex As Exception
 

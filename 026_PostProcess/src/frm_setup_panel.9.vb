@@ -85,12 +85,16 @@ Partial Public Class frm_setup_panel
     ''' </summary>
     Public Sub save_panel_parameters_file()
         Dim sb As New Text.StringBuilder
+        Dim board_ct As Integer = 0
+        For Each item As String In panel_setup
+            If item.StartsWith("board_loc" & vbTab) Then board_ct = board_ct + 1
+        Next
         sb.AppendLine("Panel size: " & panel_x & " X " & panel_y)
         sb.AppendLine("Panel borders (T/B/L/R): " & panel_border_t & " / " & panel_border_b & " / " & panel_border_l & " / " & panel_border_r)
         sb.AppendLine("Array size: " & array_width & " X " & array_height)
         sb.AppendLine("Array borders (T/B/L/R): " & array_border_t & " / " & array_border_b & " / " & array_border_l & " / " & array_border_r)
         sb.AppendLine("Arrays on the panel: " & array_ct)
-        sb.AppendLine("Boards on the panel: " & panel_setup.Cast(Of String)().Count(Function(s) s.StartsWith("board_loc" & vbTab)))
+        sb.AppendLine("Boards on the panel: " & board_ct)
         save_file(sb.ToString, "", support_docs_path + "panel_paramters.txt")
     End Sub
 

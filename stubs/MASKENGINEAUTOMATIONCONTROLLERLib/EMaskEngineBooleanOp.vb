@@ -3,5 +3,6 @@ Namespace MASKENGINEAUTOMATIONCONTROLLERLib
     Public Enum EMaskEngineBooleanOp
         emeBooleanOpOR = 0
         emeBooleanOpSubtract = 1
+        eMaskEngineExclusiveOr = 2
     End Enum
 End Namespace

@@ -3,5 +3,6 @@ Namespace MASKENGINEAUTOMATIONCONTROLLERLib
     Public Enum EMaskEngineOversizeType
         emeOversizeTypeRound = 0
         emeOversizeTypeSquare = 1
+        eMaskEngineOversizeTypeCornerToCorner = 2
     End Enum
 End Namespace

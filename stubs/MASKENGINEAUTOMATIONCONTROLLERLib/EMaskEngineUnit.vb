@@ -6,5 +6,6 @@ Namespace MASKENGINEAUTOMATIONCONTROLLERLib
         emeUnitInch = 2
         emeUnitMM = 3
         emeUnitUM = 4
+        eMaskEngineUnitPcbNative = 5
     End Enum
 End Namespace

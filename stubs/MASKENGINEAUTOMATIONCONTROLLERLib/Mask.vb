@@ -35,6 +35,28 @@ Namespace MASKENGINEAUTOMATIONCONTROLLERLib
             End Select
         End Sub
 
+        ' Moves corners of the mask onto their cut, a quarter along each of their two edges. op picks them by
+        ' the piece the cut takes off, as if that piece were put into the mask by op: ExclusiveOr moves every
+        ' corner; OR those whose piece lies outside other, Subtract those whose piece lies inside it.
+        Public Sub MoveCorners(ByVal op As EMaskEngineBooleanOp, ByVal other As Mask)
+            Dim moved As New PathsD()
+            For Each p As PathD In Region
+                Dim q As New PathD()
+                For i As Integer = 0 To p.Count - 1
+                    Dim c As PointD = p(i), a As PointD = p((i + p.Count - 1) Mod p.Count), b As PointD = p((i + 1) Mod p.Count)
+                    Dim ca As New PointD(c.x + (a.x - c.x) / 4, c.y + (a.y - c.y) / 4), cb As New PointD(c.x + (b.x - c.x) / 4, c.y + (b.y - c.y) / 4)
+                    If op = EMaskEngineBooleanOp.eMaskEngineExclusiveOr OrElse (op = EMaskEngineBooleanOp.emeBooleanOpOR) <> other.ContainsPoint((ca.x + c.x + cb.x) / 3, (ca.y + c.y + cb.y) / 3) Then
+                        q.Add(ca)
+                        q.Add(cb)
+                    Else
+                        q.Add(c)
+                    End If
+                Next
+                moved.Add(q)
+            Next
+            Region = Clipper.Union(moved, New PathsD(), FillRule.NonZero, Precision)
+        End Sub
+
         ' Fills every hole.
         Public Sub AbsorbHoles()
             Region = New PathsD(Region.Where(Function(p) Clipper.IsPositive(p)))

@@ -22,6 +22,7 @@ Namespace MGCPCB
         ' The design: every object it holds. Collections below list and filter it.
         Public ReadOnly Objects As New List(Of DesignObject)
         Public Property CurrentUnit As EPcbUnit = EPcbUnit.epcbUnitMils
+        Public Property SchematicUnit As EPcbUnit = EPcbUnit.eUnknown
         Public Property LayerCount As Integer = 4
         ' The stack-up, top to bottom.
         Public ReadOnly LayerStackList As New List(Of LayerObject)

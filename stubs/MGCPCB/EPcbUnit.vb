@@ -8,5 +8,8 @@ Namespace MGCPCB
         epcbUnitMM = 4
         epcbUnitUM = 5
         epcbUnitCM = 6
+        eMetric = 7
+        eImperial = 8
+        eUnknown = 9
     End Enum
 End Namespace

@@ -225,6 +225,16 @@ Public Class ShieldJobTests
     End Sub
 
     <Fact>
+    Public Sub KeepOnTopBoxSetsTopMost()
+        Using f = NewForm()
+            Raise(f.chk_topmost, "Click")
+            Assert.True(f.TopMost)
+            Raise(f.chk_topmost, "Click")
+            Assert.False(f.TopMost)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub HoverHelpShowsAndRestoresTheStatus()
         Using f = NewForm()
             f.lbl_status.Text = "Ready"

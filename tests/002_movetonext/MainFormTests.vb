@@ -2,16 +2,15 @@ Imports move_to_next
 Imports H = App.Holders.HostSession
 
 Public Class MainFormTests
-    Private Shared Function Part(doc As MGCPCB.Document, x1 As Double, y1 As Double, x2 As Double, y2 As Double, selected As Boolean) As MGCPCB.Component
-        ' The move reads the selected components with the pattern "1".
-        Dim c = doc.Add(New MGCPCB.Component() With {.Layer = 1, .Selected = selected, .RefDes = If(selected, "1", "2")})
+    Private Shared Function Part(doc As MGCPCB.Document, name As String, x1 As Double, y1 As Double, x2 As Double, y2 As Double, selected As Boolean) As MGCPCB.Component
+        Dim c = doc.Add(New MGCPCB.Component() With {.Layer = 1, .Selected = selected, .RefDes = name})
         c.X = (x1 + x2) / 2 : c.Y = (y1 + y2) / 2
         doc.Add(New MGCPCB.PlacementOutline() With {.Component = c, .Layer = 1, .Geometry = New MGCPCB.Geometry(New Object(,) {{x1, x2, x2, x1, x1}, {y1, y1, y2, y2, y1}, {0.0, 0.0, 0.0, 0.0, 0.0}})})
         Return c
     End Function
 
-    ' A 200 x 200 part, selected, and another 200 mils away in direction a: the selection moves up
-    ' to the other part, less the 25 mil clearance rule.
+    ' Two selected 200 x 200 parts, U1 and C5 behind it, and U2 200 mils ahead of U1 in direction
+    ' a: both selected parts move up to U2, less the 25 mil clearance rule.
     <Theory>
     <InlineData(0, 400, 0, 175, 0)>
     <InlineData(90, 0, 400, 0, 175)>
@@ -21,13 +20,16 @@ Public Class MainFormTests
         Dim app As New MGCPCB.Application()
         H.ActiveDocument = app.ActiveDocument
         H.ActiveDocument.CurrentUnit = MGCPCB.EPcbUnit.epcbUnitMils
-        Dim sel = Part(H.ActiveDocument, 0, 0, 200, 200, True)
-        Dim other = Part(H.ActiveDocument, bx, by, bx + 200, by + 200, False)
+        Dim sel = Part(H.ActiveDocument, "U1", 0, 0, 200, 200, True)
+        Dim behind = Part(H.ActiveDocument, "C5", -bx, -by, 200 - bx, 200 - by, True)
+        Dim other = Part(H.ActiveDocument, "U2", bx, by, bx + 200, by + 200, False)
         Using f As New Main_Form()
             f.go(a)
         End Using
         Assert.Equal(100 + dx, sel.X, 6)
         Assert.Equal(100 + dy, sel.Y, 6)
+        Assert.Equal(100 - bx + dx, behind.X, 6)
+        Assert.Equal(100 - by + dy, behind.Y, 6)
         Assert.Equal(bx + 100, other.X)
     End Sub
 
@@ -35,7 +37,7 @@ Public Class MainFormTests
     Public Sub NothingInTheWayMovesNothing()
         Dim app As New MGCPCB.Application()
         H.ActiveDocument = app.ActiveDocument
-        Dim sel = Part(H.ActiveDocument, 0, 0, 200, 200, True)
+        Dim sel = Part(H.ActiveDocument, "U1", 0, 0, 200, 200, True)
         Using f As New Main_Form()
             f.go(0)
         End Using

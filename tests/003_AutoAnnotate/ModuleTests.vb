@@ -55,6 +55,15 @@ Public Class ModuleTests
     End Sub
 
     <Fact>
+    Public Sub ConstraintManagerIsCreatedUnderTheRunningVersion()
+        ' The version get_ver reads from stubs/registry's CurVer (MGCPCB.ExpeditionPCBApplication.1).
+        prog_id = 1
+        cmapp = Nothing
+        load_pcb_ces_and_connect()
+        Assert.IsAssignableFrom(Of Ces.Application)(cmapp)
+    End Sub
+
+    <Fact>
     Public Sub SnapshotIsNothingWithoutItsKey()
         prj_path = dir & "\plain.prj"
         IO.File.WriteAllLines(prj_path, {"KEY Other ""x"""})

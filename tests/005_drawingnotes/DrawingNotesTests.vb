@@ -204,11 +204,11 @@ Public Class DrawingNotesTests
 
     <Fact>
     Public Sub PlaceNotesPutsTheHeaderNumbersRowsAndBullets()
-        AddNote(2, "SECOND NOTE")
+        AddNote(2, "SECOND NOTE" & Chr(10) & vbCr & "AFTER A BREAK" & Chr(10) & "<t>" & vbCr & vbCr & "AFTER TWO")
         AddNote(1, "FIRST ROW" & Chr(10) & "<b>BULLET ROW")
         B.NotesByKey.Add("unused", New NoteEntry() With {.number = 3, .used = False, .justified_text = "NOT PLACED"})
         f.place_notes()
-        Assert.Equal({"NOTES:", "1", "FIRST ROW", "BULLET ROW", "2", "SECOND NOTE"}, Texts())
+        Assert.Equal({"NOTES:", "1", "FIRST ROW", "BULLET ROW", "2", "SECOND NOTE", "AFTER A BREAK", "AFTER TWO"}, Texts())
         Assert.Equal(1, doc.UserLayerGfxs().Count)
     End Sub
 

@@ -55,14 +55,18 @@ Public Class InteractiveTests
         Using f = Design.Open(), i = Open(f)
             i.Cmd_hideClick(Nothing, Nothing)
             Dim until = Now.AddSeconds(10)
-            Do While Silk("R1").Format.Height <> 0.1 AndAlso Now < until
+            Do While Silk("R2").Format.Width <> 0.1 AndAlso Now < until
                 Threading.Thread.Sleep(20)
             Loop
-            Assert.Equal({970.0, 1000.0, 0.1}, {Silk("R1").PositionX, Silk("R1").PositionY, Silk("R1").Format.Height})
+            Assert.Equal({970.0, 1000.0, 0.1, 0.1}, {Silk("R1").PositionX, Silk("R1").PositionY, Silk("R1").Format.Height, Silk("R1").Format.Width})
+            Assert.Equal({1970.0, 0.1, 0.1}, {Silk("R2").PositionX, Silk("R2").Format.Height, Silk("R2").Format.Width})
             doc.FindComponent("R1").Selected = True
+            doc.FindComponent("R2").Selected = True
             i.Cmd_restoreClick(Nothing, Nothing)
-            Assert.Equal(50.0, Silk("R1").Format.Height)
-            Assert.Equal(1000.0, Silk("R1").PositionX)
+            For Each r In {"R1", "R2"}
+                Assert.Equal({50.0, 50 * stroke_factor}, {Silk(r).Format.Height, Silk(r).Format.Width})
+            Next
+            Assert.Equal({1000.0, 2000.0}, {Silk("R1").PositionX, Silk("R2").PositionX})
         End Using
     End Sub
 

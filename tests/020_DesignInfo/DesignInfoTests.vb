@@ -135,6 +135,18 @@ Public Class DesignInfoTests
     End Sub
 
     <Fact>
+    Public Sub DrawingPropertyNamesAreReadFromTheShippedFabAndAssyFiles()
+        ' The setup_files folder that ships beside the exe, as setup_paths finds it.
+        M.setup_path = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(MainForm).Assembly.Location), "setup_files") & "/"
+        M.de_prop_values.Add("stale", "")
+        f.read_de_prop_names()
+        Assert.Equal({"pcb_pn", "pcb_pn_rev", "pcb_fab_drawing", "pcb_fab_drawing_rev", "description", "pcb_designer", "engineer", "program_manager",
+                      "top_level_bom", "top_level_bom_rev", "assy_drawing", "assy_drawing_rev", "component_bom", "component_bom_rev", "assy_xref"},
+                     M.de_prop_values.Keys.ToArray())
+        Assert.Empty(dialogs.Captions)
+    End Sub
+
+    <Fact>
     Public Sub SaveNeedsThePartNumberAndRevision()
         Loaded()
         Box("pcb_pn_rev").Text = ""

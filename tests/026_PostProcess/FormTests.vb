@@ -90,5 +90,12 @@ Public Class FormTests
             Assert.Equal({"** Error ** No automation licence is available.", "Expedition needs to be running on the design for this portion of the tool to work."}, d.Shown)
         End Using
         Assert.Null(pcbdoc)
+        ' In Fablink mode the job finds the running Fablink, whose document is refused too.
+        export_from_expedition = False
+        Using d As New Dialogs()
+            Form().Cmd_clear_legend_areaClick(Nothing, EventArgs.Empty)
+            Assert.Equal({"** Error ** No automation licence is available.", "Fablink needs to be running for the Clear Legend function to work."}, d.Shown)
+        End Using
+        Assert.Null(fabdoc)
     End Sub
 End Class

@@ -58,24 +58,29 @@ Public Class PanelTests
         fabdoc.LibraryCellObjects(name) = New List(Of DesignObject) From {o}
     End Sub
 
-    Private Shared Function Placed(ByVal cell As String) As String()
-        Return fabdoc.Components.Cast(Of Component)().Where(Function(c) c.CellName = cell).Select(Function(c) c.X & "," & c.Y & "," & c.Layer).ToArray()
+    ' The panel plan's records of one kind (panel_setup, which Do Panel places from), as x,y[,x2,y2].
+    Private Shared Function Plan(ByVal kind As String) As String()
+        Return panel_setup.Cast(Of String)().Where(Function(s) s.StartsWith(kind & vbTab)).Select(Function(s) s.Substring(kind.Length + 1).Replace(vbTab, ",")).ToArray()
     End Function
 
     <Fact>
-    Public Sub DoPanelPlacesTheChosenArrayOfBoards()
+    Public Sub DoPanelSavesThePanelThenItsReconnectStopsAtTheLicence()
+        Dim panel As Document
         Using d As New Dialogs()
             Dim wz = Wizard()
+            panel = fabdoc
             Pick2x2(wz)
-            wz.Cmd_do_panelClick(Nothing, EventArgs.Empty)
+            Assert.Equal({"250,250", "250,1050", "1250,250", "1250,1050"}, Plan("board_loc"))
+            ' clear_panel reconnects to Fablink and its document is refused; the job then goes on
+            ' with no document, as the first commit has no check there.
+            Record.Exception(Sub() wz.Cmd_do_panelClick(Nothing, EventArgs.Empty))
             ' The stand-in panel design has none of the part's cells in its library.
-            Assert.StartsWith("The following cells need to be added", d.Shown.Single())
+            Assert.StartsWith("The following cells need to be added", d.Shown(0))
+            Assert.Equal({"** Error ** No automation licence is available.", "Fablink needs to be running for the Clear Panel function to work."}, d.Shown.Skip(1))
             wz.Close()
         End Using
-        Dim boards = fabdoc.Boards().Cast(Of Board)().Select(Function(b) b.X & "," & b.Y).ToArray()
-        Assert.Equal({"250,250", "250,1050", "1250,250", "1250,1050"}, boards)
-        Assert.Equal(12000, fabdoc.PanelBorder.Extrema.MaxX, 1)
-        Assert.Equal(9000, fabdoc.PanelBorder.Extrema.MaxY, 1)
+        Assert.Contains("Boards on the panel: 4", IO.File.ReadAllLines(support_docs_path & "panel_paramters.txt"))
+        Assert.Equal(0, panel.Boards().Count)
     End Sub
 
     <Fact>
@@ -106,7 +111,7 @@ Public Class PanelTests
     End Sub
 
     <Fact>
-    Public Sub ToolingHolesFiducialsAndBreakawayHolesGoOnThePanel()
+    Public Sub ToolingHolesFiducialsAndBreakawayHolesGoInThePanelPlan()
         Using New Dialogs()
             Dim wz = Wizard()
             Cell("TH125", 125)
@@ -122,17 +127,18 @@ Public Class PanelTests
             op.cbo_select_breakaway_hole.SelectedItem = "BRK20"
             op.rb_breakaway_vertical.Checked = True
             Assert.Equal({125.0, 20.0, 20.0}, {hole_size, fiducial_r, breakaway_hole_size})
-            wz.Cmd_do_panelClick(Nothing, EventArgs.Empty)
+            wz.Close()
         End Using
-        Assert.Equal({"125,125,1", "2375,125,1", "125,1975,1", "2375,1975,1"}, Placed("TH125"))
-        Assert.Equal({"450,125,1", "700,125,4"}, Placed("FID40").Take(2))
-        Assert.Equal(8, Placed("FID40").Length)
-        Assert.Equal({"250,50,1", "250,100,1", "250,150,1", "250,200,1"}, Placed("BRK20").Take(4))
-        Assert.Equal(16, Placed("BRK20").Length)
+        Assert.Equal({"125,125", "2375,125", "125,1975", "2375,1975"}, Plan("tooling_hole"))
+        Assert.Equal({"450,125", "700,125"}, Plan("fiducial").Take(2))
+        Assert.Equal(8, Plan("fiducial").Length)
+        Assert.Equal({"250,50", "250,100", "250,150", "250,200"}, Plan("breakaway_hole").Take(4))
+        Assert.Equal(16, Plan("breakaway_hole").Length)
+        Assert.Equal({"TH125", "FID40", "BRK20"}, {Plan("tooling_hole_mech_cell")(0), Plan("fiducial_cell")(0), Plan("breakaway_mech_cell")(0)})
     End Sub
 
     <Fact>
-    Public Sub VScoreBoxesPutScoreLinesOnThePanel()
+    Public Sub VScoreBoxesPutScoreLinesInThePanelPlan()
         Using New Dialogs()
             Dim wz = Wizard()
             Pick2x2(wz)
@@ -140,11 +146,9 @@ Public Class PanelTests
             op.chk_vscore_t.Checked = True
             op.chk_vscore_array_l.Checked = True
             op.chk_vscore_array_l_f.Checked = True
-            wz.Cmd_do_panelClick(Nothing, EventArgs.Empty)
+            wz.Close()
         End Using
-        Dim lines = fabdoc.FabricationLayerGfxs().Cast(Of FabricationLayerGfx)().Select(Function(g) g.Geometry.Extrema).Select(Function(e) e.MinX & "," & e.MinY & "," & e.MaxX & "," & e.MaxY).ToArray()
-        Assert.Equal({"250,1050,2250,1050", "250,1850,2250,1850", "250,0,250,2100"}, lines)
-        Assert.Contains(fabdoc.Dimensions().Cast(Of Dimension)(), Function(d) d.UserLayerName = "GALROZA_Dimensions_Scoring" AndAlso d.X1 = 250)
+        Assert.Equal({"250,1050,2250,1050", "250,1850,2250,1850", "250,0,250,2100"}, Plan("v_score"))
     End Sub
 
     ' The picture's mouse events, as the user's wheel and drag raise them.

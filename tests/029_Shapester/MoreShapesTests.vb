@@ -130,4 +130,27 @@ Public Class MoreShapesTests
         Assert.Equal(10, Math.Abs(CDbl(pts(2, arcs(0)))), 3)
         Assert.Equal(90, CDbl(pts(0, arcs(0))), 3) : Assert.Equal(40, CDbl(pts(1, arcs(0))), 3)
     End Sub
+
+    ' The hidden panel's TEST button redraws the selected graphic with its points turned back one
+    ' vertex and marks the first vertex before ("1") and after ("2"); Button1 clears the motion
+    ' graphics of both tags and keeps others.
+    <Fact>
+    Public Sub HiddenPanelTestRedrawsTheSelectedGfxAndButton1ClearsMotionGraphics()
+        Dim d As New Design()
+        Dim ul = d.Doc.SetupParameter.PutUserLayer("a22")
+        d.Doc.PutUserLayerGfx(ul, 0, 5, Design.Rect(0, 0, 100, 50), False).Selected = True
+        d.Click("Cmd_test_Click")
+        Assert.Contains("ulg should be gone", Design.Shown)
+        Dim redrawn = d.Doc.UserLayerGfxs().Cast(Of UserLayerGfx)().Single(Function(g) UBound(g.Geometry.PointsArray(EPcbUnit.epcbUnitCurrent), 2) = 4)
+        Dim pts = redrawn.Geometry.PointsArray(EPcbUnit.epcbUnitCurrent)
+        Assert.Equal({0.0, 50.0, 0.0, 0.0, 100.0, 0.0}, {CDbl(pts(0, 0)), CDbl(pts(1, 0)), CDbl(pts(0, 1)), CDbl(pts(1, 1)), CDbl(pts(0, 2)), CDbl(pts(1, 2))})
+        Dim marks = d.Doc.UserLayerTexts().Cast(Of UserLayerText)().ToDictionary(Function(t) t.TextString, Function(t) New Double() {t.X, t.Y})
+        Assert.Equal({0.0, 0.0}, marks("1")) : Assert.Equal({0.0, 50.0}, marks("2"))
+        Dim view = d.Doc.ActiveView
+        view.MotionGfxPutPointsArray(Design.Rect(0, 0, 1, 1), , mod_public_items.tagMotion)
+        view.MotionGfxPutPointsArray(Design.Rect(0, 0, 1, 1), , mod_public_items.tagmotion0)
+        view.MotionGfxPutPointsArray(Design.Rect(0, 0, 1, 1), , 7)
+        d.Click("Button1_Click")
+        Assert.Equal({7}, view.MotionGfx.Select(Function(g) g.Key).ToArray())
+    End Sub
 End Class

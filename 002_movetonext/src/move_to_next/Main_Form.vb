@@ -67,7 +67,7 @@ Public Class Main_Form
       Case MGCPCB.EPcbUnit.epcbUnitMils
         sp = vbmils
     End Select
-    cmps = HostSession.ActiveDocument.Components(MGCPCB.EPcbSelectionType.epcbSelectSelected, MGCPCB.EPcbComponentType.epcbCompAll, MGCPCB.EPcbCelltype.epcbCelltypeAll, "1")
+    cmps = HostSession.ActiveDocument.Components(MGCPCB.EPcbSelectionType.epcbSelectSelected, MGCPCB.EPcbComponentType.epcbCompAll, MGCPCB.EPcbCelltype.epcbCelltypeAll, "*")
     If cmps.Count = 0 Then
       Exit Sub
     End If

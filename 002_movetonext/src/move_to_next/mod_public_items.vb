@@ -123,7 +123,12 @@ Namespace move_to_next
                 Dim ap As Double = get_angle(ar.cx, ar.cy, p.x, p.y)
                 Dim turn As Double = If(ar.r < 0, ap - a1, a1 - ap)
                 If turn < 0 Then turn += 360
-                If turn <= sweep AndAlso Not found.Any(Function(q) q.x = p.x And q.y = p.y) Then found.Add(p)
+                If turn > sweep Then Continue For
+                Dim seen As Boolean = False
+                For Each q In found
+                    If q.x = p.x And q.y = p.y Then seen = True
+                Next
+                If Not seen Then found.Add(p)
             Next
             If found.Count = 0 Then Return Nothing
             Return New Point2D() {found(0), If(found.Count > 1, found(1), Nothing)}

@@ -169,7 +169,7 @@ Do
   ' ScratchText keeps the name so the not-found message can repeat it.
   MaskEngineLauncher.ScratchText = InputBox("Enter name of the userlayer which contains " & vbCrLf & _
   "the block outline(s) this should be done with", "", "")
-  ul = getUserLayer(MaskEngineLauncher.ActiveDocument, MaskEngineLauncher.ScratchText)
+  ul = UserLayerLocator.Invoke(MaskEngineLauncher.ActiveDocument, MaskEngineLauncher.ScratchText)
   If ul Is Nothing Then
     ' Neither answer leaves the loop, so the name is asked for again.
     Select Case MsgBox(MaskEngineLauncher.ScratchText & " not found." & vbCrLf & _

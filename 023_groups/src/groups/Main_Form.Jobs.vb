@@ -65,5 +65,23 @@ Partial Public Class Main_Form
         msk.BooleanOp(MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineBooleanOp.emeBooleanOpSubtract, inner)
         Return msk
     End Function
+
+    Const Comment_for_outline_userlayer As String = "The group outlines are drawn on a userlayer." & vbCrLf & "Do you want a new userlayer for them ?"
+
+    ' Appends the line to the log file beside the design.
+    Public Sub write_to_logfile(ByVal text As String)
+        Using sw As System.IO.StreamWriter = New System.IO.StreamWriter(MaskEngineLauncher.ActiveDocument.Path & "groups_log.txt", True)
+            sw.WriteLine(text)
+        End Using
+    End Sub
+
+    Public Function strip_layername_from_userlayer(ByVal ul As MGCPCB.UserLayer) As String
+        Return ul.Name
+    End Function
+
+    ' The name of the sub or function that calls it.
+    Public Function CurrentSubOrFuncName(<System.Runtime.CompilerServices.CallerMemberName> Optional ByVal name As String = "") As String
+        Return name
+    End Function
 End Class
 End Namespace
