@@ -177,4 +177,19 @@ Public Class Exit45Tests
             Assert.Equal(0, doc.Traces().Count)
         End Using
     End Sub
+    <Fact>
+    Public Sub AnAngledViaPairExitsSquareToItsAxis()
+        Using f = Design()
+            Dim a = NewNet("A"), b = NewNet("B")
+            WithPad(New Via With {.X = 0, .Y = 0, .Net = a, .Selected = True}, 8)
+            WithPad(New Via With {.X = 40, .Y = 10, .Net = b, .Selected = True}, 8)
+            doc.Add(New Pin With {.X = 20, .Y = 100, .Net = a})
+
+            f.go()
+
+            Dim p = Points(a.Traces()(1))
+            ' The last leg runs square to the via-to-via axis (40, 10).
+            Assert.Equal(0, (p(0, 2) - p(0, 1)) * 40 + (p(1, 2) - p(1, 1)) * 10, 6)
+        End Using
+    End Sub
 End Class

@@ -58,15 +58,20 @@ Public Class MainFormTests
         End Using
     End Sub
 
+    ' Makes the replacement set for VIA_A: one member for each side's solder-mask clearance.
+    Private Shared Sub CreateSet(f As Main_Form)
+        Design.Cbo(f, "cbo_vias_used").Text = "VIA_A"
+        Design.Cbo(f, "cbo_no_sm_clearance").Text = "VIA_NOSM"
+        Design.Cbo(f, "cbo_sm_clearance_top").Text = "VIA_SMT"
+        Design.Cbo(f, "cbo_sm_clearance_bottom").Text = "VIA_SMB"
+        Design.Cbo(f, "cbo_sm_clearance_both").Text = "VIA_BOTH"
+        f.Cmd_create_via_replacement_setClick(Nothing, Nothing)
+    End Sub
+
     <Fact>
     Public Sub ReplaceAllViasPicksTheSetMemberForEachSidesSolderMaskClearance()
         Using f = Design.Open()
-            Design.Cbo(f, "cbo_vias_used").Text = "VIA_A"
-            Design.Cbo(f, "cbo_no_sm_clearance").Text = "VIA_NOSM"
-            Design.Cbo(f, "cbo_sm_clearance_top").Text = "VIA_SMT"
-            Design.Cbo(f, "cbo_sm_clearance_bottom").Text = "VIA_SMB"
-            Design.Cbo(f, "cbo_sm_clearance_both").Text = "VIA_BOTH"
-            f.Cmd_create_via_replacement_setClick(Nothing, Nothing)
+            CreateSet(f)
             ' A top-side part outline over the second via: its top side has no mask clearance.
             doc.Add(New PlacementOutline() With {.Layer = 1, .Geometry = New Geometry(Design.Box(480, 80, 520, 120))})
             Design.Cbo(f, "cbo_span_to_replace").Text = "1 - 4"
@@ -78,12 +83,7 @@ Public Class MainFormTests
     <Fact>
     Public Sub ReplacementSetIsShownSavedAndLoadedBack()
         Using f = Design.Open()
-            Design.Cbo(f, "cbo_vias_used").Text = "VIA_A"
-            Design.Cbo(f, "cbo_no_sm_clearance").Text = "VIA_NOSM"
-            Design.Cbo(f, "cbo_sm_clearance_top").Text = "VIA_SMT"
-            Design.Cbo(f, "cbo_sm_clearance_bottom").Text = "VIA_SMB"
-            Design.Cbo(f, "cbo_sm_clearance_both").Text = "VIA_BOTH"
-            f.Cmd_create_via_replacement_setClick(Nothing, Nothing)
+            CreateSet(f)
             f.Cmd_save_setupClick(Nothing, Nothing)
             via_replacement_sets.Clear()
             f.Cmd_load_setupClick(Nothing, Nothing)
