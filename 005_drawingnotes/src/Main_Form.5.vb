@@ -27,6 +27,7 @@ Partial Public Class Main_Form
         Dim ul As UserLayer
 
         EditorBridge.ApplyUnitScale()
+        Dim margin_x As Double = EditorBridge.MarginX
         ts.Length = 0
         ts = ts.AppendLine(EditorBridge.LabelText + note1)
         x = EditorBridge.MarginX + EditorBridge.ColumnHeight
@@ -129,13 +130,9 @@ Partial Public Class Main_Form
                             End If
                             y -= text_margin
                         Next
-                        ' This undoes the advance made after the final row of the note.
-                        y = y + text_margin
 
-                        ' This writes EditorBridge.MarginX itself, so the column shift remains
-                        ' after the method returns. Example with TextHeight 1: text_margin is 2,
-                        ' the first column starts at MarginY - 4, and later columns start at
-                        ' MarginY - 6.
+                        ' Example with TextHeight 1: text_margin is 2, the first column starts at
+                        ' MarginY - 4, and later columns start at MarginY - 6.
                         If EditorBridge.MarginY - y > EditorBridge.RowHeight Then
                             y = EditorBridge.MarginY - text_margin * 3
                             EditorBridge.MarginX = EditorBridge.MarginX + EditorBridge.ColumnWidth
@@ -151,6 +148,7 @@ Partial Public Class Main_Form
                 Dim rsp = MsgBox(screen_interaction + ex.Message, MsgBoxStyle.OkOnly, Nothing)
             End Try
         End If
+        EditorBridge.MarginX = margin_x
     End Sub
     Sub draw_a_bullet(ByVal x As Double, ByVal y As Double, ByVal h2 As Double, ul As UserLayer, num As Integer)
         Dim coords As Object

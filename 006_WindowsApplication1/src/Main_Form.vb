@@ -1271,7 +1271,7 @@ outofhere1:
         End Select
 
         Select Case ft_side
-            Case "L"
+            Case "R"
                 pts1(0, 0) = 0
                 pts1(1, 0) = -(d / 2)
                 pts1(2, 0) = 0
@@ -1292,7 +1292,7 @@ outofhere1:
                 pts2(1, 2) = (t2 / 2) + (t1 / 2)
                 pts2(2, 2) = 0
 
-            Case "R"
+            Case "L"
                 pts1(0, 0) = 0
                 pts1(1, 0) = -(d / 2)
                 pts1(2, 0) = 0
@@ -1406,15 +1406,16 @@ outofhere1:
         ncls = net.NetClass
         t1 = ncls.TypicalTraceWidth(layer, "(Master)", MGCPCB.EPcbUnit.epcbUnitCurrent)
 
+        Dim extend_distance As Double = extend_traces_distance
         If extend_traces = True Then
             Select Case extend_traces_distance_mode
                 Case 0
 
                 Case 1
-                    extend_traces_distance = extend_traces_distance * t1 ' convert from trace widths to mils inches etc.
+                    extend_distance = extend_traces_distance * t1 ' convert from trace widths to mils inches etc.
             End Select
         Else
-            extend_traces_distance = t1
+            extend_distance = t1
         End If
 
         Select Case a1
@@ -1530,7 +1531,7 @@ outofhere1:
             x3x = x3 + r2
             x3xx = x3x - (via_over_pad_rad - h)
         Else
-            x3xx = x2ft + extend_traces_distance
+            x3xx = x2ft + extend_distance
         End If
 
         If offset = True Then
@@ -1558,7 +1559,7 @@ outofhere1:
                 pts2(2, i) = 0
             Next
             Select Case ft_side
-                Case "L"
+                Case "R"
                     pts1(0, 0) = 0
                     pts1(1, 0) = -a2
                     pts1(0, 1) = x1ft
@@ -1591,7 +1592,7 @@ outofhere1:
                         via2y = via_over_pad_rad
                     End If
 
-                Case "R"
+                Case "L"
                     pts1(0, 0) = 0
                     pts1(1, 0) = -a2
                     pts1(0, 1) = -x1ft
@@ -1633,7 +1634,7 @@ outofhere1:
                 pts2(2, i) = 0
             Next
             Select Case ft_side
-                Case "L"
+                Case "R"
                     Select Case offset_direction
                         Case 0
                             pts1(0, 0) = 0
@@ -1708,7 +1709,7 @@ outofhere1:
 
 
                     End Select
-                Case "R"
+                Case "L"
                     Select Case offset_direction
                         Case 0
                             pts1(0, 0) = 0
@@ -1769,9 +1770,9 @@ outofhere1:
                             pts2(1, 1) = a2
                             pts2(0, 2) = -x2ft
                             pts2(1, 2) = h
-                            pts2(0, 3) = -x2sp
+                            pts2(0, 3) = -x1sp
                             pts2(1, 3) = h
-                            pts2(0, 4) = -x3sp
+                            pts2(0, 4) = -x1of
                             pts2(1, 4) = h + offset_distance
                             pts2(0, 5) = -x3xx
                             pts2(1, 5) = h + offset_distance

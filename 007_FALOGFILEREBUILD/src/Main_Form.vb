@@ -112,13 +112,13 @@ Public Class Main_Form
 
         'removing lines I don't care about
 
-        For i = f1AList.Count - 1 To 1 Step -1
+        For i = f1AList.Count - 1 To 0 Step -1
 
             ' After a RemoveAt the next line moves up to i; at the end of the list there is none.
             If InStr(f1AList(i), "ForwardAnnotation Page") > 0 Then f1AList.RemoveAt(i)
             If i < f1AList.Count AndAlso InStr(f1AList(i), "PartsDB Property: Description =") > 0 Then f1AList.RemoveAt(i)
             ' A run of blank lines shrinks to a single blank line.
-            If i < f1AList.Count AndAlso f1AList(i) = "" And f1AList(i - 1) = "" Then f1AList.RemoveAt(i)
+            If i > 0 AndAlso i < f1AList.Count AndAlso f1AList(i) = "" AndAlso f1AList(i - 1) = "" Then f1AList.RemoveAt(i)
         Next
 
         Debug.Print("there are " & f1AList.Count & " lines in the file")

@@ -235,7 +235,7 @@ next_one:
         ' For example, minimum 20, start 60 and factor 0.5 give 20 + 40 * 0.5 + 5 = 45. The clamps
         ' below run in order, and the min_dimension cap runs last, so it can push the height under
         ' the form minimum.
-        assy_refdes_ht_start = Math.Round(min_assy_refdes_ht + (assy_refdes_ht_start - min_assy_refdes_ht) * area_factor + 5)
+        assy_refdes_ht_start = Math.Round(min_assy_refdes_ht + (CDbl(txt_assy_refdes_ht_start.Text) - min_assy_refdes_ht) * area_factor + 5)
         ' Refdes starting with J get a minimum of 90% of the unclamped start, e.g. 45 gives
         ' Int(40.5) = 40.
         If InStr(UCase(prt_str), "J") = 1 Then ' make it a little more pronounced for J types

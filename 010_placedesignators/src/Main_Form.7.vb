@@ -114,10 +114,9 @@ Partial Public Class Main_Form
             area_factor = 0.1
         End If
 
-        ' Example: min 25, start 40, factor 0.5 gives 25 + 7.5 + 5 = 37.5. The result is stored
-        ' back into silk_refdes_ht_start, so the next call starts from this value; the two checks
-        ' below hold it inside the text box limits.
-        silk_refdes_ht_start = min_silk_refdes_ht + ((silk_refdes_ht_start - min_silk_refdes_ht) * area_factor) + 5
+        ' Example: min 25, start 40, factor 0.5 gives 25 + 7.5 + 5 = 37.5. Each part starts from
+        ' the form's start height; the two checks below hold it inside the text box limits.
+        silk_refdes_ht_start = min_silk_refdes_ht + ((CDbl(txt_silk_refdes_ht_start.Text) - min_silk_refdes_ht) * area_factor) + 5
 
 
         If silk_refdes_ht_start > txt_silk_refdes_ht_start.Text Then

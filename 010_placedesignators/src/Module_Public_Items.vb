@@ -813,10 +813,8 @@ prepare_comps_next_comp:
             ' numerically.
             Dim split_s1() As String = System.Text.RegularExpressions.Regex.Split(s1, "([0-9]+)")
             Dim split_s2() As String = System.Text.RegularExpressions.Regex.Split(s2, "([0-9]+)")
-            ' The -1 stops the loop before the last piece, which is the empty string after a
-            ' trailing digit run.
-            Dim ub1 As Integer = UBound(split_s1) - 1
-            Dim ub2 As Integer = UBound(split_s2) - 1
+            Dim ub1 As Integer = UBound(split_s1)
+            Dim ub2 As Integer = UBound(split_s2)
             Dim lowest_ub As Integer
             If ub1 < ub2 Then
                 lowest_ub = ub1

@@ -34,10 +34,8 @@ Partial Public Class MainForm
 		Dim temp1, temp2, temp3, temp4 As Double
 		temp4=Me.txt_to_um.Text
 		temp3 = Math.Round(temp4 / 1000, CInt(txt_round_to.Text))
-		' Mils and inches come from the mm value after it has been rounded, so they are rounded
-		' twice.
-		temp2 = Math.Round(temp3 * 0.0393700787401575 * 1000, CInt(txt_round_to.Text))
-		temp1 = Math.Round(temp3 * .0393700787401575, CInt(txt_round_to.Text))
+		temp2 = Math.Round(temp4 / 1000 * 0.0393700787401575 * 1000, CInt(txt_round_to.Text))
+		temp1 = Math.Round(temp4 / 1000 * .0393700787401575, CInt(txt_round_to.Text))
 		Me.txt_to_mils.Text = temp2 
 		Me.txt_to_inches.Text = temp1
 		Me.txt_to_mm.Text = temp3
@@ -50,7 +48,7 @@ Partial Public Class MainForm
 		temp4=Me.txt_to_mils.Text
 		temp3 = Math.Round(temp4 / 1000, CInt(txt_round_to.Text))
 		temp2 = Math.Round(temp4 * 0.0254, CInt(txt_round_to.Text))
-		temp1 = Math.Round(temp2 * 1000, CInt(txt_round_to.Text))
+		temp1 = Math.Round(temp4 * 0.0254 * 1000, CInt(txt_round_to.Text))
 		Me.txt_to_inches.Text = temp3
 		Me.txt_to_mm.Text = temp2
 		Me.txt_to_um.Text = temp1
@@ -61,7 +59,7 @@ Partial Public Class MainForm
 		Dim temp1, temp2, temp3, temp4 As Double
 		temp4=Me.txt_to_inches.Text
 		temp2 = Math.Round(temp4 * 25.4, CInt(txt_round_to.Text))
-		temp1 = Math.Round(temp2 * 1000, CInt(txt_round_to.Text))
+		temp1 = Math.Round(temp4 * 25.4 * 1000, CInt(txt_round_to.Text))
 		temp3 = Math.Round(temp4 * 1000, CInt(txt_round_to.Text))
 		Me.txt_to_mils.Text = temp3
 		Me.txt_to_mm.Text = temp2

@@ -141,6 +141,7 @@ nextiteration:
                 Dim ulgObj As Object
                 Dim ulgLayer As MGCPCB.UserLayer
                 Dim ulgLineWidth As Double
+                Dim ulgFilled As Boolean
                 Dim ulgCompo As MGCPCB.Component
                 Dim ulgPolyCount As Integer
                 
@@ -216,9 +217,10 @@ nextiteration:
                     End If
                     
                     
-                    ' Width, layer and component are all read before Delete, because the object is
+                    ' Width, fill, layer and component are all read before Delete, because the object is
                     ' gone afterwards.
                     ulgLineWidth = ulgGeom.LineWidth(MGCPCB.EPcbUnit.epcbUnitCurrent)
+                    ulgFilled = ulgGeom.Filled
                     ulgObj = ulgGeom.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)
                     ' Dimension 2 indexes points, so a UBound of 4 means 5 points. Normalizing
                     ' keeps the array size, so counting before or after gives the same number.
@@ -231,9 +233,9 @@ nextiteration:
                     ulg.Delete()
                     ulg = Nothing
                     
-                    ' The new graphic takes the old layer, width and component, with the snapped
+                    ' The new graphic takes the old layer, width, fill and component, with the snapped
                     ' points in the current unit.
-                    newulg = doc.PutUserLayerGfx(ulgLayer, ulgLineWidth, ulgPolyCount, ulgObj, False, ulgCompo, MGCPCB.EPcbUnit.epcbUnitCurrent)
+                    newulg = doc.PutUserLayerGfx(ulgLayer, ulgLineWidth, ulgPolyCount, ulgObj, ulgFilled, ulgCompo, MGCPCB.EPcbUnit.epcbUnitCurrent)
                     
 nextulg:
                     
@@ -380,6 +382,7 @@ nextrule:
                     
                     plane.Delete()
                     plane = doc.PutPlaneShape(planeLayer, planePolyCount, planeObj, planeNet, planeRO, planeHatchType, planeTemp1, planeTemp2, planeCompo, MGCPCB.EPcbUnit.epcbUnitCurrent)
+                    plane.FixLock = planeLock
                 Next plane
                 
                 ' Committed only after all five collections have been processed.

@@ -419,7 +419,7 @@ MessageBoxButtons.OK, MessageBoxIcon.Warning)
     End Sub
     ''' <summary>
     ''' Builds the status text from minutes, seconds and milliseconds only, and hours are ignored.
-    ''' For example, 1 min 5 s 30 ms gives "1 minutes, 5.30 seconds." and 0 s 250 ms gives ".250
+    ''' For example, 1 min 5 s 30 ms gives "1 minutes, 5.030 seconds." and 0 s 250 ms gives ".250
     ''' seconds.".
     ''' </summary>
     Public Function get_duration_string(ByVal ts As TimeSpan, ByVal via_ct As Integer) As String
@@ -432,7 +432,7 @@ MessageBoxButtons.OK, MessageBoxIcon.Warning)
             ds = ds & ts.Seconds
         End If
         If ts.Milliseconds > 0 Then
-            ds = ds & "." & ts.Milliseconds
+            ds = ds & "." & Format(ts.Milliseconds, "000")
         End If
         ds = ds & " seconds."
         ds = "Replaced " & via_ct & " vias in " & ds
@@ -972,7 +972,7 @@ MessageBoxButtons.OK, MessageBoxIcon.Warning)
             ds = ds & a.Seconds
         End If
         If a.Milliseconds > 0 Then
-            ds = ds & "." & a.Milliseconds
+            ds = ds & "." & Format(a.Milliseconds, "000")
         End If
         ds = ds & " seconds."
         lbl_status.Text = "Changed " & count & " vias in " & ds

@@ -539,7 +539,7 @@ Public Class Main_Form
                 ' Millimetres times 39.37 give thousandths of an inch, so 139.7 mm becomes 5500.
                 nfigure = nfigure * 39.37007874015748
             Case 5
-                nfigure = nfigure * 39370.07874015748
+                nfigure = nfigure * 0.03937007874015748
         End Select
         ' column_width is first brought to thousandths of an inch, then scaled at 96.012 pixels
         ' per inch. For example, 5500 th is 5.5 in, about 528 px.

@@ -236,6 +236,8 @@ Module Automation_Module
    Public traces As Traces
    Public net As MGCPCB.Net
    Public layer As Integer
+   Public net1 As MGCPCB.Net
+   Public layer1 As Integer
 
    Public geom1 As Geometry
    Public geom2 As Geometry

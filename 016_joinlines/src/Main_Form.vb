@@ -124,10 +124,10 @@ Public Class Main_Form
 		Dim i As Integer = 1
 		For Each the_trace As Trace In traces
 			net = the_trace.Net
-			' These are overwritten on each pass, so both redrawn traces take the net and layer of
-			' the last trace in the collection.
 			layer = the_trace.Layer
 			If i = 1 Then
+				net1 = the_trace.Net
+				layer1 = the_trace.Layer
 				geom1 = the_trace.Geometry
 				w1 = geom1.LineWidth(EPcbUnit.epcbUnitCurrent)
 				ptary1 = geom1.PointsArray(EPcbUnit.epcbUnitCurrent)
@@ -180,7 +180,7 @@ Public Class Main_Form
 
 	Public Sub go_ulgs(x As Double, y As Double)
 		Dim trace_objects As New List(Of Integer)
-		Dim user_layer As UserLayer = Nothing
+		Dim user_layers As New List(Of UserLayer)
 
 		'get closest point in feature 1
 		Dim p1_index As Integer
@@ -267,17 +267,15 @@ Public Class Main_Form
 			ptary1(1, p1_index) = p.y
 			ptary2(0, p2_index) = p.x
 			ptary2(1, p2_index) = p.y
-			' Each pass overwrites user_layer, so both features are redrawn on the layer of the
-			' last one. It must be read before ulgs.Delete().
 			For Each ulg As UserLayerGfx In ulgs
-				user_layer = ulg.UserLayer
+				user_layers.Add(ulg.UserLayer)
 			Next
 
 			ulgs.Delete()
 			' UBound is the last column index, so the point count is UBound + 1; a three-point
 			' feature has UBound 2. w1 and w2 keep each feature's own width.
-			doc.PutUserLayerGfx(user_layer, w1, UBound(ptary1, 2) + 1, ptary1, False, Nothing, doc.CurrentUnit)
-			doc.PutUserLayerGfx(user_layer, w2, UBound(ptary2, 2) + 1, ptary2, False, Nothing, doc.CurrentUnit)
+			doc.PutUserLayerGfx(user_layers(0), w1, UBound(ptary1, 2) + 1, ptary1, False, Nothing, doc.CurrentUnit)
+			doc.PutUserLayerGfx(user_layers(1), w2, UBound(ptary2, 2) + 1, ptary2, False, Nothing, doc.CurrentUnit)
 
 
 		End If
@@ -371,7 +369,7 @@ Public Class Main_Form
 				' with False, so the drawn traces are undone together.
 				If (doc.TransactionStart(EPcbDRCMode.epcbDRCModeNone)) Then
 					'draw the first one
-					doc.PutTrace(layer, net, w1, UBound(ptary1, 2) + 1, ptary1, Nothing, EPcbAnchorType.epcbAnchorNone, doc.CurrentUnit)
+					doc.PutTrace(layer1, net1, w1, UBound(ptary1, 2) + 1, ptary1, Nothing, EPcbAnchorType.epcbAnchorNone, doc.CurrentUnit)
 					doc.PutTrace(layer, net, w2, UBound(ptary2, 2) + 1, ptary2, Nothing, EPcbAnchorType.epcbAnchorNone, doc.CurrentUnit)
 					doc.TransactionEnd(True)
 				End If

@@ -1477,15 +1477,16 @@ join_traces:
         thickness = nc.TypicalTraceWidth(layer, "(Master)")
 
 
+        Dim extend_distance As Double = extend_traces_distance
         If extend_traces = True Then
             Select Case extend_traces_distance_mode
                 Case 0
                     'Nothing to do here.
                 Case 1
-                    extend_traces_distance = extend_traces_distance * thickness
+                    extend_distance = extend_traces_distance * thickness
             End Select
         Else
-            extend_traces_distance = thickness
+            extend_distance = thickness
         End If
 
         Select Case a1
@@ -1624,7 +1625,7 @@ join_traces:
             spacing2 = pad_half_width + via_pin_spacing + ViaPadRadius
             distance = spacing2 - (half_spacing - spacing)
         Else
-            distance = exit_r + extend_traces_distance
+            distance = exit_r + extend_distance
         End If
 
 
@@ -1852,10 +1853,10 @@ join_traces:
                             ar2(0, 2) = -exit_r
                             ar2(1, 2) = spacing
 
-                            ar2(0, 3) = -added_dist_one_taper
+                            ar2(0, 3) = -one_taper
                             ar2(1, 3) = spacing
 
-                            ar2(0, 4) = -two_taper
+                            ar2(0, 4) = -extra_off_center_for_track_able_to_turn
                             ar2(1, 4) = spacing + offset_distance
 
                             ar2(0, 5) = -distance

@@ -370,6 +370,13 @@ Partial Public Class MainForm
 
             End If
 
+            sl3.Length = 0
+            For k = 0 To mod_Automation_Module.data.Count - 1
+                sl3.AppendLine(CType(mod_Automation_Module.data.Item(k), String))
+            Next
+
+            mod_Automation_Module.save_txt_file(sl3.ToString, "", mod_Automation_Module.file)
+
         Else
             Dim msg As String
             msg = "The \PCB\Drawings_FAB\Config\ExtendedPrint.epcf file is not present." & vbCrLf & vbCrLf
@@ -382,13 +389,6 @@ Partial Public Class MainForm
                             MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 
         End If
-
-        sl3.Length = 0
-        For k = 0 To mod_Automation_Module.data.Count - 1
-            sl3.AppendLine(CType(mod_Automation_Module.data.Item(k), String))
-        Next
-
-        mod_Automation_Module.save_txt_file(sl3.ToString, "", mod_Automation_Module.file)
 
         '----------------------------------------------------------------------------------------------
         'do the .pcf file
@@ -419,6 +419,13 @@ Partial Public Class MainForm
 
             End If
 
+            sl3.Length = 0
+            For k = 0 To mod_Automation_Module.data.Count - 1
+                sl3.AppendLine(CType(mod_Automation_Module.data.Item(k), String))
+            Next
+
+            mod_Automation_Module.save_txt_file(sl3.ToString, "", mod_Automation_Module.file)
+
         Else
             Dim msg As String
             msg = "The \PCB\Drawings_FAB\Config\ExtendedPrint.pcf file is not present." & vbCrLf & vbCrLf
@@ -431,13 +438,6 @@ Partial Public Class MainForm
                             MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 
         End If
-
-        sl3.Length = 0
-        For k = 0 To mod_Automation_Module.data.Count - 1
-            sl3.AppendLine(CType(mod_Automation_Module.data.Item(k), String))
-        Next
-
-        mod_Automation_Module.save_txt_file(sl3.ToString, "", mod_Automation_Module.file)
 
         '-----------------------------------------------------------------------------------------------------------------
         'do update of the PDFOutputFile name in the Assy config file for all variants
@@ -502,14 +502,14 @@ Partial Public Class MainForm
 
                 End If
 
+                sl3.Length = 0
+                For k = 0 To mod_Automation_Module.data.Count - 1
+                    sl3.AppendLine(CType(mod_Automation_Module.data.Item(k), String))
+                Next
+
+                mod_Automation_Module.save_txt_file(sl3.ToString, "", mod_Automation_Module.file)
+
             End If
-
-            sl3.Length = 0
-            For k = 0 To mod_Automation_Module.data.Count - 1
-                sl3.AppendLine(CType(mod_Automation_Module.data.Item(k), String))
-            Next
-
-            mod_Automation_Module.save_txt_file(sl3.ToString, "", mod_Automation_Module.file)
 
             '----------------------------------------------------------------------------------------------
             'do the .pcf file
@@ -540,14 +540,14 @@ Partial Public Class MainForm
 
                 End If
 
+                sl3.Length = 0
+                For k = 0 To mod_Automation_Module.data.Count - 1
+                    sl3.AppendLine(CType(mod_Automation_Module.data.Item(k), String))
+                Next
+
+                mod_Automation_Module.save_txt_file(sl3.ToString, "", mod_Automation_Module.file)
+
             End If
-
-            sl3.Length = 0
-            For k = 0 To mod_Automation_Module.data.Count - 1
-                sl3.AppendLine(CType(mod_Automation_Module.data.Item(k), String))
-            Next
-
-            mod_Automation_Module.save_txt_file(sl3.ToString, "", mod_Automation_Module.file)
 
         Next
 
@@ -582,10 +582,9 @@ Partial Public Class MainForm
         For q = 0 To sl.Count - 1
             ' Only a line starting with .OUTPUT_FILE followed by a space matches. With design_path
             ' D:\Job\ and pcb_pn 1234 the line becomes .OUTPUT_FILE "D:\\Job\\Assembly\\1234.DXF".
-            ' The module-level pcb_pn is used, not the form's text box.
             If InStr(1, sl(q), ".OUTPUT_FILE ", CompareMethod.Binary) = 1 Then
                 dxf_output_path = ".OUTPUT_FILE """ & mod_Automation_Module.design_path & "Assembly\" & _
-                                                      mod_Automation_Module.pcb_pn & ".DXF"""
+                                                      pcb_pn.Text & ".DXF"""
                 dxf_output_path = dxf_output_path.Replace("\", "\\")
                 sl(q) = dxf_output_path
             End If

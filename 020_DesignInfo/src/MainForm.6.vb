@@ -200,7 +200,10 @@ Partial Public Class MainForm
 
 
             Dim result As DialogResult = MessageBox.Show(Me, msg, "Delete Variant?", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-            If result = DialogResult.Yes Then mod_Automation_Module.delete_variant(2, [variant])
+            If result = DialogResult.Yes Then
+                mod_Automation_Module.delete_variant(2, [variant])
+                Exit For
+            End If
         Next
 
     End Sub

@@ -1390,7 +1390,7 @@ L0:
         Next
         ' Only dt_variants and the grid are rebuilt here; variants and design_info_variant_list
         ' keep their old contents.
-        dt_variant_file_data.Rows.Remove(row)
+        If row.ItemArray(0) = name Then dt_variant_file_data.Rows.Remove(row)
 
         dt_variants = pivot_table(dt_variant_file_data)
         MainForm.dgv_variants.DataSource = dt_variants

@@ -350,6 +350,7 @@ Partial Public Class MainForm
     ''' </summary>
     Public Sub select_component_groups_starter()
         mouse_ctr = 0
+        comp_groups = New List(Of comp_group)
         cmd = PcbGui.RegisterCommand("Select Component Groups")
     End Sub
 

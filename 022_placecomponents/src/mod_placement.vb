@@ -231,7 +231,7 @@ Module mod_placement
         Dim sheet_group As sheet_group
         Dim comp_list As New Dictionary(Of String, PlacedComponent)
         Dim kvp As KeyValuePair(Of String, PlacedComponent)
-        ' sheet_groups is appended to and not cleared, so calling this twice repeats every group.
+        sheet_groups.Clear()
         For i = 0 To sheet_numbers.Count - 1
             sheet_num = sheet_numbers(i)
             sheet_group = New sheet_group(sheet_num)

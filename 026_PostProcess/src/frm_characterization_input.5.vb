@@ -256,7 +256,7 @@ Partial Public Class frm_characterization_input
 
                         temp = ymax + temp - (ymin - temp)
                         If temp > 1 Then temp = temp * 0.001
-                        pl_slot_string = pl_slot_size & " X " & temp & "   "
+                        pl_slot_string = pl_slot_string & pl_slot_size & " X " & temp & "   "
                         pl_slot_string = pl_slot_string.Replace("0.", ".")
                     Next
                 End If
@@ -273,13 +273,13 @@ Partial Public Class frm_characterization_input
                 pl_slot = pl_slot + 1
                 temp = hole.Diameter(MGCPCB.EPcbUnit.epcbUnitCurrent)
                 If temp > 1 Then temp = temp / 1000
-                pl_slot_string = temp & " Plated Mill path   "
+                pl_slot_string = pl_slot_string & temp & " Plated Mill path   "
                 pl_slot_string = pl_slot_string.Replace("0.", ".")
             Else
                 non_pl_slot = non_pl_slot + 1
                 temp = hole.Diameter(MGCPCB.EPcbUnit.epcbUnitCurrent)
                 If temp > 1 Then temp = temp / 1000
-                non_pl_slot_string = temp & " Non-Plated Mill path  "
+                non_pl_slot_string = non_pl_slot_string & temp & " Non-Plated Mill path  "
                 non_pl_slot_string = non_pl_slot_string.Replace("0.", ".")
             End If
         Next

@@ -596,9 +596,6 @@ Partial Public Class frm_create_hot_net_data
         Dim sb As StringBuilder
 
         temp = support_docs_path
-        ' This always sets the all-copper file name, replacing the name get_board_layer gave this
-        ' layer.
-        bl.dxf_file = temp & "dxf_all_copper_layer_" & bl.layer_number & ".dxf"
         Debug.Print(vbCrLf & vbCrLf & "processing board_layer " & bl.name)
         lbl_status.Text = "Processing board_layer " & bl.name
         Application.DoEvents()

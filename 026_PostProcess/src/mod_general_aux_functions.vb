@@ -801,11 +801,8 @@ Public Module mod_general_aux_functions
             Dim x() As String = Regex.Split(s1, "([0-9]+)")
             Dim y() As String = Regex.Split(s2, "([0-9]+)")
 
-            ' Split with a capture group keeps the digit runs, so "R10" gives "R", "10", "" and
-            ' the last piece is never compared; a string with no digits gives one piece, the loop
-            ' does not run and the result is True.
-            Dim cnt_x As Integer = UBound(x) - 1
-            Dim cnt_y As Integer = UBound(y) - 1
+            Dim cnt_x As Integer = UBound(x)
+            Dim cnt_y As Integer = UBound(y)
 
             Dim smaller As Integer
             If cnt_x < cnt_y Then smaller = cnt_x Else smaller = cnt_y

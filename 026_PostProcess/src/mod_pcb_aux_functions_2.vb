@@ -1174,11 +1174,11 @@ Public Module mod_pcb_aux_functions_2
 
                     Next
 
-                    ' Layer 1 maps to soldermask side 1 and every other layer maps to side 0.
+                    ' Layer 1 maps to soldermask side 1 and every other layer to the bottom side, 512.
                     If layer = 1 Then
                         f_layer = 1
                     Else
-                        f_layer = 0
+                        f_layer = 512
                     End If
 
                     For Each sh In msk.Shapes

@@ -1013,7 +1013,7 @@ namespace RF_and_Power_Pin_Exit
                 }
             }
 
-            mod_public_items.extension = r * 2 * mod_public_items.extension;
+            double extension = r * 2 * mod_public_items.extension;
 
             w = max_x - min_x;
             uncled = max_y - min_y;
@@ -1025,7 +1025,7 @@ namespace RF_and_Power_Pin_Exit
             {
                 ang = mod_public_items.convert_degrees_to_radians(mod_public_items.set_angle);
                 tan_result = SysMath.Tan(ang);
-                ext = op / tan_result;
+                ext = SysMath.Abs(op) / tan_result;
             }
             else
             {
@@ -1055,15 +1055,15 @@ namespace RF_and_Power_Pin_Exit
                         rary[1, 2] = (object)r;
                         rary[2, 2] = (object)0;
 
-                        rary[0, 3] = (object)(max_x + ext + mod_public_items.extension);
+                        rary[0, 3] = (object)(max_x + ext + extension);
                         rary[1, 3] = (object)r;
                         rary[2, 3] = (object)0;
 
-                        rary[0, 4] = (object)(max_x + ext + mod_public_items.extension);
+                        rary[0, 4] = (object)(max_x + ext + extension);
                         rary[1, 4] = (object)0;
                         rary[2, 4] = (object)r;
 
-                        rary[0, 5] = (object)(max_x + ext + mod_public_items.extension);
+                        rary[0, 5] = (object)(max_x + ext + extension);
                         rary[1, 5] = (object)(-r);
                         rary[2, 5] = (object)0;
 
@@ -1098,11 +1098,11 @@ namespace RF_and_Power_Pin_Exit
                         rary[1, 2] = (object)r;
                         rary[2, 2] = (object)0;
 
-                        rary[0, 3] = (object)(max_x + ext + mod_public_items.extension);
+                        rary[0, 3] = (object)(max_x + ext + extension);
                         rary[1, 3] = (object)r;
                         rary[2, 3] = (object)0;
 
-                        rary[0, 4] = (object)(max_x + ext + mod_public_items.extension);
+                        rary[0, 4] = (object)(max_x + ext + extension);
                         rary[1, 4] = (object)(-r);
                         rary[2, 4] = (object)0;
 
@@ -1198,15 +1198,15 @@ namespace RF_and_Power_Pin_Exit
                     rary[1, 2] = (object)r;
                     rary[2, 2] = (object)0;
 
-                    rary[0, 3] = (object)(max_x + ext + mod_public_items.extension);
+                    rary[0, 3] = (object)(max_x + ext + extension);
                     rary[1, 3] = (object)r;
                     rary[2, 3] = (object)0;
 
-                    rary[0, 4] = (object)(max_x + ext + mod_public_items.extension);
+                    rary[0, 4] = (object)(max_x + ext + extension);
                     rary[1, 4] = (object)0;
                     rary[2, 4] = (object)r;
 
-                    rary[0, 5] = (object)(max_x + ext + mod_public_items.extension);
+                    rary[0, 5] = (object)(max_x + ext + extension);
                     rary[1, 5] = (object)(-r);
                     rary[2, 5] = (object)0;
 
@@ -1240,11 +1240,11 @@ namespace RF_and_Power_Pin_Exit
                     rary[1, 2] = (object)r;
                     rary[2, 2] = (object)0;
 
-                    rary[0, 3] = (object)(max_x + ext + mod_public_items.extension);
+                    rary[0, 3] = (object)(max_x + ext + extension);
                     rary[1, 3] = (object)r;
                     rary[2, 3] = (object)0;
 
-                    rary[0, 4] = (object)(max_x + ext + mod_public_items.extension);
+                    rary[0, 4] = (object)(max_x + ext + extension);
                     rary[1, 4] = (object)(-r);
                     rary[2, 4] = (object)0;
 
@@ -1328,7 +1328,7 @@ namespace RF_and_Power_Pin_Exit
                 return ptary;
             }
 
-            mod_public_items.extension = r * 2 * mod_public_items.extension;
+            double extension = r * 2 * mod_public_items.extension;
 
             w = max_x - min_x;
             uncled = max_y - min_y;
@@ -1418,7 +1418,7 @@ namespace RF_and_Power_Pin_Exit
                 rary[1, 4] = (object)py;
                 rary[2, 4] = (object)(0);
 
-                px = mod_public_items.extension;
+                px = extension;
                 py = mod_public_items.bend_radius + r;
                 temp_coord = mod_public_items.get_rotated_coordinate(px, py, 360.0d - mod_public_items.bend_angle);
                 px = temp_coord[0];
@@ -1430,7 +1430,7 @@ namespace RF_and_Power_Pin_Exit
                 rary[1, 5] = (object)py;
                 rary[2, 5] = (object)(0);
 
-                px = mod_public_items.extension;
+                px = extension;
                 py = mod_public_items.bend_radius - r;
                 temp_coord = mod_public_items.get_rotated_coordinate(px, py, 360.0d - mod_public_items.bend_angle);
                 px = temp_coord[0];
@@ -1476,7 +1476,7 @@ namespace RF_and_Power_Pin_Exit
                 rary[1, 4] = (object)py;
                 rary[2, 4] = (object)(0);
 
-                px = mod_public_items.extension;
+                px = extension;
                 py = -mod_public_items.bend_radius + r;
                 temp_coord = mod_public_items.get_rotated_coordinate(px, py, mod_public_items.bend_angle);
                 px = temp_coord[0];
@@ -1488,7 +1488,7 @@ namespace RF_and_Power_Pin_Exit
                 rary[1, 5] = (object)py;
                 rary[2, 5] = (object)(0);
 
-                px = mod_public_items.extension;
+                px = extension;
                 py = -mod_public_items.bend_radius - r;
                 temp_coord = mod_public_items.get_rotated_coordinate(px, py, mod_public_items.bend_angle);
                 px = temp_coord[0];
@@ -1585,7 +1585,7 @@ namespace RF_and_Power_Pin_Exit
                 return ptary;
             }
 
-            mod_public_items.extension = r * 2 * mod_public_items.extension;
+            double extension = r * 2 * mod_public_items.extension;
 
             w = max_x - min_x;
             uncled = max_y - min_y;
@@ -1675,7 +1675,7 @@ namespace RF_and_Power_Pin_Exit
                 rary[1, 4] = (object)py;
                 rary[2, 4] = (object)(0);
 
-                px = mod_public_items.extension;
+                px = extension;
                 py = mod_public_items.bend_radius + r;
                 temp_coord = mod_public_items.get_rotated_coordinate(px, py, 360.0d - mod_public_items.bend_angle);
                 px = temp_coord[0];
@@ -1687,7 +1687,7 @@ namespace RF_and_Power_Pin_Exit
                 rary[1, 5] = (object)py;
                 rary[2, 5] = (object)(0);
 
-                px1 = mod_public_items.extension;
+                px1 = extension;
                 py1 = mod_public_items.bend_radius - r;
                 temp_coord = mod_public_items.get_rotated_coordinate(px1, py1, 360.0d - mod_public_items.bend_angle);
                 px1 = temp_coord[0];
@@ -1742,7 +1742,7 @@ namespace RF_and_Power_Pin_Exit
                 rary[1, 4] = (object)py;
                 rary[2, 4] = (object)(0);
 
-                px = mod_public_items.extension;
+                px = extension;
                 py = -mod_public_items.bend_radius + r;
                 temp_coord = mod_public_items.get_rotated_coordinate(px, py, mod_public_items.bend_angle);
                 px = temp_coord[0];
@@ -1754,7 +1754,7 @@ namespace RF_and_Power_Pin_Exit
                 rary[1, 5] = (object)py;
                 rary[2, 5] = (object)(0);
 
-                px1 = mod_public_items.extension;
+                px1 = extension;
                 py1 = -mod_public_items.bend_radius - r;
                 temp_coord = mod_public_items.get_rotated_coordinate(px1, py1, mod_public_items.bend_angle);
                 px1 = temp_coord[0];

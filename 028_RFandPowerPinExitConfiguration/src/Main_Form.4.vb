@@ -112,7 +112,7 @@ Partial Public Class Main_Form
         End If
 
 
-        extension = get_distance_between_points(x, y, pt_exit_start.x, pt_exit_start.y)
+        extension = get_distance_between_points(x, y, pt_exit_start.x, pt_exit_start.y) / w
 
 
         bend_radius = Math.Abs(d_c)

@@ -106,7 +106,8 @@ Partial Public Class Main_Form
 
     ''' <summary>
     ''' Starts the interactive command: the first click picks a pin, moving the cursor previews the
-    ''' exit shape, and the second left click places it. The trace width is the width override.
+    ''' exit shape, and the second left click places it. The trace width is the width override, or
+    ''' without one the picked pin's net-class trace width.
     ''' </summary>
     Public Sub compute_radius()
         gui = app.Gui
@@ -128,6 +129,7 @@ Partial Public Class Main_Form
             Dim ptary As Object = Nothing, fptary As Object = Nothing
             comp_n_rot = -comp.Orientation(MGCPCB.EPcbAngleUnit.epcbAngleUnitDegrees)
             dir = get_dir(start_pin)
+            If Not width_override Then w = start_pin.Net.NetClass.TypicalTraceWidth(comp.Layer, "(Master)", MGCPCB.EPcbUnit.epcbUnitCurrent)
             extension = Val(txt_extension.Text)
             For Each pad As MGCPCB.Pad In start_pin.Pads(comp.Layer, False)
                 For Each geo As MGCPCB.Geometry In pad.Geometries

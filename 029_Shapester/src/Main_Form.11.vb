@@ -139,18 +139,20 @@ Partial Public Class Main_Form
             msk_out.BooleanOp(MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineBooleanOp.emeBooleanOpSubtract, msk_rb)
             ' see if the whole thing doesn't go BOOM
 
-            ' now save it back to the board in its place
-            For Each msk_shp In msk_out.Shapes
-                ptsarr = msk_shp.Points(MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineUnit.emeUnitCurrent)
-                n = UBound(ptsarr, 2) + 1 'the upper bound is 1 less than the number of vertices so we need to add 1 to it
-            Next
             ' Layer, net, obstruct and hatch values were read into locals above so they outlast
             ' the delete.
             shp.Delete()
 
-            shp = doc.PutPlaneShape(pshplayer, n, ptsarr, pshpnet, pshpRouteObstruct, pshphatchpattern, pshphatchwidth, pshphatchdistance, Nothing, doc.CurrentUnit)
-            For Each vntcutout In mycutoutslist
-                CType(shp.Geometry, MGCPCB.Geometry).PutCutout(vntcutout, doc.CurrentUnit)
+            ' now save each piece back to the board in its place, with the cutouts that lie in it
+            For Each msk_shp In msk_out.Shapes
+                ptsarr = msk_shp.Points(MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineUnit.emeUnitCurrent)
+                n = UBound(ptsarr, 2) + 1 'the upper bound is 1 less than the number of vertices so we need to add 1 to it
+                shp = doc.PutPlaneShape(pshplayer, n, ptsarr, pshpnet, pshpRouteObstruct, pshphatchpattern, pshphatchwidth, pshphatchdistance, Nothing, doc.CurrentUnit)
+                For Each vntcutout In mycutoutslist
+                    If CType(shp.Geometry, MGCPCB.Geometry).IsPointEnclosed(vntcutout(0, 0), vntcutout(1, 0), doc.CurrentUnit) Then
+                        CType(shp.Geometry, MGCPCB.Geometry).PutCutout(vntcutout, doc.CurrentUnit)
+                    End If
+                Next
             Next
 
         Next

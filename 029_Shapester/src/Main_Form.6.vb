@@ -273,7 +273,6 @@ Partial Public Class Main_Form
                     points = geo.Points(EPcbUnit.epcbUnitCurrent)
                     num_of_points = UBound(points, 2) + 1
 
-                    fixlock = ca.FixLock
                     For j = 0 To dummy_array.Count - 1
                         i = dummy_array(j)
                         If i = ca.Layer Then
@@ -315,7 +314,6 @@ Partial Public Class Main_Form
                     points = geo.Points(EPcbUnit.epcbUnitCurrent)
                     num_of_points = UBound(points, 2) + 1
 
-                    fixlock = sm.FixLock
                     For j = 0 To dummy_array.Count - 1
                         i = dummy_array(j)
                         ' Solder mask shapes go only to layer 1 or the last layer. The layer
@@ -357,7 +355,6 @@ Partial Public Class Main_Form
                     points = geo.Points(EPcbUnit.epcbUnitCurrent)
                     num_of_points = UBound(points, 2) + 1
 
-                    fixlock = ra.FixLock
 
 
                     For j = 0 To dummy_array.Count - 1

@@ -142,14 +142,19 @@ Partial Public Class Main_Form
                 End If
             Next
 
+            ' The active route layer is used only when no selected pin was SMD.
+            If plane_layer = 0 Then
+                plane_layer = app.Gui.ActiveRouteLayer
+            End If
+
             If chk_bury_pins.Checked = True Then
                 bury_pins = True
             Else
                 bury_pins = False
             End If
 
-            ' The override goes on plane_layer, which is the first SMD pin's layer or 0 at this
-            ' point. The warning can appear once per failing pin.
+            ' The override goes on plane_layer, which is the first SMD pin's layer or else the
+            ' active route layer. The warning can appear once per failing pin.
             If bury_pins = True Then
                 For Each item In pin_set
                     Try
@@ -205,11 +210,6 @@ Partial Public Class Main_Form
             Me.Cursor = Cursors.Default
             System.Windows.Forms.Application.DoEvents()
             Exit Sub
-        End If
-
-        ' The active route layer is used only when no selected pin was SMD.
-        If plane_layer = 0 Then
-            plane_layer = app.Gui.ActiveRouteLayer
         End If
 
         plane_shape = Nothing

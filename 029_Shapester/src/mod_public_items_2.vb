@@ -1394,10 +1394,8 @@ CHECK_DISTANCE:
                             msk.Oversize(-(ovs_factor / 2), EMaskEngineOversizeType.emeOversizeTypeSquare)
                             msk.BooleanOp(EMaskEngineBooleanOp.emeBooleanOpOR, msk)
                         Next
-                        ' This last full step makes the total shrink equal to the total growth. It
-                        ' also runs when qty is 0, and then the mask ends up smaller by
-                        ' ovs_factor.
-                        msk.Oversize(-ovs_factor, EMaskEngineOversizeType.emeOversizeTypeSquare)
+                        ' This last full step makes the total shrink equal to the total growth.
+                        If qty > 0 Then msk.Oversize(-ovs_factor, EMaskEngineOversizeType.emeOversizeTypeSquare)
                         ' Only a positive user oversize is applied. Zero or a negative value
                         ' leaves the closed outline at its original size.
                         If oversize > 0 Then
@@ -1418,7 +1416,7 @@ CHECK_DISTANCE:
                             msk.BooleanOp(EMaskEngineBooleanOp.emeBooleanOpOR, msk)
                         Next
 
-                        msk.Oversize(-ovs_factor, EMaskEngineOversizeType.emeOversizeTypeSquare)
+                        If qty > 0 Then msk.Oversize(-ovs_factor, EMaskEngineOversizeType.emeOversizeTypeSquare)
                         If oversize > 0 Then
                             msk.Oversize(oversize, EMaskEngineOversizeType.emeOversizeTypeSquare)
                         End If
@@ -1436,7 +1434,7 @@ CHECK_DISTANCE:
                             msk.BooleanOp(EMaskEngineBooleanOp.emeBooleanOpOR, msk)
                         Next
 
-                        msk.Oversize(-(ovs_factor), EMaskEngineOversizeType.emeOversizeTypeRound)
+                        If qty > 0 Then msk.Oversize(-(ovs_factor), EMaskEngineOversizeType.emeOversizeTypeRound)
 
                         ' Shrinking and then growing by the same round amount is an opening. Parts
                         ' thinner than about 2·ovs_factor are lost, and convex corners are rounded
@@ -1459,7 +1457,7 @@ CHECK_DISTANCE:
                             msk.BooleanOp(EMaskEngineBooleanOp.emeBooleanOpOR, msk)
                         Next
 
-                        msk.Oversize(-ovs_factor, EMaskEngineOversizeType.emeOversizeTypeRound)
+                        If qty > 0 Then msk.Oversize(-ovs_factor, EMaskEngineOversizeType.emeOversizeTypeRound)
                         If oversize > 0 Then
                             msk.Oversize(oversize, EMaskEngineOversizeType.emeOversizeTypeRound)
                         End If

@@ -7,7 +7,13 @@ Namespace MGCPCB
         Public Property Plated As Boolean = True
         Public Property ShapeType As EPcbShapeType = EPcbShapeType.epcbShapeRound
         Public Property DiameterValue As Double
-        Public ReadOnly Property Geometries As New Geometries()
+        ' What a test places: a slot's path, with its line width.
+        Public ReadOnly GeometryList As New List(Of Geometry)
+        Public ReadOnly Property Geometries As Geometries
+            Get
+                Return New Geometries(GeometryList)
+            End Get
+        End Property
 
         Default Public ReadOnly Property Diameter(ByVal unit As EPcbUnit) As Double
             Get

@@ -24,9 +24,9 @@ Namespace MGCPCB
             Return p
         End Function
 
-        ' The points array of a circle of radius r about (x, y): two half arcs about the centre.
+        ' The points array of a circle of radius r about (x, y): its start, its centre with the radius, the start again.
         Public Function CreateCircleXYR(ByVal x As Double, ByVal y As Double, ByVal r As Double) As Object
-            Dim p(,) As Object = {{x - r, x, x + r, x, x - r}, {y, y, y, y, y}, {0.0, r, 0.0, r, 0.0}}
+            Dim p(,) As Object = {{x - r, x, x - r}, {y, y, y}, {0.0, r, 0.0}}
             Return p
         End Function
         ' The points array of a straight line from (x1, y1) to (x2, y2).

@@ -18,7 +18,7 @@ Public Class DrawingNotesTests
         layer = doc.SetupParameter.PutUserLayer("NOTES")
         B.EditorApp = app : B.ActiveDocument = doc : B.EditorGui = app.Gui
         B.UserLayerName = "NOTES" : B.LabelText = "NOTES:" : B.FontName = "VeriBest Gerber 0"
-        B.TextHeight = 1 : B.TextLineCount = 8 : B.ScaleFactor = 1 : B.UnitDivisor = 1 : B.GfxWidth = 0.1
+        B.UnitName = "in" : B.TextHeight = 1 : B.TextLineCount = 8 : B.ScaleFactor = 1 : B.UnitDivisor = 1 : B.GfxWidth = 0.1
         B.LeaderLength = 0 : B.MarginX = 0 : B.MarginY = 100 : B.ColumnHeight = 2 : B.ColumnWidth = 50 : B.RowHeight = 1000
         B.NotesByKey.Clear()
     End Sub
@@ -204,12 +204,22 @@ Public Class DrawingNotesTests
 
     <Fact>
     Public Sub PlaceNotesPutsTheHeaderNumbersRowsAndBullets()
+        ' A micron design, its sizes in µm as a Place left them: rows 1000 apart, a new column past 5000.
+        doc.CurrentUnit = MGCPCB.EPcbUnit.epcbUnitUM
+        B.UnitName = "thou" : B.TextHeight = 500 : B.MarginY = 50000 : B.ColumnHeight = 1000 : B.ColumnWidth = 20000 : B.RowHeight = 5000
         AddNote(2, "SECOND NOTE" & Chr(10) & vbCr & "AFTER A BREAK" & Chr(10) & "<t>" & vbCr & vbCr & "AFTER TWO")
         AddNote(1, "FIRST ROW" & Chr(10) & "<b>BULLET ROW")
-        B.NotesByKey.Add("unused", New NoteEntry() With {.number = 3, .used = False, .justified_text = "NOT PLACED"})
-        f.place_notes()
-        Assert.Equal({"NOTES:", "1", "FIRST ROW", "BULLET ROW", "2", "SECOND NOTE", "AFTER A BREAK", "AFTER TWO"}, Texts())
-        Assert.Equal(1, doc.UserLayerGfxs().Count)
+        AddNote(3, "THIRD NOTE")
+        B.NotesByKey.Add("unused", New NoteEntry() With {.number = 4, .used = False, .justified_text = "NOT PLACED"})
+        ' Placed again after Delete, the notes land where they did.
+        For Each pass In {1, 2}
+            f.place_notes()
+            Assert.Equal({"NOTES: 1000,50000", "1 0,48000", "FIRST ROW 1000,48000", "BULLET ROW 2000,47000", "2 0,46000", "SECOND NOTE 1000,46000",
+                          "AFTER A BREAK 1000,45000", "AFTER TWO 2000,44000", "3 20000,47000", "THIRD NOTE 21000,47000"},
+                         doc.UserLayerTexts().Cast(Of MGCPCB.UserLayerText)().Select(Function(t) t.TextString & " " & t.PositionX & "," & t.PositionY).ToArray())
+            Assert.Equal(1, doc.UserLayerGfxs().Count)
+            f.delete_notes()
+        Next
     End Sub
 
     <Fact>

@@ -12,6 +12,7 @@ Public Class Exit45Tests
         proceed = True
         add_vias = False
         offset = False
+        extend_traces = False
         fixlock_mode = EPcbAnchorType.epcbAnchorLocked
         Return New Main_Form()
     End Function
@@ -66,9 +67,14 @@ Public Class Exit45Tests
         Return r
     End Function
 
+    ' Which side of the line from (ax, ay) to (bx, by) the point (x, y) lies on: 1 left, -1 right.
+    Private Shared Function Side(ax As Double, ay As Double, bx As Double, by As Double, x As Double, y As Double) As Integer
+        Return Math.Sign((bx - ax) * (y - ay) - (by - ay) * (x - ax))
+    End Function
+
     ' Both traces start on their pads, turn 45 degrees at segment k and end parallel, one trace
-    ' width plus one spacing apart.
-    Private Shared Sub AssertExitPair(a As Trace, b As Trace, ax As Double, ay As Double, bx As Double, by As Double, Optional k As Integer = 0)
+    ' width plus one spacing apart, on the pads' side where their open connection (tx, ty) lies.
+    Private Shared Sub AssertExitPair(a As Trace, b As Trace, ax As Double, ay As Double, bx As Double, by As Double, tx As Double, ty As Double, Optional k As Integer = 0)
         Dim p = Points(a), q = Points(b)
         Dim n = p.GetLength(1) - 1
         Assert.Equal(3 + k, n + 1)
@@ -77,6 +83,8 @@ Public Class Exit45Tests
         Assert.Equal(Math.Abs(p(0, k + 1) - p(0, k)), Math.Abs(p(1, k + 1) - p(1, k)), 6)
         Assert.Equal(Math.Abs(q(0, k + 1) - q(0, k)), Math.Abs(q(1, k + 1) - q(1, k)), 6)
         Assert.Equal(10, Math.Sqrt((p(0, n) - q(0, n)) ^ 2 + (p(1, n) - q(1, n)) ^ 2), 6)
+        Assert.Equal(Side(ax, ay, bx, by, tx, ty), Side(ax, ay, bx, by, p(0, n), p(1, n)))
+        Assert.Equal(Side(ax, ay, bx, by, tx, ty), Side(ax, ay, bx, by, q(0, n), q(1, n)))
         Assert.Equal(EPcbAnchorType.epcbAnchorLocked, a.Anchor)
         Assert.Equal(1, a.Layer)
     End Sub
@@ -93,7 +101,7 @@ Public Class Exit45Tests
 
             Assert.Equal(1, a.Traces().Count)
             Assert.Equal(1, b.Traces().Count)
-            AssertExitPair(a.Traces()(1), b.Traces()(1), 0, 0, 40, 0)
+            AssertExitPair(a.Traces()(1), b.Traces()(1), 0, 0, 40, 0, 20, 100)
         End Using
     End Sub
 
@@ -102,44 +110,55 @@ Public Class Exit45Tests
         Using f = Design()
             Dim p = NewNet("P"), n = NewNet("N")
             WithPad(New Pin With {.X = 0, .Y = 0, .Net = p, .Selected = True}, 8)
-            WithPad(New Pin With {.X = 40, .Y = 0, .Net = n, .Selected = True}, 8)
-            doc.Add(New Pin With {.X = 20, .Y = 100, .Net = p})
+            WithPad(New Pin With {.X = 0, .Y = 30, .Net = n, .Selected = True}, 8)
+            doc.Add(New Pin With {.X = 100, .Y = 15, .Net = p})
 
             f.go()
 
             Assert.Equal(1, p.Traces().Count)
             Assert.Equal(1, n.Traces().Count)
-            AssertExitPair(p.Traces()(1), n.Traces()(1), 0, 0, 40, 0, 1)
+            AssertExitPair(p.Traces()(1), n.Traces()(1), 0, 0, 0, 30, 100, 15, 1)
         End Using
     End Sub
 
     <Fact>
     Public Sub ManySelectedPinsArePairedByDiffPair()
         Using f = Design()
-            Dim p1 = NewNet("P1"), n1 = NewNet("N1"), p2 = NewNet("P2"), n2 = NewNet("N2")
-            p1.DiffPair = n1 : n1.DiffPair = p1 : p2.DiffPair = n2 : n2.DiffPair = p2
-            WithPad(New Pin With {.X = 0, .Y = 0, .Net = p1, .Selected = True}, 8)
-            WithPad(New Pin With {.X = 40, .Y = 0, .Net = n1, .Selected = True}, 8)
-            WithPad(New Pin With {.X = 200, .Y = 0, .Net = p2, .Selected = True}, 8)
-            WithPad(New Pin With {.X = 240, .Y = 0, .Net = n2, .Selected = True}, 8)
-            doc.Add(New Pin With {.X = 20, .Y = 100, .Net = p1})
-            doc.Add(New Pin With {.X = 220, .Y = 100, .Net = p2})
+            ' Extend the traces two trace widths (10) past the 45 degree turn.
+            extend_traces = True : extend_traces_distance_mode = 1 : extend_traces_distance = 2
+            For x = 0 To 400 Step 200
+                Dim p = NewNet("P" & x), n = NewNet("N" & x)
+                p.DiffPair = n : n.DiffPair = p
+                WithPad(New Pin With {.X = x, .Y = 0, .Net = p, .Selected = True}, 8)
+                WithPad(New Pin With {.X = x + 40, .Y = 0, .Net = n, .Selected = True}, 8)
+                doc.Add(New Pin With {.X = x + 20, .Y = 100, .Net = p})
+            Next
 
             f.go()
 
-            AssertExitPair(p1.Traces()(1), n1.Traces()(1), 0, 0, 40, 0, 1)
-            AssertExitPair(p2.Traces()(1), n2.Traces()(1), 200, 0, 240, 0, 1)
+            For x = 0 To 400 Step 200
+                Dim p = doc.FindNet("P" & x), n = doc.FindNet("N" & x)
+                AssertExitPair(p.Traces()(1), n.Traces()(1), x, 0, x + 40, 0, x + 20, 100, 1)
+                ' Every pair ends 15 + 10 out from its pins, and the setting stays as it was.
+                Assert.Equal(25, Points(p.Traces()(1))(1, 3), 6)
+            Next
+            Assert.Equal(2, extend_traces_distance)
         End Using
     End Sub
-    <Fact>
-    Public Sub ConfiguredViasEndThePinExits()
+    ' With jog, the pair jogs 5 toward its second pin's side (offset direction 1) before the vias.
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub ConfiguredViasEndThePinExits(jog As Boolean)
         Using f = Design()
             doc.FullName = IO.Path.Combine(IO.Path.GetTempPath(), "exit45" & Guid.NewGuid().ToString("N"), "design.pcb")
             IO.Directory.CreateDirectory(IO.Path.Combine(doc.Path, "Config"))
-            IO.File.WriteAllLines(IO.Path.Combine(doc.Path, "Config", "exit_45_configuration.txt"), {
+            Dim config As New List(Of String) From {
                 "<unit>" & CInt(doc.CurrentUnit) & "</unit>", "<vias>", "<add_vias>True</add_vias>", "<via_name>via20</via_name>",
                 "<span_start>1</span_start>", "<span_end>4</span_end>", "<via_spacing_mode>2</via_spacing_mode>",
-                "<via_spacing>30</via_spacing>", "<via_pin_spacing_mode>1</via_pin_spacing_mode>", "<via_pin_spacing>40</via_pin_spacing>", "</vias>"})
+                "<via_spacing>30</via_spacing>", "<via_pin_spacing_mode>1</via_pin_spacing_mode>", "<via_pin_spacing>40</via_pin_spacing>", "</vias>"}
+            If jog Then config.InsertRange(10, {"<offset>", "<offset_direction>1</offset_direction>", "<offset_distance>5</offset_distance>", "</offset>"})
+            IO.File.WriteAllLines(IO.Path.Combine(doc.Path, "Config", "exit_45_configuration.txt"), config)
             Dim ps As New Padstack With {.Name = "via20"}
             ps.ViaList.Add(New Via With {.StartLayer = 1, .EndLayer = 4})
             Dim vpad As New MGCPCB.Pad With {.Layer = 1}
@@ -154,12 +173,17 @@ Public Class Exit45Tests
             f.go()
 
             Dim tp = Points(p.Traces()(1)), tn = Points(n.Traces()(1))
-            Dim vp = p.Vias()(1), vn = n.Vias()(1)
+            Dim vp = p.Vias()(1), vn = n.Vias()(1), e = UBound(tp, 2)
             Assert.Same(ps, vp.CurrentPadstack)
             ' Each via sits on its trace's end; the two are the via spacing plus a pad apart.
-            Assert.Equal(tp(0, 4), vp.X, 6) : Assert.Equal(tp(1, 4), vp.Y, 6)
-            Assert.Equal(tn(0, 4), vn.X, 6) : Assert.Equal(tn(1, 4), vn.Y, 6)
+            Assert.Equal(tp(0, e), vp.X, 6) : Assert.Equal(tp(1, e), vp.Y, 6)
+            Assert.Equal(tn(0, e), vn.X, 6) : Assert.Equal(tn(1, e), vn.Y, 6)
             Assert.Equal(50, Math.Sqrt((vp.X - vn.X) ^ 2 + (vp.Y - vn.Y) ^ 2), 6)
+            If jog Then
+                ' Through the jog (points 3 to 4) the traces keep their pitch of 10.
+                Dim dx = tp(0, 4) - tp(0, 3), dy = tp(1, 4) - tp(1, 3)
+                Assert.Equal(10, Math.Abs(dx * (tn(1, 3) - tp(1, 3)) - dy * (tn(0, 3) - tp(0, 3))) / Math.Sqrt(dx ^ 2 + dy ^ 2), 6)
+            End If
         End Using
     End Sub
     <Fact>
@@ -183,13 +207,14 @@ Public Class Exit45Tests
             Dim a = NewNet("A"), b = NewNet("B")
             WithPad(New Via With {.X = 0, .Y = 0, .Net = a, .Selected = True}, 8)
             WithPad(New Via With {.X = 40, .Y = 10, .Net = b, .Selected = True}, 8)
-            doc.Add(New Pin With {.X = 20, .Y = 100, .Net = a})
+            doc.Add(New Pin With {.X = 20, .Y = -100, .Net = a})
 
             f.go()
 
             Dim p = Points(a.Traces()(1))
-            ' The last leg runs square to the via-to-via axis (40, 10).
+            ' The last leg runs square to the via-to-via axis (40, 10), toward the connection below.
             Assert.Equal(0, (p(0, 2) - p(0, 1)) * 40 + (p(1, 2) - p(1, 1)) * 10, 6)
+            Assert.Equal(-1, Side(0, 0, 40, 10, p(0, 2), p(1, 2)))
         End Using
     End Sub
 End Class

@@ -37,8 +37,8 @@ Public Class MainFormTests
         Using f As New Main_Form()
             f.go()
         End Using
-        Assert.Contains(Lines("there are 18 lines in the file", "there are 9 lines in the file",
-                              "ForwardAnnotation Page 1", "Header line", "",
+        Assert.Contains(Lines("there are 18 lines in the file", "there are 8 lines in the file",
+                              "Header line", "",
                               "Checking the validity of the packaging of prepackaged schematic",
                               "PN-100", "", "Keep this line", "", "Tail line"), output.ToString())
         Assert.Contains("Nets removed from the design:", output.ToString())

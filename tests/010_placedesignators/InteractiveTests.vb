@@ -53,13 +53,19 @@ Public Class InteractiveTests
     <Fact>
     Public Sub HideShrinksTheRefdesOntoPinOneAndRestoreBringsItBack()
         Using f = Design.Open(), i = Open(f)
+            ' J1 has no pin "1", so its label goes to the first of its pins C, B, A in sorted order.
+            Dim j1 = Design.Part(doc, "J1", 3000, 1000, 120, 60)
+            j1.Pins("1").Item(1).Name = "C" : j1.Pins("2").Item(1).Name = "B"
+            doc.Add(New Pin() With {.Component = j1, .Name = "A", .X = 3010, .Y = 1010})
+            j1.Selected = True
             i.Cmd_hideClick(Nothing, Nothing)
             Dim until = Now.AddSeconds(10)
-            Do While Silk("R2").Format.Width <> 0.1 AndAlso Now < until
+            Do While Silk("J1").Format.Width <> 0.1 AndAlso Now < until
                 Threading.Thread.Sleep(20)
             Loop
             Assert.Equal({970.0, 1000.0, 0.1, 0.1}, {Silk("R1").PositionX, Silk("R1").PositionY, Silk("R1").Format.Height, Silk("R1").Format.Width})
             Assert.Equal({1970.0, 0.1, 0.1}, {Silk("R2").PositionX, Silk("R2").Format.Height, Silk("R2").Format.Width})
+            Assert.Equal({3010.0, 1010.0}, {Silk("J1").PositionX, Silk("J1").PositionY})
             doc.FindComponent("R1").Selected = True
             doc.FindComponent("R2").Selected = True
             i.Cmd_restoreClick(Nothing, Nothing)

@@ -2,13 +2,15 @@ Public Class MainFormTests
     <Fact>
     Public Sub AssyAutoPlaceCentresAndSizesEachAssemblyRefdesInItsPart()
         Using f = Design.Open()
+            ' A larger part gives R1 and R2 the area factor 5600 / 13600: each starts at 20 + 30 * 0.41 + 5.
+            Design.Part(doc, "U1", 1500, 2200, 240, 160)
             f.Cmd_place_assy_refdesClick(Nothing, Nothing)
             Design.WaitFor(f, "total failures this pass")
             Design.WaitFor(f, "total failures this pass")
             Dim t = Design.Text("R1", EPcbFabricationType.epcbFabAssembly)
             Assert.InRange(t.PositionX, 940.0, 1060.0)
             Assert.InRange(t.PositionY, 970.0, 1030.0)
-            Assert.True(t.Format.Height < 50, $"height {t.Format.Height}")
+            Assert.Equal({37.0, 37.0}, {t.Format.Height, Design.Text("R2", EPcbFabricationType.epcbFabAssembly).Format.Height})
             Assert.Equal(Design.Ctl(Of ComboBox)(f, "lst_assy_fonts").Text, t.Format.Font)
         End Using
     End Sub

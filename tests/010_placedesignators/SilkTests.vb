@@ -2,10 +2,13 @@ Public Class SilkTests
     <Fact>
     Public Sub SilkAutoPlaceMovesEachRefdesOffItsPartAndLocksIt()
         Using f = Design.Open()
+            ' A larger part gives R1 and R2 the area factor 5600 / 13600: each starts at 20 + 30 * 0.41 + 5.
+            Design.Part(doc, "U1", 1500, 2200, 240, 160)
             Design.Ctl(Of CheckBox)(f, "chk_move_check_all").Checked = True
             f.Cmd_place_silk_refdesClick(Nothing, Nothing)
             Design.WaitFor(f, "Silkscreen designator placement is complete")
             Dim t = Design.Text("R1", EPcbFabricationType.epcbFabSilkscreen)
+            Assert.Equal({37.0, 37.0}, {t.Format.Height, Design.Text("R2", EPcbFabricationType.epcbFabSilkscreen).Format.Height})
             Dim inside = t.PositionX > 940 AndAlso t.PositionX < 1060 AndAlso t.PositionY > 970 AndAlso t.PositionY < 1030
             Assert.False(inside, $"R1 silk text still on its part at {t.PositionX},{t.PositionY}")
             Assert.NotNull(t.FindProperty("LOCK"))

@@ -25,33 +25,34 @@ Public Class MainFormTests
     <Fact>
     Public Sub TabInMicronsFillsTheOtherUnits()
         Using f = Shown()
-            Box(f, "txt_to_um").Text = "2540"
+            Box(f, "txt_round_to").Text = "0"
+            Box(f, "txt_to_um").Text = "1234"
             f.txt_to_um_PreviewKeyDown(Nothing, New PreviewKeyDownEventArgs(Keys.Tab))
-            Assert.Equal("2.54", Box(f, "txt_to_mm").Text)
-            Assert.Equal("100", Box(f, "txt_to_mils").Text)
-            Assert.Equal("0.1", Box(f, "txt_to_inches").Text)
+            Assert.Equal("1", Box(f, "txt_to_mm").Text)
+            Assert.Equal("49", Box(f, "txt_to_mils").Text)
+            Assert.Equal("0", Box(f, "txt_to_inches").Text)
         End Using
     End Sub
 
     <Fact>
     Public Sub EnterInMilsFillsTheOtherUnits()
         Using f = Shown()
-            Box(f, "txt_to_mils").Text = "500"
+            Box(f, "txt_to_mils").Text = "1.2345"
             f.Txt_to_milsPreviewKeyDown(Nothing, New PreviewKeyDownEventArgs(Keys.Return))
-            Assert.Equal("0.5", Box(f, "txt_to_inches").Text)
-            Assert.Equal("12.7", Box(f, "txt_to_mm").Text)
-            Assert.Equal("12700", Box(f, "txt_to_um").Text)
+            Assert.Equal("0.001", Box(f, "txt_to_inches").Text)
+            Assert.Equal("0.031", Box(f, "txt_to_mm").Text)
+            Assert.Equal("31.356", Box(f, "txt_to_um").Text)
         End Using
     End Sub
 
     <Fact>
     Public Sub EnterInInchesFillsTheOtherUnits()
         Using f = Shown()
-            Box(f, "txt_to_inches").Text = "2"
+            Box(f, "txt_to_inches").Text = "0.12345"
             f.Txt_to_inchesPreviewKeyDown(Nothing, New PreviewKeyDownEventArgs(Keys.Return))
-            Assert.Equal("2000", Box(f, "txt_to_mils").Text)
-            Assert.Equal("50.8", Box(f, "txt_to_mm").Text)
-            Assert.Equal("50800", Box(f, "txt_to_um").Text)
+            Assert.Equal("123.45", Box(f, "txt_to_mils").Text)
+            Assert.Equal("3.136", Box(f, "txt_to_mm").Text)
+            Assert.Equal("3135.63", Box(f, "txt_to_um").Text)
         End Using
     End Sub
 

@@ -49,8 +49,9 @@ Public Class SnapTests
         Dim doc = Design("not a number", "90")
         Dim ul = doc.SetupParameter.PutUserLayer("notes")
         Dim g = doc.PutUserLayerGfx(ul, 2, 5, Skewed(), False) : g.Selected = True
+        doc.PutUserLayerGfx(ul, 2, 5, Skewed(), True).Selected = True
         Dim gnd = doc.Add(New Net() With {.Name = "GND"})
-        Dim p = doc.PutPlaneShape(2, 5, Skewed(), gnd) : p.Selected = True
+        Dim p = doc.PutPlaneShape(2, 5, Skewed(), gnd) : p.Selected = True : p.FixLock = 2
         Dim o = doc.PutObstruct(3, 0, 5, Skewed(), EPcbObstructType.epcbObstructPlane) : o.Selected = True
         Dim kept = doc.PutConductiveArea(1, gnd, 5, Skewed())
         Dim f As New Main_Form()
@@ -58,12 +59,16 @@ Public Class SnapTests
         ' The non-numeric answer is asked again.
         Assert.Equal(3, prompts.Count)
         Dim gfx = doc.UserLayerGfxs(EPcbSelectionType.epcbSelectAll, "*")
-        Assert.Equal(1, gfx.Count)
+        Assert.Equal(2, gfx.Count)
         Assert.NotSame(g, gfx(1))
         Assert.Same(ul, gfx(1).UserLayer)
         AssertSidesOnTheGrid(gfx(1).Geometry.PointsArray(EPcbUnit.epcbUnitCurrent), 90)
+        ' Each graphic keeps its own fill, the plane its lock.
+        Assert.False(gfx(1).Geometry.Filled)
+        Assert.True(gfx(2).Geometry.Filled)
         Assert.Equal(1, doc.PlaneShapes().Count)
         Assert.Same(gnd, doc.PlaneShapes()(1).Net)
+        Assert.Equal(2, doc.PlaneShapes()(1).FixLock)
         AssertSidesOnTheGrid(doc.PlaneShapes()(1).Geometry.PointsArray(EPcbUnit.epcbUnitCurrent), 90)
         Assert.Equal(3, doc.Obstructs()(1).Layer)
         Assert.Equal(EPcbObstructType.epcbObstructPlane, doc.Obstructs()(1).ObstructType)

@@ -14,6 +14,14 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
+    Public Sub StatusWritesTheMillisecondsAsThreeDigits()
+        Using f = Design.Open()
+            Assert.Equal("Replaced 2 vias in .005 seconds.", f.get_duration_string(TimeSpan.FromMilliseconds(5), 2))
+            Assert.Equal("Replaced 2 vias in 1.030 seconds.", f.get_duration_string(TimeSpan.FromMilliseconds(1030), 2))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ReplaceAllViasInASpanReplacesOnlyThatSpansVias()
         Using f = Design.Open()
             Design.Cbo(f, "cbo_span_to_select").Text = "1 - 4"

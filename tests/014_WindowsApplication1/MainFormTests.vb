@@ -54,6 +54,13 @@ Public Class MainFormTests
             Dim lines = Design.Box(f, note.UniqueId).Text.Split({vbCrLf}, StringSplitOptions.None)
             Assert.True(lines.Length > 1, "one line")
             Assert.Equal(String.Join(" ", Enumerable.Repeat("WORD", 60)), String.Join(" ", lines.Select(Function(l) l.Trim())))
+            ' The same column in microns breaks the same lines.
+            unit = EPcbUnit.epcbUnitUM
+            Design.Box(f, note.UniqueId).Text = String.Join(" ", Enumerable.Repeat("WORD", 60))
+            f.txt_column_width.Text = "25400"
+            Design.Fire(f, "txt_column_width_Leave")
+            Design.Fire(f, "cmd_justify_Click")
+            Assert.Equal(lines, Design.Box(f, note.UniqueId).Text.Split({vbCrLf}, StringSplitOptions.None))
         End Using
     End Sub
 

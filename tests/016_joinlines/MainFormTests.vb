@@ -25,8 +25,9 @@ Public Class MainFormTests
 
     <Fact>
     Public Sub TwoUserLayerLinesMeetWhereTheirLinesCross()
-        Dim ul = M.doc.SetupParameter.PutUserLayer("LINES")
-        M.doc.PutUserLayerGfx(ul, 5, 2, Pts(0, 0, 100, 0), False).Selected = True
+        Dim notes = M.doc.SetupParameter.PutUserLayer("NOTES")
+        Dim ul = M.doc.SetupParameter.PutUserLayer("FAB_MARK")
+        M.doc.PutUserLayerGfx(notes, 5, 2, Pts(0, 0, 100, 0), False).Selected = True
         M.doc.PutUserLayerGfx(ul, 8, 2, Pts(200, 50, 200, 300), False).Selected = True
         M.ulgs = M.doc.UserLayerGfxs(MGCPCB.EPcbSelectionType.epcbSelectSelected)
         Using f As New Main_Form()
@@ -39,15 +40,17 @@ Public Class MainFormTests
         Assert.Equal({0.0, 0, 200, 0}, Points(g(0)))
         Assert.Equal({200.0, 0, 200, 300}, Points(g(1)))
         Assert.Equal(8.0, g(1).Geometry.LineWidth)
+        Assert.Same(notes, g(0).UserLayer)
         Assert.Same(ul, g(1).UserLayer)
         Assert.Null(M.gui.ActiveCommand)
     End Sub
 
     <Fact>
     Public Sub TwoTracesMeetWhereTheirLinesCross()
-        Dim net = M.doc.Add(New MGCPCB.Net() With {.Name = "N1"})
-        M.doc.PutTrace(2, net, 5, 3, Pts(0, 100, 0, 0, 100, 0)).Selected = True
-        M.doc.PutTrace(2, net, 5, 2, Pts(150, 50, 150, 200)).Selected = True
+        Dim gnd = M.doc.Add(New MGCPCB.Net() With {.Name = "GND"})
+        Dim vcc = M.doc.Add(New MGCPCB.Net() With {.Name = "VCC"})
+        M.doc.PutTrace(1, gnd, 5, 3, Pts(0, 100, 0, 0, 100, 0)).Selected = True
+        M.doc.PutTrace(2, vcc, 5, 2, Pts(150, 50, 150, 200)).Selected = True
         M.traces = M.doc.Traces(MGCPCB.EPcbSelectionType.epcbSelectSelected)
         Using f As New Main_Form()
             f.cmd = M.gui.RegisterCommand("Join Lines")
@@ -58,7 +61,10 @@ Public Class MainFormTests
         Assert.Equal(2, t.Count)
         Assert.Equal({0.0, 100, 0, 0, 150, 0}, Points(t(0)))
         Assert.Equal({150.0, 0, 150, 200}, Points(t(1)))
-        Assert.All(t, Sub(x) Assert.Same(net, x.Net))
+        Assert.Same(gnd, t(0).Net)
+        Assert.Equal(1, t(0).Layer)
+        Assert.Same(vcc, t(1).Net)
+        Assert.Equal(2, t(1).Layer)
     End Sub
 
     <Fact>

@@ -105,33 +105,43 @@ Public Class DesignInfoTests
         Write("setup/Design_Info_Assy.mpnv", "assy master")
         Write("setup/ACAD_ASSY_DXF.edxf", ".FILE_TYPE DXF", ".OUTPUT_FILE ""x""")
         Write("PCB/Config/keep.txt", "")
-        Write("PCB/Drawings_FAB/Config/ExtendedPrint.epcf", ".HEADER fab", ".PDFFileName ""old""")
-        Write("PCB/Drawings_FAB/Config/ExtendedPrint.pcf", ".HEADER pcf")
+        ' The Fab .epcf is missing; the seed's Drawings_ASSY has no .pcf.
+        Write("PCB/Drawings_FAB/Config/ExtendedPrint.pcf", ".HEADER pcf", ".PDFFileName ""old""")
         Write("seed/PCB/Drawings_ASSY/Config/ExtendedPrint.epcf", ".HEADER assy")
         For Each cfg In {"VmgrCommon.cfg", "VmgrDxd.cfg", "VmgrExpPCB.cfg"}
             Write("seed/" & cfg, ".HEADER " & cfg, " ..String_Parm ""VAR_NAME"" ""x""", " ..String_Parm ""Rpt_Logfiles_Dir"" ""x""")
         Next
         Write("seed/VmgrLdataGrid.cfg", ".HEADER grid", " ..DBC_CONFIG_FILE ""x""")
         Box("pcb_designer").Text = "MARY"
+        Box("pcb_pn").Text = "PN200" ' typed in, not read from the file
 
         f.Cmd_save_dataClick(Nothing, EventArgs.Empty)
 
-        Assert.Contains("pcb_designer" & vbTab & "MARY", Saved())
+        Assert.Contains("pcb_designer" & vbTab & "MARY", IO.File.ReadAllText(P("Support_Documents/PN200_B_Design_Info.txt")))
         Assert.Equal({"DrawnBy=MARY", "DrawingNumber=S1", "Other=1"}, IO.File.ReadAllLines(P("borders.ini")))
         Assert.Equal("assy master", IO.File.ReadAllText(P("PCB/Drawings_ASSY_A1/Config/Design_Info_ASSY.mpnv")).Trim())
         Assert.Contains(".PROP_NAME ""sch_drawing""", IO.File.ReadAllText(P("PCB/Drawings_ASSY_A1/Config/Design_Info_ASSY.spnv")))
         Assert.Contains("Design_Info_FAB.spnv", IO.File.ReadAllText(P("PCB/Drawings_FAB/Config/propNameVal.txt")))
-        Assert.Equal({".HEADER fab", ".PDFFileName """ & (dir & "/_DATA_FOR_UPLOAD\FAB_DIR_FD100\FD100_B_FAB_DWG.PDF").Replace("\", "\\") & """"},
-                     IO.File.ReadAllLines(P("PCB/Drawings_FAB/Config/ExtendedPrint.epcf")))
-        Assert.Equal(".HEADER pcf", IO.File.ReadAllLines(P("PCB/Drawings_FAB/Config/ExtendedPrint.pcf"))(0))
+        Assert.Equal({".HEADER pcf", ".PDFFileName """ & (dir & "/_DATA_FOR_UPLOAD\FAB_DIR_FD100\FD100_B_FAB_DWG.PDF").Replace("\", "\\") & """"},
+                     IO.File.ReadAllLines(P("PCB/Drawings_FAB/Config/ExtendedPrint.pcf")))
+        Assert.Contains("ExtendedPrint.pcf is missing", dialogs.Captions)
         Assert.Contains("D1_C_ASSY_DWG.PDF", IO.File.ReadAllText(P("PCB/Drawings_ASSY_A1/Config/ExtendedPrint.epcf")))
         Assert.Contains("D2_C_ASSY_DWG.PDF", IO.File.ReadAllText(P("PCB/Drawings_ASSY_A2/Config/ExtendedPrint.epcf")))
         Assert.Equal(".FILE_TYPE DXF", IO.File.ReadAllLines(P("PCB/Config/ACAD_ASSY_DXF.edxf"))(0))
-        Assert.Contains("PN100.DXF", IO.File.ReadAllText(P("PCB/Config/ACAD_ASSY_DXF.edxf")))
+        Assert.Contains("PN200.DXF", IO.File.ReadAllText(P("PCB/Config/ACAD_ASSY_DXF.edxf")))
         Assert.Contains(" ..String_Parm ""VAR_NAME"" ""A1""", IO.File.ReadAllLines(P("VmgrCommon.cfg")))
         Assert.Equal({".HEADER grid", " ..DBC_CONFIG_FILE ""C:\\cfg\\my.dbc"""}, IO.File.ReadAllLines(P("VmgrLdataGrid.cfg")))
         Assert.Contains("Log Files", IO.File.ReadAllText(P("VmgrDxd.cfg")))
         Assert.Contains("PCB\\LogFiles", IO.File.ReadAllText(P("VmgrExpPCB.cfg")))
+        ' A missing print file is not written: with the Fab .pcf and A2's .epcf deleted too, none of
+        ' the missing ones is made.
+        IO.File.Delete(P("PCB/Drawings_FAB/Config/ExtendedPrint.pcf"))
+        IO.File.Delete(P("PCB/Drawings_ASSY_A2/Config/ExtendedPrint.epcf"))
+        f.update_extended_print_configurations()
+        For Each missing In {"FAB/Config/ExtendedPrint.epcf", "FAB/Config/ExtendedPrint.pcf", "ASSY_A1/Config/ExtendedPrint.pcf",
+                             "ASSY_A2/Config/ExtendedPrint.epcf", "ASSY_A2/Config/ExtendedPrint.pcf"}
+            Assert.False(IO.File.Exists(P("PCB/Drawings_" & missing)), missing)
+        Next
     End Sub
 
     <Fact>
@@ -237,13 +247,15 @@ Public Class DesignInfoTests
         Loaded()
         f.Show()
         f.dgv_variants.ClearSelection()
-        f.dgv_variants.Rows(0).Cells(1).Selected = True
+        ' Two cells of A1: one click deletes that variant alone.
+        f.dgv_variants.Rows(0).Cells(0).Selected = True
+        f.dgv_variants.Rows(1).Cells(0).Selected = True
         dialogs.Answer = DialogResult.No
         f.Cmd_delete_variantClick(Nothing, EventArgs.Empty)
         Assert.Equal(2, M.dt_variants.Columns.Count)
         dialogs.Answer = DialogResult.Yes
         f.Cmd_delete_variantClick(Nothing, EventArgs.Empty)
-        Assert.Equal({"A1"}, M.dt_variants.Rows.Cast(Of DataRow)().Take(1).SelectMany(Function(r) r.ItemArray).Cast(Of String)().ToArray())
+        Assert.Equal({"A2"}, M.dt_variants.Rows.Cast(Of DataRow)().Take(1).SelectMany(Function(r) r.ItemArray).Cast(Of String)().ToArray())
     End Sub
 
     <Fact>
@@ -262,6 +274,15 @@ Public Class DesignInfoTests
         sync.Cmd_deleteClick(Nothing, EventArgs.Empty)
         Assert.Null(M.vmdoc.FindVariant("DV"))
         Assert.Equal({"A2", "A1"}, M.vmdoc.Variants().Select(Function(v) v.Name).ToArray())
+        ' A2 deleted on the main form while the sync form still lists it: deleting it there too
+        ' leaves A1 in Design Info.
+        f.Show()
+        f.dgv_variants.ClearSelection()
+        f.dgv_variants.Rows(0).Cells(1).Selected = True
+        f.Cmd_delete_variantClick(Nothing, EventArgs.Empty)
+        sync.lstv_design_info_variants.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = "A2").Checked = True
+        sync.Cmd_deleteClick(Nothing, EventArgs.Empty)
+        Assert.Equal({"A1"}, M.dt_variants.Rows(0).ItemArray)
     End Sub
 
     <Fact>

@@ -59,5 +59,11 @@ Public Class DrawingJobTests
         Next
         Assert.Equal(701.0, doc.FindComponent("U2").Extrema.MinX, 3)
         Assert.True(doc.FindComponent("U1").Extrema.MinX < 701 AndAlso doc.FindComponent("R1").Extrema.MinX < 701)
+        ' A second run holds the same two groups and leaves the parts where they are.
+        Dim u1 = doc.FindComponent("U1").X
+        Assert.Empty(Click("Cmd_group_by_sch_sheetClick"))
+        Assert.Equal(2, sheet_groups.Count)
+        Assert.Equal(u1, doc.FindComponent("U1").X, 3)
+        Assert.Equal(701.0, doc.FindComponent("U2").Extrema.MinX, 3)
     End Sub
 End Class

@@ -71,6 +71,12 @@ Public Class GroupJobTests
         Click("cmd_clear_all_component_groups_Click")
         Assert.Empty(saved_comp_groups)
         Assert.Equal("", IO.File.ReadAllText(saved_comp_groups_path))
+        ' A new pick after that saves only the new group.
+        Comp(PcbDocument, "U3", 5000, 0)
+        Click("cmd_order_groups_by_net_connection_Click")
+        pcbapp.Gui.ActiveCommand.MouseDragWindow(4700, -300, 5300, 300)
+        pcbapp.Gui.TerminateCommand()
+        Assert.Equal({"U3"}, saved_comp_groups.Select(Function(g) g.GroupName))
     End Sub
 
     <Fact>

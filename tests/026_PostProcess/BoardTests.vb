@@ -72,33 +72,37 @@ Public Class BoardTests
         Dim pad As New Pad() With {.Layer = 1}
         pad.GeometryList.Add(New Geometry(Rect(990, -10, 1010, 10)))
         p.PadList.Add(pad)
+        ' A bottom trace's opening goes to the bottom soldermask.
+        doc.Add(New Trace() With {.Layer = 4, .Net = Net(doc, "N2"), .Selected = True, .Geometry = New Geometry(New Object(,) {{0.0, 500.0}, {400.0, 400.0}, {0.0, 0.0}}, 10)})
         Using New Dialogs()
             Form().Cmd_clear_sm_from_traceClick(Nothing, EventArgs.Empty)
         End Using
-        Dim sm = doc.FabricationLayerGfxs(EPcbFabricationType.epcbFabSoldermask).Cast(Of FabricationLayerGfx)().Single()
+        Dim sm = doc.FabricationLayerGfxs(EPcbFabricationType.epcbFabSoldermask, EPcbSelectionType.epcbSelectAll, EPcbSide.epcbSideTop).Cast(Of FabricationLayerGfx)().Single()
         Assert.Equal(-6, sm.Extrema.MinX, 1)
         Assert.Equal(982, sm.Extrema.MaxX, 1)
+        sm = doc.FabricationLayerGfxs(EPcbFabricationType.epcbFabSoldermask, EPcbSelectionType.epcbSelectAll, EPcbSide.epcbSideBottom).Cast(Of FabricationLayerGfx)().Single()
+        Assert.Equal(506, sm.Extrema.MaxX, 1)
     End Sub
 
     <Fact>
     Public Sub EdgeContoursFollowTheBoardOutlineInsideTheSelectedShape()
         Dim doc = Board()
-        doc.LibraryHoles.AddRange({"Rnd 20", "Sqr 20", "Contour 10"})
+        doc.LibraryHoles.AddRange({"Rnd 12 P", "Rnd 12 NP", "Rnd 20 P", "Sqr 20", "Contour B", "Rnd 20 NP", "Contour A"})
         Dim ul = doc.SetupParameter.PutUserLayer("Cut")
         doc.Add(New UserLayerGfx() With {.UserLayer = ul, .Selected = True, .Geometry = New Geometry(Rect(900, 300, 1100, 500))})
         Using New Dialogs()
             Form().Cmd_add_end_contoursClick(Nothing, EventArgs.Empty)
             Dim pick = Post_Process.My.MyProject.Forms.frm_get_hole_name
             Dim holes = CType(pick.Controls("cbo_holes"), ComboBox)
-            Assert.Equal({"Contour 10", "Rnd 20"}, holes.Items.Cast(Of String)().ToArray())
-            holes.Text = "Rnd 20"
+            Assert.Equal({"Contour A", "Contour B", "Rnd 12 NP", "Rnd 12 P", "Rnd 20 NP", "Rnd 20 P"}, holes.Items.Cast(Of String)().ToArray())
+            holes.Text = "Rnd 20 P"
             pick.Cmd_okClick(Nothing, EventArgs.Empty)
         End Using
         ' The drill's centre runs a drill radius outside the board edge, within the shape.
         Dim ct = doc.Contours().Cast(Of MGCPCB.Contour)().Single()
         Assert.Equal(1010, ct.Extrema.MinX, 0)
         Assert.InRange(ct.Extrema.MinY, 290, 310)
-        Assert.Equal("Rnd 20", ct.Hole.Name)
+        Assert.Equal("Rnd 20 P", ct.Hole.Name)
     End Sub
 
     <Fact>

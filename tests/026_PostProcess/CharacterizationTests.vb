@@ -50,12 +50,22 @@ Public Class CharacterizationTests
             doc.PutHole(name)
         Next
         doc.Add(New Hole() With {.Name = "Rnd 125", .DiameterValue = 125, .Plated = False})
+        ' Slots are sized by their path and line width, routed contours by their drill; each is listed.
+        For Each s In {(True, 40.0, 20.0), (True, 80.0, 30.0), (False, 40.0, 10.0), (False, 50.0, 20.0)}
+            Dim slot = doc.Add(New Hole() With {.Name = "Slot", .ShapeType = EPcbShapeType.epcbShapeOblong, .Plated = s.Item1})
+            slot.GeometryList.Add(New Geometry(New Object(,) {{0.0, s.Item2}, {0.0, 0.0}, {0.0, 0.0}}, s.Item3))
+        Next
+        For Each p In {True, False}
+            doc.Add(New MGCPCB.Contour() With {.Hole = New Hole() With {.DiameterValue = 62, .Plated = p}})
+        Next
         Sheet().Cmd_get_drill_dataClick(Nothing, EventArgs.Empty)
         Assert.Equal("3", Box("txt_pth_qty").Text)
         Assert.Equal("2", Box("txt_pth_tool_qty").Text)
         Assert.Equal("1", Box("txt_npth_qty").Text)
         Assert.Equal(".01", Box("txt_min_hole_size").Text)
-        Assert.Equal("N/A", Box("txt_pl_slot_sizes").Text)
+        Assert.Equal(".06 X .02   .11 X .03   .062 Plated Mill path   ", Box("txt_pl_slot_sizes").Text)
+        Assert.Equal(".05 X .01   .07 X .02   .062 Non-Plated Mill path  ", Box("txt_np_slot_sizes").Text)
+        Assert.Equal({"3", "3"}, {Box("txt_pl_slot_qty").Text, Box("txt_np_slot_qty").Text})
     End Sub
 
     <Fact>

@@ -23,6 +23,7 @@ Public Class HotNetTests
     Public Sub CreateModelsWritesADxfForEachSelectedOutput()
         Dim doc = Design(layers:=2)
         Dim hn = Models(doc)
+        doc.Add(New Trace() With {.Layer = 1, .Net = Net(doc, "N1"), .Geometry = New Geometry(New Object(,) {{100.0, 900.0}, {600.0, 600.0}, {0.0, 0.0}}, 10)})
         Try
             ' The RF walls ask for their user layer in an input box.
             For Each name In {"chk_rf_walls_1", "chk_rf_walls_2"}
@@ -35,11 +36,16 @@ Public Class HotNetTests
         Finally
             hn.Close()
         End Try
-        ' Each output of a layer is written to that layer's one file; the last, the soldermask, is the board.
-        For Each n In {1, 2}
-            Dim dxf = IO.File.ReadAllText(support_docs_path & "dxf_all_copper_layer_" & n & ".dxf")
-            Assert.Contains("POLYLINE", dxf)
-            Assert.Contains(vbLf & "10" & vbLf & "1000" & vbLf & "20" & vbLf & "800" & vbLf, dxf.Replace(vbCr, ""))
+        ' Each output keeps its own file, holding the top edges of its traces: the chassis net on top
+        ' (105), N1 on top (605) and on the bottom (405); the soldermask holds the board (800).
+        Assert.Equal(8, IO.Directory.GetFiles(support_docs_path, "dxf_*.dxf").Length)
+        Dim holds As New Dictionary(Of String, String()) From {
+            {"hot_copper_layer_1", {"605"}}, {"gnd_copper_1", {"105"}}, {"all_copper_layer_1", {"105", "605"}},
+            {"hot_copper_2", {"405"}}, {"gnd_copper_2", {}}, {"all_copper_layer_2", {"405"}},
+            {"soldermask_1", {"800"}}, {"soldermask_2", {"800"}}}
+        For Each kv In holds
+            Dim dxf = IO.File.ReadAllText(support_docs_path & "dxf_" & kv.Key & ".dxf").Replace(vbCr, "")
+            Assert.Equal(kv.Value, {"105", "405", "605", "800"}.Where(Function(y) dxf.Contains(vbLf & "20" & vbLf & y & vbLf)))
         Next
         Assert.NotNull(doc.FindUserLayer("ARX_SANDBOX"))
     End Sub
@@ -138,7 +144,7 @@ Public Class HotNetTests
         Finally
             hn.Close()
         End Try
-        Dim dxf = IO.File.ReadAllText(support_docs_path & "dxf_all_copper_layer_1.dxf").Replace(vbCr, "")
+        Dim dxf = IO.File.ReadAllText(support_docs_path & "dxf_rf_walls_top.dxf").Replace(vbCr, "")
         Assert.Contains(vbLf & "10" & vbLf & "700" & vbLf & "20" & vbLf & "650" & vbLf, dxf)
     End Sub
 End Class

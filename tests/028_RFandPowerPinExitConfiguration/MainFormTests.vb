@@ -18,7 +18,7 @@ Public Class MainFormTests
         M.mskeng = New MASKENGINEAUTOMATIONCONTROLLERLib.MaskEngine()
         M.msk = M.mskeng.Masks.Add : M.intermediate_msk = M.mskeng.Masks.Add
         M.trim_mask_1 = M.mskeng.Masks.Add : M.trim_mask_2 = M.mskeng.Masks.Add
-        M.add_bend = False : M.side_exit = False : M.end_cap = False : M.taper_down = False : M.include_sm_pad = False
+        M.add_bend = False : M.side_exit = False : M.end_cap = False : M.taper_down = False : M.include_sm_pad = False : M.trace_width = 0
         f = New Main_Form()
         Dim h = f.Handle
     End Sub
@@ -162,11 +162,13 @@ Public Class MainFormTests
         Assert.Null(M.mskeng)
     End Sub
 
-    ' A three-pin part at (1000, 1000); its right pin at (1100, 1000) has a 40 x 20 pad.
+    ' A three-pin part at (1000, 1000) on a net whose class routes 20 wide; its right pin at
+    ' (1100, 1000) has a 40 x 20 pad.
     Private Function PlacePart() As MGCPCB.Pin
         Dim comp = M.doc.Add(New MGCPCB.Component() With {.Layer = 1})
         comp.X = 1000 : comp.Y = 1000
         Dim net = M.doc.Add(New MGCPCB.Net() With {.Name = "RF1"})
+        net.NetClass.TraceWidthValue = 20
         Dim last As MGCPCB.Pin = Nothing
         For Each x In {900.0, 1000.0, 1100.0}
             last = M.doc.Add(New MGCPCB.Pin() With {.Component = comp, .Net = net, .X = x, .Y = 1000})
@@ -177,8 +179,6 @@ Public Class MainFormTests
         Check_rb("rb_set_angle_mode_0")
         Type("txt_set_angle", "45")
         Type("txt_extension", "0")
-        Check("chk_width_override")
-        Type("txt_width_override", "20")
         Check("chk_draw_on_2nd_click")
         Type("txt_bend_angle", "45")
         Return last
@@ -204,6 +204,8 @@ Public Class MainFormTests
     <Fact>
     Public Sub CreateShapeWithABendWritesBackTheComputedValues()
         PlacePart()
+        Check("chk_width_override")
+        Type("txt_width_override", "20")
         Check("chk_add_bend")
         f.compute_radius()
         Dim cmd = M.gui.ActiveCommand
@@ -213,7 +215,9 @@ Public Class MainFormTests
         Assert.Equal(1, M.doc.ConductiveAreas().Count)
         Assert.Equal(100.0, CDbl(C(Of TextBox)("txt_bend_radius").Text), 3)
         Assert.Equal(200 - 100 * Math.Sqrt(2) - 20, CDbl(C(Of TextBox)("txt_base_extension").Text), 3)
-        Assert.Equal(100.0, CDbl(C(Of TextBox)("txt_extension").Text), 3)
+        ' The 100 long run after the bend, in trace widths.
+        Assert.Equal(5.0, CDbl(C(Of TextBox)("txt_extension").Text), 3)
+        Assert.Contains("Extension" & vbTab & "5", Config())
     End Sub
 
     <Fact>

@@ -13,6 +13,25 @@ Public Class MakeShapesTests
         Dim e = planes(1).Geometry.Extrema
         Assert.Equal(-10, e.MinX, 3) : Assert.Equal(35, e.MaxX, 3)
         Assert.Equal(900, d.Area(planes(1).Geometry.PointsArray(EPcbUnit.epcbUnitCurrent)), 0)
+
+        ' At the default slider no growth step runs, and the plane keeps the pad's size in each corner mode.
+        For Each mode In {"rb_square", "rb_round", "rb_square_round"}
+            d = New Design()
+            d.Pin(0, 0, 8)
+            d.Ctl(Of RadioButton)(mode).Checked = True
+            d.Click("Cmd_make_plane_shape_from_padsClick")
+            e = d.Doc.PlaneShapes()(1).Geometry.Extrema
+            Assert.Equal(-8, e.MinX, 3) : Assert.Equal(8, e.MaxX, 3)
+        Next
+
+        ' With only through-hole pins, the plane and the buried ties go on the active layer.
+        d = New Design()
+        Dim tht = d.Pin(0, 0, 10, "GND", 2) : tht.IsSMD = False
+        d.Ctl(Of CheckBox)("chk_bury_pins").Checked = True
+        Automation_Module.app.Gui.ActiveRouteLayer = 2
+        d.Click("Cmd_make_plane_shape_from_padsClick")
+        Assert.Equal(2, d.Doc.PlaneShapes()(1).Layer)
+        Assert.Equal(EPcbTieLegType.epcbTieLegBuried, tht.TieLegType(2))
     End Sub
     <Fact>
     Public Sub MakePlaneObstructPutsTheOutlineOnTheActiveLayer()

@@ -24,6 +24,17 @@ Public Class ModifyTests
         Dim e = planes(1).Geometry.Extrema
         Assert.Equal(0, e.MinX, 3) : Assert.Equal(100, e.MaxX, 3)
         Assert.Equal(10, e.MinY, 3) : Assert.Equal(30, e.MaxY, 3)
+
+        ' A U whose bar lies outside the border leaves both arms, the cutout kept in its own arm.
+        planes(1).Delete()
+        Dim u = d.Doc.PutPlaneShape(1, 9, New Object(,) {{10.0, 20.0, 20.0, 80.0, 80.0, 90.0, 90.0, 10.0, 10.0}, {10.0, 10.0, 55.0, 55.0, 10.0, 10.0, 70.0, 70.0, 10.0}, {0.0, 0.0, 0.0, 0.0, 0.0, 0.0, 0.0, 0.0, 0.0}}, d.Net("GND"))
+        u.Geometry.PutCutout(Design.Rect(83, 20, 87, 30)) : u.Selected = True
+        d.Click("cmd_trim_planes_to_route_border_Click")
+        Dim arms = d.Doc.PlaneShapes().Cast(Of PlaneShape)().OrderBy(Function(x) x.Geometry.Extrema.MinX).ToList()
+        Assert.Equal(2, arms.Count)
+        Assert.Equal({10.0, 20.0, 50.0}, {arms(0).Geometry.Extrema.MinX, arms(0).Geometry.Extrema.MaxX, arms(0).Geometry.Extrema.MaxY})
+        Assert.Equal({80.0, 90.0, 50.0}, {arms(1).Geometry.Extrema.MinX, arms(1).Geometry.Extrema.MaxX, arms(1).Geometry.Extrema.MaxY})
+        Assert.Equal({0, 1}, arms.Select(Function(x) x.Geometry.Cutouts.Count))
     End Sub
 
     <Fact>
@@ -67,6 +78,9 @@ Public Class ModifyTests
         Assert.Equal(1, gfx.Count)
         Assert.Equal(15, gfx(1).Geometry.CircleR, 3)
         Assert.Equal(10, gfx(1).Geometry.CircleX, 3)
+        ' A full circle: its last point is its first.
+        Dim pts = gfx(1).Geometry.PointsArray(EPcbUnit.epcbUnitCurrent)
+        Assert.Equal({pts(0, 0), pts(1, 0)}, {pts(0, 2), pts(1, 2)})
         Assert.Same(ul, gfx(1).UserLayer)
     End Sub
 End Class
@@ -110,6 +124,16 @@ Public Class FormJobTests
         Assert.Equal(4, UBound(planes(2).Geometry.PointsArray(EPcbUnit.epcbUnitCurrent), 2))
         Assert.Same(p.Net, planes(2).Net)
         Assert.Equal({1, 2, 3}, d.Doc.Obstructs().Cast(Of Obstruct)().Select(Function(x) x.Layer).OrderBy(Function(x) x))
+
+        ' Copying unlocked areas, solder mask and rule areas keeps the user's Lock for the next plane.
+        d.Ctl(Of CheckBox)("chk_lock_created").Checked = True
+        d.Doc.PutConductiveArea(1, p.Net, 5, Design.Rect(40, 0, 50, 10)).Selected = True
+        d.Doc.PutFabricationLayerGfx(EPcbFabricationType.epcbFabSoldermask, EPcbSide.epcbSideTop, 0, 5, Design.Rect(60, 0, 70, 10)).Selected = True
+        d.Doc.PutRuleArea(1, 0, 5, Design.Rect(80, 0, 90, 10), "R").Selected = True
+        d.Click("Cmd_goClick")
+        p.Selected = True : d.Form.txt_destination_layers.Text = "4"
+        d.Click("Cmd_goClick")
+        Assert.Equal(3, d.Doc.PlaneShapes(EPcbSelectionType.epcbSelectAll, 4)(1).FixLock)
     End Sub
 
     <Fact>

@@ -129,6 +129,14 @@ Public Class MoreShapesTests
         Assert.Single(arcs)
         Assert.Equal(10, Math.Abs(CDbl(pts(2, arcs(0)))), 3)
         Assert.Equal(90, CDbl(pts(0, arcs(0))), 3) : Assert.Equal(40, CDbl(pts(1, arcs(0))), 3)
+
+        ' A lower corner is rounded the same way.
+        d.Click("cmd_round_corner_Click")
+        Automation_Module.app.Gui.ActiveCommand.MouseClick(1, 1)
+        pts = d.Doc.UserLayerGfxs()(1).Geometry.PointsArray(EPcbUnit.epcbUnitCurrent)
+        arcs = Enumerable.Range(0, UBound(pts, 2) + 1).Where(Function(i) CDbl(pts(2, i)) <> 0).ToList()
+        Assert.Equal(2, arcs.Count)
+        Assert.Contains(arcs, Function(i) Math.Abs(CDbl(pts(0, i)) - 10) < 0.001 AndAlso Math.Abs(CDbl(pts(1, i)) - 10) < 0.001)
     End Sub
 
     ' The hidden panel's TEST button redraws the selected graphic with its points turned back one

@@ -609,9 +609,9 @@ ExitHere:
         ' depending on selected unit, convert font size and x/y coordinates
         Dim currentUnit As Integer
 
-        ' The first pass brings every size from UnitName into thou: "in" ×1000, "mm"
-        ' ×39.37007874015748, "UNIT_PLACEHOLDER" ×39370.07874015748. Any other UnitName, including
-        ' "thou", leaves the values as they are.
+        ' The first pass brings every size from UnitName into thou: "mils" ×1000, "mm"
+        ' ×39.37007874015748, "UNIT_PLACEHOLDER" ×39370.07874015748, "thou" ÷25.4. Any other
+        ' UnitName, including "in", leaves the values as they are.
         Select Case UnitName
 
             Case "in"
@@ -645,6 +645,16 @@ ExitHere:
                 MarginX = MarginX * 39370.07874015748
                 MarginY = MarginY * 39370.07874015748
                 ColumnHeight = ColumnHeight * 39370.07874015748
+            Case "thou"
+                TextHeight = TextHeight / 25.4
+                LineWidth = LineWidth / 25.4
+                LeaderLength = LeaderLength / 25.4
+                ColumnWidth = ColumnWidth / 25.4
+                TextWidth = TextWidth / 25.4
+                RowHeight = RowHeight / 25.4
+                MarginX = MarginX / 25.4
+                MarginY = MarginY / 25.4
+                ColumnHeight = ColumnHeight / 25.4
         End Select
 
         ' convert font size from thousandths to points
