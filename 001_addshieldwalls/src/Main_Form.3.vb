@@ -314,10 +314,14 @@ Partial Public Class Main_Form
 
                         Else
                             ' Every hole shape is cut into the area and obstruct created last in
-                            ' the loop above. On this side a failing cutout is not caught, so it
-                            ' leaves the sub before TransactionEnd runs.
-                            pc1.Geometry.PutCutout(pd_points_array, EPcbUnit.epcbUnitCurrent)
-                            pd1.Geometry.PutCutout(pd_points_array, EPcbUnit.epcbUnitCurrent)
+                            ' the loop above. A failing cutout is reported and skipped, and the
+                            ' transaction is still committed.
+                            Try
+                                pc1.Geometry.PutCutout(pd_points_array, EPcbUnit.epcbUnitCurrent)
+                                pd1.Geometry.PutCutout(pd_points_array, EPcbUnit.epcbUnitCurrent)
+                            Catch ex As Exception
+                                MsgBox("There is a bad geometry trying to make a cutout in the Soldermask on the top side of the board.", MsgBoxStyle.SystemModal)
+                            End Try
                         End If
                     Next
 

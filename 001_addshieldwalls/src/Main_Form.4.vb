@@ -37,7 +37,11 @@ Partial Public Class Main_Form
                         For Each mask_eng_shape As MASKENGINEAUTOMATIONCONTROLLERLib.Shape In mask.Shapes
                             Dim shape_items As Object = mask_eng_shape.PointsArray(EMaskEngineUnit.emeUnitCurrent)
                             If mask_eng_shape.Solid = False Then
-                                fab_gfx.Geometry.PutCutout(shape_items)
+                                Try
+                                    fab_gfx.Geometry.PutCutout(shape_items)
+                                Catch ex As Exception
+                                    MsgBox("There is a bad geometry trying to make a cutout in the Soldermask on the top side of the board.", MsgBoxStyle.SystemModal)
+                                End Try
                             End If
                         Next
 
