@@ -25,19 +25,23 @@ Partial Public Class Main_Form
 
         userlayer = doc.FindUserLayer(rf_walls_output_userlayer)
         If userlayer Is Nothing Then
-            ' Creates the layer, then looks it up again, until FindUserLayer returns it.
+            ' Creates the layer, then looks it up again; if FindUserLayer still cannot return it,
+            ' the user is told and nothing is drawn.
             Do Until userlayer Is Nothing = False
                 CreateUserLayer(rf_walls_output_userlayer)
                 userlayer = doc.FindUserLayer(rf_walls_output_userlayer)
+                If userlayer Is Nothing Then
+                    MsgBox("The user layer " & rf_walls_output_userlayer & " could not be created. No walls have been drawn.", MsgBoxStyle.SystemModal)
+                    Exit Sub
+                End If
             Loop
         End If
-        ' This runs before the transaction starts, so it is not part of the drawing transaction.
-        clear_user_layer(rf_walls_output_userlayer)
 
         Try
-            ' All walls are drawn in one transaction. If TransactionStart returns False, nothing
-            ' is drawn.
+            ' The layer is cleared and all walls are drawn in one transaction. If TransactionStart
+            ' returns False, nothing is cleared or drawn.
             If doc.TransactionStart(EPcbDRCMode.epcbDRCModeNone) = True Then
+                clear_user_layer(rf_walls_output_userlayer)
                 For Each shape In walls.Shapes
                     If shape.Solid = True Then
                         points = shape.PointsArray(EMaskEngineUnit.emeUnitCurrent)
@@ -61,9 +65,10 @@ Partial Public Class Main_Form
                 doc.TransactionEnd(True)
             End If
         Catch ex As Exception
-            ' The transaction is ended with True even after a failure, so shapes already drawn are
-            ' kept and the exception is dropped.
-            doc.TransactionEnd(True)
+            ' The transaction is ended with False after a failure, so the layer keeps its old
+            ' graphics and no partial walls are kept, and the user is told.
+            doc.TransactionEnd(False)
+            MsgBox("The walls could not be drawn on the user layer " & rf_walls_output_userlayer & ". No walls have been drawn." & vbCrLf & vbCrLf & ex.Message, MsgBoxStyle.SystemModal)
         End Try
     End Sub
 
@@ -84,6 +89,7 @@ Partial Public Class Main_Form
         Dim userlayername As String
         Dim p As MGCPCB.Properties
         Dim pr As MGCPCB.property
+        Dim failed As Boolean = False
 
         lbl_status.Text = "Collecting and deleting the Solder Mask Shield objects . . ."
         My.Application.DoEvents()
@@ -112,7 +118,8 @@ Partial Public Class Main_Form
                 doc.TransactionEnd(True)
             End If
         Catch ex As Exception
-            doc.TransactionEnd(True)
+            doc.TransactionEnd(False)
+            failed = True
         End Try
 
 
@@ -139,7 +146,8 @@ Partial Public Class Main_Form
                 doc.TransactionEnd(True)
             End If
         Catch ex As Exception
-            doc.TransactionEnd(True)
+            doc.TransactionEnd(False)
+            failed = True
         End Try
 
         lbl_status.Text = "Collecting and deleting the User Layer Shield objects . . ."
@@ -170,7 +178,8 @@ Partial Public Class Main_Form
                 doc.TransactionEnd(True)
             End If
         Catch ex As Exception
-            doc.TransactionEnd(True)
+            doc.TransactionEnd(False)
+            failed = True
         End Try
 
         lbl_status.Text = "Collecting and deleting the Placement Obstruct Shield objects . . ."
@@ -196,10 +205,15 @@ Partial Public Class Main_Form
                 doc.TransactionEnd(True)
             End If
         Catch ex As Exception
-            doc.TransactionEnd(True)
+            doc.TransactionEnd(False)
+            failed = True
         End Try
 
-        lbl_status.Text = "Done with Shield object deletion."
+        If failed Then
+            lbl_status.Text = "Shield object deletion did not complete for every object kind."
+        Else
+            lbl_status.Text = "Done with Shield object deletion."
+        End If
         My.Application.DoEvents()
     End Sub
 
