@@ -80,6 +80,7 @@ Partial Public Class Main_Form
 
         'Add the top side conductive areas and pads with the SHIELDS property set to the mask
         lbl_status.Text = "Clearing top side Conductive Areas . . . "
+        lbl_status.Refresh()
         ' If the transaction cannot start, this side gets no cutouts and the mask stays empty, so
         ' the wall layer below is left unchanged.
         If doc.TransactionStart(EPcbDRCMode.epcbDRCModeNone) = True Then
@@ -142,6 +143,7 @@ Partial Public Class Main_Form
             'be in the way of the RF wall and wall clear user layer geometry.
 
             lbl_status.Text = "Clearing top side Solder Mask Areas . . . "
+            lbl_status.Refresh()
             ' Solder mask areas on this side get the same cutouts but add nothing to the mask.
             fab_layer_gfxs = doc.FabricationLayerGfxs(EPcbFabricationType.epcbFabSoldermask, EPcbSelectionType.epcbSelectAll, EPcbSide.epcbSideTop, False)
 
@@ -185,6 +187,7 @@ Partial Public Class Main_Form
             Next
 
             lbl_status.Text = "Clearing top side Placement Obstructs . . . "
+            lbl_status.Refresh()
             'Add top side placement obstructs (this will catch copper bars as well)
             place_obs = doc.PlacementObstructs(EPcbSelectionType.epcbSelectAll, 1)
 
@@ -275,6 +278,7 @@ Partial Public Class Main_Form
         If doc.TransactionStart(EPcbDRCMode.epcbDRCModeNone) = True Then
 
             lbl_status.Text = "Clearing bottom side Conductive Areas . . . "
+            lbl_status.Refresh()
 
             'Select all of the conductive areas on the bottom layer
             planes = doc.ConductiveAreas(EPcbSelectionType.epcbSelectAll, doc.LayerCount)
@@ -330,6 +334,7 @@ Partial Public Class Main_Form
             'be in the way of the RF wall and wall clear user layer geometry.
 
             lbl_status.Text = "Clearing bottom side Solder Mask Areas . . . "
+            lbl_status.Refresh()
             fab_layer_gfxs = doc.FabricationLayerGfxs(EPcbFabricationType.epcbFabSoldermask, EPcbSelectionType.epcbSelectAll, EPcbSide.epcbSideBottom, False)
 
             For Each fab_layer_gfx In fab_layer_gfxs
@@ -374,6 +379,7 @@ Partial Public Class Main_Form
             Next
 
             lbl_status.Text = "Clearing bottom side Placement Obstructs . . . "
+            lbl_status.Refresh()
             'Add bottom side placement obstructs (this will catch copper bars as well)
 
             Dim place_ob2 As PlacementObstruct
