@@ -52,6 +52,7 @@ Partial Class Main_Form
     Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
     Me.Text = "Main_Form"
     Me.TopMost = True
+    Me.ResumeLayout(False)
 
   End Sub
   Public dlg_save As SaveFileDialog
