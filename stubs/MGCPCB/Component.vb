@@ -85,6 +85,8 @@ Namespace MGCPCB
         End Property
 
         Public Sub MoveRelative(ByVal dx As Double, ByVal dy As Double, Optional ByVal unit As EPcbUnit = EPcbUnit.epcbUnitCurrent)
+            ' A locked component refuses to move, as in the CAD program.
+            If FixLock <> 0 Then Throw New System.Runtime.InteropServices.COMException("The component is locked.")
             X += dx : Y += dy
             For Each o As DesignObject In Doc.Objects.Where(Function(d) d.Component Is Me)
                 If TypeOf o Is Pin Then

@@ -293,8 +293,6 @@ Namespace MGCPCB
                     Case EPcbObjectClassType.epcbObjectClassConductorLayerGfx : fits = TypeOf o Is ConductorLayerGfx OrElse TypeOf o Is PlacementOutline
                     Case EPcbObjectClassType.epcbObjectClassUserLayerGfx : fits = TypeOf o Is UserLayerGfx
                     Case EPcbObjectClassType.epcbObjectClassPadstackObject : fits = TypeOf o Is Pin OrElse TypeOf o Is Via
-                    ' A component is found by its placement outlines, which are what is handed back.
-                    Case EPcbObjectClassType.epcbObjectClassComponent : fits = TypeOf o Is PlacementOutline
                     Case Else : fits = type.ToString().EndsWith(o.GetType().Name)
                 End Select
                 If Not fits Then Continue For
@@ -306,6 +304,8 @@ Namespace MGCPCB
                 Dim e As Extrema = Nothing
                 If o.Geometry IsNot Nothing Then
                     e = o.Geometry.Extrema
+                ElseIf TypeOf o Is Component Then
+                    e = CType(o, Component).Extrema
                 ElseIf TypeOf o Is Pin Then
                     Dim pn As Pin = o : e = New Extrema() With {.X1 = pn.X, .Y1 = pn.Y, .X2 = pn.X, .Y2 = pn.Y}
                 ElseIf TypeOf o Is Via Then

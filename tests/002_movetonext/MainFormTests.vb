@@ -33,6 +33,42 @@ Public Class MainFormTests
         Assert.Equal(bx + 100, other.X)
     End Sub
 
+    ' An L-shaped U1 (200 wide below y 100, 100 wide above) and a thin U2 ahead of its upper half
+    ' only, listed before U1 in the design: U1 moves until its upper half is the 25 mil clearance
+    ' short of U2.
+    <Fact>
+    Public Sub LShapedSelectionMovesUpToTheBlockerFacingItsNearestEdge()
+        Dim app As New MGCPCB.Application()
+        H.ActiveDocument = app.ActiveDocument
+        H.ActiveDocument.CurrentUnit = MGCPCB.EPcbUnit.epcbUnitMils
+        Part(H.ActiveDocument, "U2", 210, 115, 410, 130, False)
+        Dim sel = H.ActiveDocument.Add(New MGCPCB.Component() With {.Layer = 1, .Selected = True, .RefDes = "U1"})
+        H.ActiveDocument.Add(New MGCPCB.PlacementOutline() With {.Component = sel, .Layer = 1, .Geometry = New MGCPCB.Geometry(New Object(,) {{0.0, 200.0, 200.0, 100.0, 100.0, 0.0, 0.0}, {0.0, 0.0, 100.0, 100.0, 200.0, 200.0, 0.0}, {0.0, 0.0, 0.0, 0.0, 0.0, 0.0, 0.0}})})
+        Using f As New Main_Form()
+            f.go(0)
+        End Using
+        Assert.Equal(85.0, sel.X, 6)
+        Assert.Equal(0.0, sel.Y, 6)
+    End Sub
+
+    ' A locked selection with no clearance rule: the move fails, and the job still ends.
+    <Fact>
+    Public Sub LockedSelectionEndsTheJobWithoutMoving()
+        Dim app As New MGCPCB.Application()
+        H.ActiveDocument = app.ActiveDocument
+        H.ActiveDocument.CurrentUnit = MGCPCB.EPcbUnit.epcbUnitMils
+        H.ActiveDocument.Clearance.ComponentToComponent = Double.MinValue
+        Dim sel = Part(H.ActiveDocument, "U1", 0, 0, 200, 200, True)
+        sel.FixLock = 1
+        Part(H.ActiveDocument, "U2", 400, 0, 600, 200, False)
+        Using f As New Main_Form()
+            Dim job As New Threading.Thread(Sub() f.go(0)) With {.IsBackground = True}
+            job.Start()
+            Assert.True(job.Join(20000), "the move job did not end")
+        End Using
+        Assert.Equal(100.0, sel.X)
+    End Sub
+
     <Fact>
     Public Sub NothingInTheWayMovesNothing()
         Dim app As New MGCPCB.Application()

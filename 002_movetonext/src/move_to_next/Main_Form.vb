@@ -39,6 +39,7 @@ Public Class Main_Form
         End Try
       Next
     Catch ex As Exception
+      HostSession.ReleaseSession()
       End
     End Try
   End Function
@@ -182,7 +183,7 @@ Public Class Main_Form
             r.cy -= sp
         End Select : r.update_rect()
         Dim objs As Object
-        objs = HostSession.ActiveDocument.Pick(r.x1, r.y1, r.x2, r.y2, MGCPCB.EPcbObjectClassType.epcbObjectClassComponent, Nothing, True, True, HostSession.ActiveDocument.CurrentUnit)
+        objs = HostSession.ActiveDocument.Pick(r.x1, r.y1, r.x2, r.y2, MGCPCB.EPcbObjectClassType.epcbObjectClassPlacementOutline, Nothing, True, True, HostSession.ActiveDocument.CurrentUnit)
         For Each o In objs
           If o.ObjectClass = CInt(MGCPCB.EPcbObjectClassType.epcbObjectClassPlacementOutline) Then
             ph = CType(o, MGCPCB.PlacementOutline)
@@ -191,6 +192,7 @@ Public Class Main_Form
             If Not comps.Contains(ph.Component.UniqueId) Then
               cmp0 = ph.Component
               c += 1
+              Exit For
             End If
           End If
         Next
@@ -251,9 +253,9 @@ Public Class Main_Form
         End If
         HostSession.ActiveDocument.TransactionEnd(True)
       Catch ex As Exception
-        ' An exception rolls the transaction back, and the loop tries again.
+        ' An exception rolls the transaction back, and the loop ends.
         HostSession.ActiveDocument.TransactionEnd(False)
-        Continue While
+        Exit While
       End Try
       Exit While
     End While
@@ -392,7 +394,7 @@ Public Class Main_Form
           End If
           r.Add(p1)
           tda = remainder - (runs * spacing)
-          For j As Integer = 0 To runs
+          For j As Integer = 1 To runs
             remainderlast = spacing : tdelta = 0
             rotar = get_rotated_coordinate(remainderlast, tdelta, ang)
             p2 = New Point2D
@@ -435,7 +437,7 @@ Public Class Main_Form
           End If
           r.Add(p1)
           tda = remainder - (runs * spacing)
-          For j As Integer = 0 To runs
+          For j As Integer = 1 To runs
             ga = get_angle_of_rotation_for_arclength(spacing, cr)
             x1 = p1.x - cx : y1 = p1.y - cy : rotar = get_rotated_coordinate(x1, y1, ga)
             x1 = rotar(0) : y1 = rotar(1)
