@@ -182,8 +182,8 @@ Module Automation_Module
                     If InStr(lines.Item(i), vbTab) > 0 Then
                         Dim items() As String = Split(lines.Item(i), vbTab)
                         If items(0) = "id" Then
-                            ' Implicit String to Integer conversion; a non-numeric value throws.
-                            prog_id = items(1)
+                            ' A non-numeric value is read as -1, so the registry is asked instead.
+                            If Not Integer.TryParse(items(1), prog_id) Then prog_id = -1
                         End If
                     End If
                 Next

@@ -69,8 +69,10 @@ Module Automation_Module
                 For i = 0 To keys.Count - 1
                     If InStr(keys(i), vbTab) > 0 Then
                         line = Split(keys(i), vbTab)
-                        ' CInt throws here if the id field is not numeric.
-                        If line(0) = "id" Then prog_id = CInt(line(1))
+                        ' A non-numeric id field is read as -1, so the registry is asked instead.
+                        If line(0) = "id" Then
+                            If Not Integer.TryParse(line(1), prog_id) Then prog_id = -1
+                        End If
                         If line(0) = "mglaunch_path" Then mglaunch_path = line(1)
                     End If
                 Next

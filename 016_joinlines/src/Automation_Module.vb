@@ -328,8 +328,10 @@ Module Automation_Module
          For i = 0 To lines.Count - 1
             If InStr(lines(i), vbTab) > 0 Then
                s = Split(lines(i), vbTab)
-               ' s(1) is converted to Integer implicitly, so a non-numeric id throws.
-               If s(0) = "id" Then prog_id = s(1)
+               ' A non-numeric id is read as -1, so the registry is asked instead.
+               If s(0) = "id" Then
+                  If Not Integer.TryParse(s(1), prog_id) Then prog_id = -1
+               End If
                If s(0) = "mglaunch_path" Then mglaunch_path = s(1)
             End If
          Next

@@ -106,12 +106,12 @@ Module mod_Automation_Module
             If IO.File.Exists(version_set_path) Then
                 tmp_list = read_file(version_set_path)
                 ' Lines read as "id<TAB>value". If several lines match, the last one wins, and a
-                ' non-numeric value makes CInt throw.
+                ' non-numeric value is read as -1.
                 For i = 0 To tmp_list.Count - 1
                     If InStr(CStr(tmp_list.Item(i)), vbTab) > 0 Then 'tab
                         tmp_array = Split(CStr(tmp_list.Item(i)), vbTab) 'tab
                         If tmp_array(0) = "id" Then
-                            prog_id = CInt(tmp_array(1))
+                            If Not Integer.TryParse(tmp_array(1), prog_id) Then prog_id = -1
 
                         End If
                     End If

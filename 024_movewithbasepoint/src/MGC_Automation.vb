@@ -226,11 +226,13 @@ Module Automation_Module
                 If ary.Count > 0 Then
                     Dim ptmp() As String
                     ' Each line is key, tab, value. The last "id" line wins, and a value that is
-                    ' not a number throws.
+                    ' not a number is read as -1.
                     For i As Integer = 0 To ary.Count - 1
                         If InStr(ary.Item(i), vbTab) > 0 Then
                             ptmp = Split(ary.Item(i), vbTab)
-                            If ptmp(0) = "id" Then prog_id = ptmp(1)
+                            If ptmp(0) = "id" Then
+                                If Not Integer.TryParse(ptmp(1), prog_id) Then prog_id = -1
+                            End If
                             If ptmp(0) = "mglaunch_path" Then mglaunch_path = ptmp(1)
                         End If
                     Next i

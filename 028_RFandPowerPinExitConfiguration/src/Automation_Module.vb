@@ -216,9 +216,11 @@ Module Automation_Module
                     line = dataArray.Item(i)
                     If InStr(line, vbTab) > 0 Then
                         split_ary = Split(line, vbTab)
-                        ' The id text is converted to Integer implicitly, so a non-numeric value
-                        ' throws. Fields after the second are ignored.
-                        If split_ary(0) = "id" Then prog_id = split_ary(1)
+                        ' A non-numeric id is read as -1, so the registry is asked instead.
+                        ' Fields after the second are ignored.
+                        If split_ary(0) = "id" Then
+                            If Not Integer.TryParse(split_ary(1), prog_id) Then prog_id = -1
+                        End If
                         If split_ary(0) = "mglaunch_path" Then mglaunch_path = split_ary(1)
                     End If
                 Next

@@ -187,4 +187,34 @@ Public Class MainFormTests
             Assert.IsType(Of TypeInitializationException)(hover.InnerException)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub AnEmptyProgIdInTheVersionFileFallsBackInsteadOfStoppingTheConnect()
+        Dim dataHome = IO.Path.Combine(IO.Path.GetTempPath(), "dpt_" & Guid.NewGuid().ToString("N"))
+        Dim before = System.Environment.GetEnvironmentVariable("XDG_DATA_HOME")
+        ' LocalApplicationData follows XDG_DATA_HOME under Mono: the version file goes in a folder of our own.
+        System.Environment.SetEnvironmentVariable("XDG_DATA_HOME", dataHome)
+        Dim shown As New List(Of String)
+        Try
+            IO.Directory.CreateDirectory(IO.Path.Combine(dataHome, "Mentor_Graphics_DxDesigner_Software"))
+            IO.File.WriteAllLines(IO.Path.Combine(dataHome, "Mentor_Graphics_DxDesigner_Software", "version_setting.txt"), {"prog_id|", "mglaunch_path|mglaunch.exe"})
+            doc = Nothing
+            Using t As New Timer() With {.Interval = 50}
+                AddHandler t.Tick, Sub()
+                                       For Each m In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal).ToList()
+                                           shown.Add(m.Text) : m.Close()
+                                       Next
+                                   End Sub
+                t.Start()
+                MGCPCB_Connect()
+            End Using
+        Finally
+            System.Environment.SetEnvironmentVariable("XDG_DATA_HOME", before)
+        End Try
+        ' No version in the file or the registry; the program is found and its document refused.
+        Assert.Equal(-1, prog_id)
+        Assert.Equal({"Example Corp Error"}, shown)
+        Assert.Null(doc)
+        Assert.False(proceed)
+    End Sub
 End Class

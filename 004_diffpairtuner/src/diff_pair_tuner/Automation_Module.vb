@@ -128,7 +128,7 @@ Namespace diff_pair_tuner
                             Dim arr_split() = Split(arr_temp(x), "|")
 
                             If arr_split(0) = "prog_id" Then
-                                prog_id = arr_split(1)
+                                If Not Integer.TryParse(arr_split(1), prog_id) Then prog_id = -1
                             End If
 
                             If arr_split(0) = "mglaunch_path" Then
@@ -323,13 +323,15 @@ LicenseError:
 
         Public Function save_file(ByVal tmp As String, ByVal title As String, ByVal filename As String) As Boolean
 
-            ' Every error jumps to SaveDone, which returns True.
+            ' Every error jumps to SaveDone, which returns False.
             On Error GoTo SaveDone
             'save the file
             If filename = "" Then
                 save_file_dialog.dlg_save.Title = title
                 If save_file_dialog.dlg_save.ShowDialog() = Windows.Forms.DialogResult.OK Then
                     filename = save_file_dialog.dlg_save.FileName
+                Else
+                    Return False
                 End If
             End If
 
@@ -339,8 +341,9 @@ LicenseError:
                 sw.Close()
             End Using
 
-SaveDone:
             Return True
+SaveDone:
+            Return False
         End Function
 
         <Runtime.InteropServices.DllImport("advapi32.dll", EntryPoint:="GetUserNameA", CharSet:=Runtime.InteropServices.CharSet.Ansi, SetLastError:=True, ExactSpelling:=True)> _
