@@ -124,7 +124,7 @@ Partial Public Class Main_Form
 
     Public Function scale_flag(ByVal flag As flag) As flag
         'scales a flag for the current unit of the drawing
-        Dim scale_factor As Double
+        Dim scale_factor As Double = 1
         ' The factor converts the flag file's coordinates to the drawing unit. For example, unit 4
         ' multiplies by 0.0254, so a coordinate of 10 becomes 0.254.
         Dim csize As Integer = EditorBridge.ActiveDocument.CurrentUnit
@@ -168,6 +168,9 @@ Partial Public Class Main_Form
     ''' between boxes. It then fills each box's placeholders from its dropdowns.
     ''' </summary>
     Public Sub display_notes()
+        For ci As Integer = pnl_setup_notes.Controls.Count - 1 To 0 Step -1
+            pnl_setup_notes.Controls(ci).Dispose()
+        Next
         pnl_setup_notes.Controls.Clear()
 
         Dim nt As NoteEntry
@@ -227,6 +230,7 @@ Partial Public Class Main_Form
             ' Scrollbars are off, so the box is sized to its measured text plus 20 pixels of
             ' padding.
             rtb.Height = Int(grfx.MeasureString(rtb.Text, rtb.Font, rtb.Width).Height) + 20
+            grfx.Dispose()
             grpbx.Controls.Add(rtb)
             ' This is attached before the placeholder replacements below, so those changes already
             ' fire it.
@@ -464,6 +468,8 @@ nextone:
 
                                 val = val.Replace(StringTable.get_text_from_code(11983), "")
                                 val = val.Replace(StringTable.get_text_from_code(12010), "")
+                                val = val.Replace(StringTable.get_text_from_code(407), "")
+                                val = val.Replace(StringTable.get_text_from_code(1612), "")
                                 If EditorBridge.TextByKey.ContainsKey(val) Then
                                     'if the text is on the dictionary of available substitutions
                                     'val = the item text that should replace the value...
@@ -507,16 +513,16 @@ nextone:
                             rtb.SelectionBullet = True
                             ' Selection settings made before SelectedText apply to the inserted
                             ' line. Each line is re-added with its terminator.
-                            rtb.SelectedText = thisline & StringTable.get_text_from_code(12086)
                             rtb.SelectionHangingIndent = 20
+                            rtb.SelectedText = thisline & StringTable.get_text_from_code(12086)
                         Else
                             thisline = thisline.Replace(StringTable.get_text_from_code(12051), "")
                             thisline = thisline.Replace(StringTable.get_text_from_code(12081), "")
                             rtb.SelectionIndent = 10
                             rtb.BulletIndent = 10
                             rtb.SelectionBullet = True
-                            rtb.SelectedText = thisline & StringTable.get_text_from_code(12086)
                             rtb.SelectionHangingIndent = 10
+                            rtb.SelectedText = thisline & StringTable.get_text_from_code(12086)
                         End If
 
                     Else
