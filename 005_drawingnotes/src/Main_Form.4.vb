@@ -39,8 +39,8 @@ Partial Public Class Main_Form
             g.Clear(.BackColor)
 
             ' draw the title
-            Dim blank_img As Bitmap = CType(imglist_blanks.Images(EditorBridge.FlagId), Bitmap)
-            blank_img = EditorBridge.ScaleBitmap(blank_img)
+            Dim blank_src As Bitmap = CType(imglist_blanks.Images(EditorBridge.FlagId), Bitmap)
+            Dim blank_img As Bitmap = EditorBridge.ScaleBitmap(blank_src)
             g.DrawString(EditorBridge.LabelText, drawFont, Brushes.Black, x, y)
             ' The title takes 30 px (20 becomes 50). divider_space is then zeroed, so the gap
             ' added after each note is also zero.
@@ -111,16 +111,17 @@ Partial Public Class Main_Form
                         End If
                         ' When a piece pushes the block past the column, it is taken back out, a
                         ' line break is added and placeholder steps back, so that piece is tried
-                        ' again on the new line. MeasureString on a multi-line string returns the
-                        ' widest line.
+                        ' again on the new line. Only the current line is measured, and a piece
+                        ' alone on its line stays there even when wider than the column.
                         For placeholder = 1 To UBound(x2)
                             line_sub = line_sub & x2(placeholder) & ff
                             line_sub_horz = line_sub_horz & x2(placeholder) & ff
                             If InStr(line_start, "<b>") > 0 Then
-                                Dim sizing As SizeF = g.MeasureString(line_sub, drawFont)
-                                If sizing.Width > EditorBridge.ColumnWidthPixels Then
-                                    line_sub = line_sub.Replace(x2(placeholder) & ff, "")
-                                    line_sub_horz = line_sub_horz.Replace(x2(placeholder) & ff, "")
+                                Dim cur_line As String = line_sub.Substring(line_sub.LastIndexOf(ControlChars.Lf) + 1)
+                                Dim sizing As SizeF = g.MeasureString(cur_line, drawFont)
+                                If sizing.Width > EditorBridge.ColumnWidthPixels AndAlso cur_line <> (x2(placeholder) & ff) Then
+                                    line_sub = line_sub.Substring(0, line_sub.Length - (x2(placeholder) & ff).Length)
+                                    line_sub_horz = line_sub_horz.Substring(0, line_sub_horz.Length - (x2(placeholder) & ff).Length)
                                     line_sub = line_sub & vbCrLf
                                     ' Each wrapped continuation is re-marked in line_sub_horz, so
                                     ' justified_text keeps the markers on every output line.
@@ -128,12 +129,13 @@ Partial Public Class Main_Form
                                     placeholder = placeholder - 1
                                 End If
                             Else
-                                Dim sizing As SizeF = g.MeasureString(line_sub, drawFont)
+                                Dim cur_line As String = line_sub.Substring(line_sub.LastIndexOf(ControlChars.Lf) + 1)
+                                Dim sizing As SizeF = g.MeasureString(cur_line, drawFont)
                                 ' Dashed lines without <b> reserve room for the spacer * 2 indent;
                                 ' the <b> branches compare the bare width.
-                                If sizing.Width + spacer * 2 > EditorBridge.ColumnWidthPixels Then
-                                    line_sub = line_sub.Replace(x2(placeholder) & ff, "")
-                                    line_sub_horz = line_sub_horz.Replace(x2(placeholder) & ff, "")
+                                If sizing.Width + spacer * 2 > EditorBridge.ColumnWidthPixels AndAlso cur_line <> (x2(placeholder) & ff) Then
+                                    line_sub = line_sub.Substring(0, line_sub.Length - (x2(placeholder) & ff).Length)
+                                    line_sub_horz = line_sub_horz.Substring(0, line_sub_horz.Length - (x2(placeholder) & ff).Length)
                                     line_sub = line_sub & vbCrLf
                                     line_sub_horz = line_sub_horz & "<n>" & vbCrLf
                                     placeholder = placeholder - 1
@@ -154,6 +156,7 @@ Partial Public Class Main_Form
                             Dim rng3 As New Rectangle(note_x + spacer * 2, y, EditorBridge.ColumnWidthPixels, g.MeasureString(line_sub, drawFont).Height)
                             g.DrawString(line_sub, drawFont, Brushes.Black, rng3)
                         End If
+                        pen.Dispose()
 
                         ' y moves down by the whole wrapped block, not one text line.
                         line_height = CInt(g.MeasureString(line_sub, drawFont).Height)
@@ -176,19 +179,21 @@ Partial Public Class Main_Form
                             line_sub = line_sub & x2(placeholder) & ff
                             line_sub_horz = line_sub_horz & x2(placeholder) & ff
                             If InStr(line_start, "<b>") > 0 Then
-                                Dim sizing As SizeF = g.MeasureString(line_sub, drawFont)
-                                If sizing.Width > EditorBridge.ColumnWidthPixels Then
-                                    line_sub = line_sub.Replace(x2(placeholder) & ff, "")
-                                    line_sub_horz = line_sub_horz.Replace(x2(placeholder) & ff, "")
+                                Dim cur_line As String = line_sub.Substring(line_sub.LastIndexOf(ControlChars.Lf) + 1)
+                                Dim sizing As SizeF = g.MeasureString(cur_line, drawFont)
+                                If sizing.Width > EditorBridge.ColumnWidthPixels AndAlso cur_line <> (x2(placeholder) & ff) Then
+                                    line_sub = line_sub.Substring(0, line_sub.Length - (x2(placeholder) & ff).Length)
+                                    line_sub_horz = line_sub_horz.Substring(0, line_sub_horz.Length - (x2(placeholder) & ff).Length)
                                     line_sub = line_sub & vbCrLf
                                     line_sub_horz = line_sub_horz & "<b>" & vbCrLf
                                     placeholder = placeholder - 1
                                 End If
                             Else
-                                Dim sizing As SizeF = g.MeasureString(line_sub, drawFont)
-                                If sizing.Width > EditorBridge.ColumnWidthPixels Then
-                                    line_sub = line_sub.Replace(x2(placeholder) & ff, "")
-                                    line_sub_horz = line_sub_horz.Replace(x2(placeholder) & ff, "")
+                                Dim cur_line As String = line_sub.Substring(line_sub.LastIndexOf(ControlChars.Lf) + 1)
+                                Dim sizing As SizeF = g.MeasureString(cur_line, drawFont)
+                                If sizing.Width > EditorBridge.ColumnWidthPixels AndAlso cur_line <> (x2(placeholder) & ff) Then
+                                    line_sub = line_sub.Substring(0, line_sub.Length - (x2(placeholder) & ff).Length)
+                                    line_sub_horz = line_sub_horz.Substring(0, line_sub_horz.Length - (x2(placeholder) & ff).Length)
                                     line_sub = line_sub & vbCrLf
                                     line_sub_horz = line_sub_horz & vbCrLf
                                     placeholder = placeholder - 1
@@ -246,6 +251,10 @@ Partial Public Class Main_Form
             If relative_to_window > EditorBridge.ColumnIndex Then
                 Me.Width = relative_to_window
             End If
+
+            drawFont.Dispose()
+            blank_img.Dispose()
+            blank_src.Dispose()
 
         End With
 

@@ -26,6 +26,7 @@ Public Class DrawingNotesTests
     Public Sub Dispose() Implements IDisposable.Dispose
         dialogs.Dispose()
         drawing_notes.My.MyProject.Forms.frm_choose_single_ended_impedance = Nothing
+        drawing_notes.My.MyProject.Forms.frm_choose_differential_impedance = Nothing
         drawing_notes.My.MyProject.Forms.frm_impedances = Nothing
         drawing_notes.My.MyProject.Forms.Main_Form = Nothing
     End Sub
@@ -336,5 +337,73 @@ Public Class DrawingNotesTests
         Dim flagGfx = doc.UserLayerGfxs().Cast(Of MGCPCB.UserLayerGfx)().Last()
         Assert.Equal(10.0, CDbl(flagGfx.Geometry.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)(0, 0)))
         Assert.Equal(4.0, CDbl(flagGfx.Geometry.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)(1, 0)))
+    End Sub
+
+    <Fact>
+    Public Sub PaintWrapsAWordWiderThanTheColumnOnItsOwnRowAndKeepsRepeatedWords()
+        B.TextLineCount = 8 : B.ColumnHeightPixels = 30
+        Using probe As New Bitmap(1, 1), pg = Graphics.FromImage(probe), font As New Font(B.FontName, 12, FontStyle.Regular)
+            B.ColumnWidthPixels = CInt(pg.MeasureString("THE CAT SAW ", font).Width) + 1
+        End Using
+        Dim wide = New String("W"c, 60)
+        B.NotesByKey.Add("N1", New NoteEntry() With {.number = 1, .used = True, .name = "N1",
+                         .text = "THE CAT SAW THE DOG" & vbCrLf & "SEE " & wide & " BELOW" & vbCrLf & "<n><b> SEE " & wide & " BELOW"})
+        Dim paint = GetType(Main_Form).GetMethod("PaintNotes", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Using canvas As New Bitmap(400, 400), g = Graphics.FromImage(canvas)
+            ' Painted twice, as the panel is; a word wider than the column must not stop the paint.
+            Dim worker As New Threading.Thread(Sub()
+                                                   For Each pass In {1, 2}
+                                                       paint.Invoke(f, {f.pnl_notes, New PaintEventArgs(g, New Rectangle(0, 0, 400, 400))})
+                                                   Next
+                                               End Sub) With {.IsBackground = True}
+            worker.Start()
+            Dim finished = worker.Join(10000)
+            If Not finished Then worker.Abort() : worker.Join()
+            Assert.True(finished, "the paint did not finish")
+        End Using
+        ' Wrapped rows break with vbCrLf; each text line ends with AppendLine's new line.
+        Dim br = vbCrLf, nl = Environment.NewLine
+        Assert.Equal("THE CAT SAW " & br & "THE DOG " & nl &
+                     "SEE " & br & wide & " " & br & "BELOW " & nl &
+                     "<n><b>" & br & "SEE <b>" & br & wide & " <b>" & br & "BELOW " & nl, B.NotesByKey("N1").justified_text)
+    End Sub
+
+    <Fact>
+    Public Sub AddingANoteUnderATakenNameKeepsTheFirst()
+        AddNote(1, "FIRST")
+        Dim add = drawing_notes.My.MyProject.Forms.frm_add_note
+        add.txt_note_name.Text = "N1"
+        add.txt_note_text.Text = "SECOND"
+        add.add_note()
+        Assert.Equal("FIRST", B.NotesByKey.Single().Value.justified_text)
+        Assert.Single(dialogs.Captions)
+    End Sub
+
+    <Fact>
+    Public Sub KeepSelectedWithNoDifferentialRowTickedKeepsEveryRow()
+        AddTrace(1, 5, 100, True)
+        AddTrace(2, 5, 100, True)
+        Dim imp = LoadedImpedances()
+        For Each r As DataGridViewRow In imp.dgv_differential_impedances.Rows
+            r.Cells(0).Value = True
+        Next
+        imp.combine_selected_rows()
+        Dim choose = drawing_notes.My.MyProject.Forms.frm_choose_differential_impedance
+        Assert.Equal(2, choose.dgv_differential_impedances_2.Rows.Count)
+        choose.combine_rows()
+        Assert.Equal(2, imp.dgv_differential_impedances.Rows.Count)
+        Assert.Single(dialogs.Captions)
+    End Sub
+
+    <Fact>
+    Public Sub FlagsReadIntoAMilsDrawingKeepTheirSize()
+        ' The flag file is in mils; an inch drawing takes it a thousandth as large.
+        doc.CurrentUnit = MGCPCB.EPcbUnit.epcbUnitMils
+        Dim square = f.scale_flag(New flag() With {.ptary = New Object(,) {{"0", "20"}, {"0", "20"}, {"0", "0"}},
+                                  .left_leader_point = New pt_dbl() With {.x = 0, .y = 10}, .right_leader_point = New pt_dbl() With {.x = 20, .y = 10}})
+        Assert.Equal(20.0, CDbl(square.ptary(0, 1)))
+        Assert.Equal(20.0, square.right_leader_point.x)
+        doc.CurrentUnit = MGCPCB.EPcbUnit.epcbUnitInch
+        Assert.Equal(0.02, CDbl(f.scale_flag(square).ptary(1, 1)), 9)
     End Sub
 End Class

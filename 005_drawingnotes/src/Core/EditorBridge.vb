@@ -738,6 +738,7 @@ ExitHere:
         g = Graphics.FromImage(scaled)
 
         g.DrawImage(source, 0, 0, scaled.Width, scaled.Height)
+        g.Dispose()
 
         Return scaled
     End Function
