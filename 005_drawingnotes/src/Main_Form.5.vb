@@ -234,6 +234,7 @@ Partial Public Class Main_Form
                 With note_rich_text_box
                     Dim g As Graphics = Me.CreateGraphics
                     Dim size As SizeF = g.MeasureString(.Text, .Font, CInt(.Width))
+                    g.Dispose()
                     ' The height is the measured height of the wrapped text at the current width,
                     ' plus 20 pixels of padding.
                     .Height = CInt(Int(size.Height) + 20)
