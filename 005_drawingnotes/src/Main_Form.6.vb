@@ -54,7 +54,7 @@ Partial Public Class Main_Form
                 TextByKey.Add("{idf_impedance}", ImpedanceKey)
             End If
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
