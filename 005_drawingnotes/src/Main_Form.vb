@@ -249,7 +249,7 @@ Partial Public Class Main_Form
                     ' Gather lines until the end marker. The end-marker line itself is not
                     ' added, and the For loop's Next then steps past it, so lines already
                     ' taken into a note are never scanned again.
-                    While InStr(CStr(object_col.Item(each_line)), StringTable.GetString(9862)) <> 1
+                    While each_line < object_col.Count AndAlso InStr(CStr(object_col.Item(each_line)), StringTable.GetString(9862)) <> 1
                         Dim msg_result As Integer = current_note.Add(object_col.Item(each_line))
                         each_line = each_line + 1
                     End While
@@ -261,7 +261,7 @@ Partial Public Class Main_Form
                 'note marker exists to tell program to read in a note statement real time
                 If InStr(CStr(object_col.Item(each_line)), StringTable.GetString(9887)) = 1 Then
                     current_note.Clear()
-                    While InStr(CStr(object_col.Item(each_line)), StringTable.GetString(9912)) <> 1
+                    While each_line < object_col.Count AndAlso InStr(CStr(object_col.Item(each_line)), StringTable.GetString(9912)) <> 1
                         current_note.Add(object_col.Item(each_line))
                         each_line = each_line + 1
                     End While
