@@ -28,7 +28,12 @@ Public Class frm_add_note
         ' Numbering follows the collection size: with 3 notes stored, the new note gets number 4.
         tmp_note.number = Core.EditorBridge.NotesByKey.Count + 1
         tmp_note.used = True
-        Core.EditorBridge.NotesByKey.Add(tmp_note.name, tmp_note)
+        Try
+            Core.EditorBridge.NotesByKey.Add(tmp_note.name, tmp_note)
+        Catch ex As ArgumentException
+            MsgBox("A note with that name already exists")
+            Exit Sub
+        End Try
         ' Refreshed after the add so the main list shows the new note.
         My.Forms.Main_Form.display_notes()
         Me.Close()
