@@ -34,8 +34,8 @@ Public Class frm_choose_differential_impedance
                 checked_rows_count += 1
             End If
         Next
-        ' More than one tick clears all ticks and leaves the dialog open.
-        If checked_rows_count > 1 Then
+        ' Anything other than exactly one tick clears all ticks and leaves the dialog open.
+        If checked_rows_count <> 1 Then
             Dim result = MsgBox("ONLY ONE NET CAN KEEP" & vbNewLine & "CLEARING SELECTIONS", MsgBoxStyle.OkOnly)
             For Each newrow In dgv_differential_impedances_2.Rows
                 If newrow.Cells(0).Value = True Then
