@@ -212,8 +212,8 @@ Public Class Main_Form
                 Do Until InStr(temp_list.Item(idx), "</Variant_datatable>") = 1
                     If InStr(temp_list.Item(idx), vbTab) > 0 Then
                         ff_data = Split(temp_list.Item(idx), vbTab)
-                        design_info_data.Add("assy_pn", ff_data(0))
-                        design_info_data.Add("assy_rev", ff_data(1))
+                        design_info_data("assy_pn") = ff_data(0)
+                        design_info_data("assy_rev") = ff_data(1)
                     End If
                     Exit Do
                 Loop
@@ -238,6 +238,10 @@ Public Class Main_Form
     Public Function find_design_info_file(ByVal support_docs_path As String) As String
 
         If support_docs_path = "" Then
+            Exit Function
+        End If
+
+        If Not IO.Directory.Exists(support_docs_path) Then
             Exit Function
         End If
 
@@ -382,6 +386,10 @@ Public Class Main_Form
             doc.TransactionEnd(False)
         End Try
 
+        If a_comp Is Nothing Then
+            Exit Sub
+        End If
+
         a_ext = a_comp.Extrema
         Dim min_x As Double = a_ext.MinX(EPcbUnit.epcbUnitCurrent)
         Dim min_y As Double = a_ext.MinY(EPcbUnit.epcbUnitCurrent)
@@ -481,6 +489,8 @@ Public Class Main_Form
                         False, EPcbAnchorType.epcbAnchorNone, EPcbUnit.epcbUnitCurrent, EPcbAngleUnit.epcbAngleUnitDegrees)
 
                 doc.TransactionEnd(True)
+            Else
+                Exit Sub
             End If
 
         Catch ex As Exception
@@ -527,6 +537,8 @@ Public Class Main_Form
                      EPcbAngleUnit.epcbAngleUnitDegrees)
 
             Next
+        Else
+            Exit Sub
         End If
 
 
