@@ -173,6 +173,11 @@ Module Automation_Module
             End Try
         End If
 
+        If app Is Nothing Then
+            proceed = False
+            Exit Sub
+        End If
+
         doc = app.OpenDocument(path)
         error_code = licenseDoc(doc)
         If error_code <> 1 Then doc = Nothing
@@ -223,9 +228,10 @@ Module Automation_Module
                 For k = 0 To lst.Count - 1
                     If InStr(lst(k), vbTab) > 0 Then
                         a = Split(lst(k), vbTab)
-                        ' Assigning the text to an Integer converts it implicitly, so a
-                        ' non-numeric id throws here.
-                        If a(0) = "id" Then prog_id = a(1)
+                        ' A non-numeric id is read as -1, so the registry is asked instead.
+                        If a(0) = "id" Then
+                            If Not Integer.TryParse(a(1), prog_id) Then prog_id = -1
+                        End If
                         If a(0) = "mglaunch_path" Then mglaunch_path = a(1)
                     End If
                 Next k
