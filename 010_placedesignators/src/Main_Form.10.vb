@@ -172,6 +172,7 @@ Partial Public Class Main_Form
         ' All edits are made in one transaction with DRC turned off. If the transaction does not
         ' start, no text is changed and the progress bar never moves.
         If doc.TransactionStart(MGCPCB.EPcbDRCMode.epcbDRCModeNone) Then
+            Try
             For Each T As Component In selected_refdes
                 Dim fabtexts As FabricationLayerTexts
                 fabtexts = T.FabricationLayerTexts(EPcbFabricationType.epcbFabAll, EPcbSelectionType.epcbSelectAll, EPcbSide.epcbSideTopOrBottom)
@@ -213,6 +214,10 @@ Partial Public Class Main_Form
                 Next
                 pb_status.PerformStep()
             Next
+            Catch
+                doc.TransactionEnd(False)
+                Throw
+            End Try
             doc.TransactionEnd(True)
         End If
         pb_status.Value = 0
