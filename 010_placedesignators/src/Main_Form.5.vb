@@ -226,6 +226,7 @@ Partial Public Class Main_Form
         ' For example, max_cross_dist 200 gives a step of 40, so each direction tries six spots
         ' out to 200 past its start.
         scan_step = Int(max_cross_dist / 5)
+        If scan_step < 1 Then scan_step = 1
         For xa = ctrx To Math.Round(ctrx) + max_cross_dist Step scan_step
             rct.cx = xa
             rct.cy = ctry
@@ -235,9 +236,9 @@ Partial Public Class Main_Form
         Next
 
         If rct.x > rct.y Then
-            ctrx = (minx + maxx) / 2 - ((maxx - minx) / 2 + rct.x * assyplace_l_factor)
+            ctrx = (minx + maxx) / 2 - ((maxx - minx) / 2 + rct.x * assyplace_l_factor) - gap
         Else
-            ctrx = (minx + maxx) / 2 - ((maxx - minx) / 2 + rct.x * assyplace_h_factor)
+            ctrx = (minx + maxx) / 2 - ((maxx - minx) / 2 + rct.x * assyplace_h_factor) - gap
         End If
         ctry = (miny + maxy) / 2
         For xa = ctrx To Math.Round(ctrx) - max_cross_dist Step -scan_step
@@ -249,13 +250,14 @@ Partial Public Class Main_Form
         Next
 
         If rct.x > rct.y Then
-            ctry = (miny + maxy) / 2 - ((maxy - miny) / 2 + rct.y * assyplace_h_factor)
+            ctry = (miny + maxy) / 2 - ((maxy - miny) / 2 + rct.y * assyplace_h_factor) - gap
         Else
-            ctry = (miny + maxy) / 2 - ((maxy - miny) / 2 + rct.y * assyplace_l_factor)
+            ctry = (miny + maxy) / 2 - ((maxy - miny) / 2 + rct.y * assyplace_l_factor) - gap
         End If
         ctrx = (minx + maxx) / 2
 
         scan_step = Int(max_cross_dist / 5)
+        If scan_step < 1 Then scan_step = 1
         For xa = ctry To Math.Round(ctry) - max_cross_dist Step -scan_step
             rct.cx = ctrx
             rct.cy = xa
@@ -264,9 +266,9 @@ Partial Public Class Main_Form
             If pass_check = True Then Return True
         Next
         If rct.x > rct.y Then
-            ctry = (miny + maxy) / 2 + ((maxy - miny) / 2 + rct.y * assyplace_h_factor)
+            ctry = (miny + maxy) / 2 + ((maxy - miny) / 2 + rct.y * assyplace_h_factor) + gap
         Else
-            ctry = (miny + maxy) / 2 + ((maxy - miny) / 2 + rct.y * assyplace_l_factor)
+            ctry = (miny + maxy) / 2 + ((maxy - miny) / 2 + rct.y * assyplace_l_factor) + gap
         End If
         ctrx = (minx + maxx) / 2
 
@@ -370,9 +372,9 @@ Partial Public Class Main_Form
             Debug.Print("there are " & flts.Count & " fab texts selected.")
             Dim ft As MGCPCB.FabricationLayerText
             For Each ft In flts
-                ' Dictionary.Add throws ArgumentException if two selected texts carry the same
-                ' string, and the thread is then never started.
-                selected_fabtext_list.Add(ft.TextString, ft.Parent)
+                ' If two selected texts carry the same string, the later one replaces the
+                ' earlier entry.
+                selected_fabtext_list(ft.TextString) = ft.Parent
             Next
         End If
 
@@ -482,7 +484,7 @@ Partial Public Class Main_Form
             Debug.Print("there are " & flts.Count & " fab texts selected.")
             Dim ft As MGCPCB.FabricationLayerText
             For Each ft In flts
-                selected_fabtext_list.Add(ft.TextString, ft.Parent)
+                selected_fabtext_list(ft.TextString) = ft.Parent
             Next
         End If
 

@@ -851,9 +851,9 @@ skip_location_fix:
         Next
 
         If rct.x > rct.y Then
-            t_x = mid_x - (x_length + rct.x)
+            t_x = mid_x - (x_length + rct.x) - gap
         Else
-            t_x = mid_x - (x_length + rct.x)
+            t_x = mid_x - (x_length + rct.x) - gap
         End If
 
         t_y = mid_y
@@ -872,10 +872,10 @@ skip_location_fix:
         Next
 
         If rct.x > rct.y Then
-            t_y = mid_y - (y_length + rct.y)
+            t_y = mid_y - (y_length + rct.y) - gap
         Else
 
-            t_y = mid_y - (y_length + rct.y)
+            t_y = mid_y - (y_length + rct.y) - gap
         End If
 
         t_x = mid_x
@@ -899,9 +899,9 @@ skip_location_fix:
         Next
 
         If rct.x > rct.y Then
-            t_y = mid_y + (y_length + rct.y)
+            t_y = mid_y + (y_length + rct.y) + gap
         Else
-            t_y = mid_y + (y_length + rct.y)
+            t_y = mid_y + (y_length + rct.y) + gap
         End If
 
         t_x = mid_x

@@ -51,6 +51,36 @@ Public Class InteractiveTests
     End Sub
 
     <Fact>
+    Public Sub AlignLeftAndBottomWhenTheFirstSelectedPartHasNoRefdesOfTheType()
+        Using f = Design.Open(), i = Open(f)
+            Silk("R1").Delete()
+            Design.Part(doc, "J1", 3000, 1200, 120, 60).Selected = True
+            i.Cmd_align_leftClick(Nothing, Nothing)
+            i.Cmd_align_bottomClick(Nothing, Nothing)
+            Assert.Equal({2000.0, 1000.0, 2000.0, 1000.0}, {Silk("R2").PositionX, Silk("R2").PositionY, Silk("J1").PositionX, Silk("J1").PositionY})
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub HideLeavesTextsThatHaveNoPinToGoTo()
+        Using f = Design.Open(), i = Open(f)
+            ' M1 is a part with no pins; NOTE is a silk text of no part.
+            doc.UnSelectAll()
+            Dim m1 = doc.Add(New Component() With {.RefDes = "M1", .Name = "M1", .X = 3000, .Y = 500, .Side = EPcbSide.epcbSideTop, .Layer = 1})
+            Dim m1text = doc.PutFabricationLayerText("M1", 3000, 500, EPcbFabricationType.epcbFabSilkscreen, EPcbSide.epcbSideTop, 50, 0, 5, "x", 0, EPcbHorizontalJustification.epcbJustifyHCenter, EPcbVerticalJustification.epcbJustifyVCenter, m1)
+            Dim note = doc.PutFabricationLayerText("NOTE", 3500, 500, EPcbFabricationType.epcbFabSilkscreen, EPcbSide.epcbSideTop, 50, 0, 5, "x", 0, EPcbHorizontalJustification.epcbJustifyHCenter, EPcbVerticalJustification.epcbJustifyVCenter)
+            m1.Selected = True
+            i.Cmd_hideClick(Nothing, Nothing)
+            ' With no part selected, the selected texts themselves are hidden.
+            m1text.Selected = True
+            note.Selected = True
+            i.Cmd_hideClick(Nothing, Nothing)
+            Threading.Thread.Sleep(200)
+            Assert.Equal({3000.0, 500.0, 50.0, 3500.0, 50.0}, {m1text.PositionX, m1text.PositionY, m1text.Format.Height, note.PositionX, note.Format.Height})
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub HideShrinksTheRefdesOntoPinOneAndRestoreBringsItBack()
         Using f = Design.Open(), i = Open(f)
             ' J1 has no pin "1", so its label goes to the first of its pins C, B, A in sorted order.
@@ -85,6 +115,31 @@ Public Class InteractiveTests
             Assert.Equal(3 + 4, grid())
             Design.Fire(i, "cmd_delete_reference_grid_Click")
             Assert.Equal(0, grid())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReferenceGridCancelledAtThePromptDrawsNothing()
+        Using f = Design.Open(), i = Open(f)
+            ' Cancel gives an empty answer; a prompt that came back would get 1000 and draw a grid.
+            Dim answers = 0
+            Dim tm As New System.Windows.Forms.Timer() With {.Interval = 200}
+            AddHandler tm.Tick, Sub()
+                                    For Each box In System.Windows.Forms.Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal).ToList()
+                                        Dim tb = box.Controls.OfType(Of TextBox)().FirstOrDefault()
+                                        If tb Is Nothing Then
+                                            box.Close()
+                                        Else
+                                            tb.Text = If(answers = 0, "", "1000")
+                                            answers += 1
+                                            CType(box.AcceptButton, System.Windows.Forms.Button).PerformClick()
+                                        End If
+                                    Next
+                                End Sub
+            tm.Start()
+            Design.Fire(i, "cmd_draw_reference_grid_Click")
+            tm.Stop()
+            Assert.Equal(0, doc.FabricationLayerGfxs(EPcbFabricationType.epcbFabSilkscreen).Cast(Of FabricationLayerGfx)().Count(Function(g) g.FindProperty("reference_grid") IsNot Nothing))
         End Using
     End Sub
 

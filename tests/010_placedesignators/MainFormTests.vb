@@ -16,6 +16,25 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
+    Public Sub AssyAutoPlaceEndsWhenNoSpotFitsAndTheMaxCrossDistanceIsBelowFive()
+        Using f = Design.Open()
+            ' The board is no bigger than R1. R2 and TP1 lie off it, so no spot fits their refdes and
+            ' each reaches the cross scan, whose step is a fifth of the max cross distance.
+            doc.PutBoardOutline(5, Design.Rect(940, 970, 1060, 1030))
+            board_geom = doc.BoardOutline.Geometry
+            Design.Ctl(Of TextBox)(f, "txt_max_cross_distance").Text = "3"
+            f.Cmd_place_assy_refdesClick(Nothing, Nothing)
+            Dim until = Now.AddSeconds(60)
+            Do Until (need_to_fix.Contains("TP1") AndAlso Design.Ctl(Of Label)(f, "lbl_status").Text.Contains("total failures this pass")) OrElse Now > until
+                System.Windows.Forms.Application.DoEvents()
+                Threading.Thread.Sleep(20)
+            Loop
+            Assert.Contains("R2", need_to_fix.Cast(Of String)())
+            Assert.Contains("TP1", need_to_fix.Cast(Of String)())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub StopAssyEndsTheRunBeforeAnyPart()
         Using f = Design.Open()
             order_comps_by_size(doc.Components())
@@ -110,6 +129,15 @@ Public Class MainFormTests
             Design.Fire(f, "cmd_put_tp_and_net_names_on_userlayer_Click")
             Assert.NotNull(doc.FindUserLayer("TP_NETS"))
             Assert.True(doc.ActiveView.DisplayControl.UserLayer("TP_NETS"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TestPointReportTakesATestPointWithAPinOnNoNet()
+        Using f = Design.Open()
+            doc.FindComponent("TP1").Pins("1").Item(1).Net = Nothing
+            Design.Fire(f, "cmd_rpt_tp_refs_and_nets_Click")
+            Assert.Equal("Done with report of TP RefDes and Net Names", Design.Ctl(Of Label)(f, "lbl_status").Text)
         End Using
     End Sub
 

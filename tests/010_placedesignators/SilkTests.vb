@@ -37,6 +37,20 @@ Public Class SilkTests
     End Sub
 
     <Fact>
+    Public Sub StartWithSelectedRefdesPlacesAPartWhoseSilkAndAssemblyRefdesAreBothSelected()
+        Using f = Design.Open()
+            Design.Ctl(Of CheckBox)(f, "chk_move_check_all").Checked = True
+            Design.Ctl(Of CheckBox)(f, "chk_start_with_selected_refdes").Checked = True
+            Design.Text("R1", EPcbFabricationType.epcbFabSilkscreen).Selected = True
+            Design.Text("R1", EPcbFabricationType.epcbFabAssembly).Selected = True
+            f.Cmd_place_silk_refdesClick(Nothing, Nothing)
+            Design.WaitFor(f, "Silkscreen designator placement is complete")
+            Assert.NotNull(Design.Text("R1", EPcbFabricationType.epcbFabSilkscreen).FindProperty("LOCK"))
+            Assert.Null(Design.Text("R2", EPcbFabricationType.epcbFabSilkscreen).FindProperty("LOCK"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub StopSilkEndsTheRunBeforeAnyPart()
         Using f = Design.Open()
             order_comps_by_size(doc.Components())
