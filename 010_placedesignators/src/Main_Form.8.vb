@@ -163,6 +163,7 @@ Partial Public Class Main_Form
         Dim all_netclasses As MGCPCB.NetClasses
         all_netclasses = doc.NetClasses("*")
         Dim tmpnetclass As NetClass
+        Me.chklist_net_classes.Items.Clear()
         For Each tmpnetclass In all_netclasses
             Me.chklist_net_classes.Items.Add(tmpnetclass.Name)
         Next
@@ -267,6 +268,7 @@ Partial Public Class Main_Form
             comp_pins = tmpcomp.Pins("*")
             For Each tmppin In comp_pins
                 tmpnet = tmppin.Net
+                If tmpnet Is Nothing Then Continue For
                 ' A new array is made per row for the same reason as in test_sort.
                 ReDim values(1)
                 values(0) = tmpcomp.RefDes
