@@ -274,6 +274,7 @@ Public Class assyref_interactive
             Dim comps As Components
             comps = doc.Components(EPcbSelectionType.epcbSelectSelected, EPcbComponentType.epcbCompAll, EPcbCelltype.epcbCelltypePackage, "*")
             Dim lead_x As Double
+            Dim seeded As Boolean = False
             Dim fabtxts As FabricationLayerTexts
             Dim fabtxt As FabricationLayerText
 
@@ -285,14 +286,14 @@ Public Class assyref_interactive
                         If (fabtxt.Type = Module_Public_Items.txt_type) Then
                             'this text is the type we're looking for, keep the x of the first text encountered.
                             lead_x = fabtxt.PositionX(EPcbUnit.epcbUnitCurrent)
+                            seeded = True
                         End If
                     End If
                 Next
-                ' Only the first component seeds lead_x, so the minimum starts from a real text
-                ' position rather than 0. Any matching text of that component will do, because the
-                ' next pass scans them all. If that component has no matching text, lead_x stays
-                ' 0.
-                Exit For
+                ' The first component with a matching text seeds lead_x, so the minimum starts from
+                ' a real text position rather than 0. Any matching text of that component will do,
+                ' because the next pass scans them all.
+                If seeded Then Exit For
             Next
 
             For Each comp In comps
@@ -440,6 +441,7 @@ Public Class assyref_interactive
             Dim comps As Components
             comps = doc.Components(EPcbSelectionType.epcbSelectSelected, EPcbComponentType.epcbCompAll, EPcbCelltype.epcbCelltypePackage, "*")
             Dim lead_y As Double
+            Dim seeded As Boolean = False
             Dim fabtxts As FabricationLayerTexts
             Dim fabtxt As FabricationLayerText
 
@@ -450,10 +452,11 @@ Public Class assyref_interactive
                     If fabtxt.TextString = Module_Public_Items.comp.RefDes Then
                         If fabtxt.Type = Module_Public_Items.txt_type Then
                             lead_y = fabtxt.PositionY(EPcbUnit.epcbUnitCurrent)
+                            seeded = True
                         End If
                     End If
                 Next
-                Exit For
+                If seeded Then Exit For
             Next
 
             For Each comp In comps
@@ -635,6 +638,7 @@ Public Class assyref_interactive
                         For Each pin In pins
                             ordered_list.Add(pin.Name)
                         Next
+                        If ordered_list.Count = 0 Then Continue For
                         quicksort_arrlist_alphanumeric(ordered_list, 0, ordered_list.Count - 1, 1)
                         pin = pins.Item(ordered_list.Item(0))
                     End If
@@ -710,6 +714,7 @@ Public Class assyref_interactive
         If doc.TransactionStart(EPcbDRCMode.epcbDRCModeNone) Then
             For Each fabtxt In fabtxts
                 comp = fabtxt.Component
+                If comp Is Nothing Then Continue For
 
                 pins = comp.Pins("*")
                 pin = pins.Item("1")
@@ -718,6 +723,7 @@ Public Class assyref_interactive
                     For Each pin In pins
                         ordered_list.Add(pin.Name)
                     Next
+                    If ordered_list.Count = 0 Then Continue For
                     quicksort_arrlist_alphanumeric(ordered_list, 0, ordered_list.Count - 1, 1)
                     pin = pins.Item(ordered_list.Item(0))
                 End If
@@ -885,7 +891,12 @@ Public Class assyref_interactive
             ' The prompt repeats until the input converts to a number greater than zero.
             While True
                 Try
-                    n = InputBox("What spacing do you want for the grid ? (in " & ref_unit & ")")
+                    Dim answer As String = InputBox("What spacing do you want for the grid ? (in " & ref_unit & ")")
+                    If answer = "" Then
+                        doc.TransactionEnd(False)
+                        Exit Sub
+                    End If
+                    n = answer
                 Catch ex As Exception
                     MsgBox("Whatever you put in the input box was not a number.  Please try again.")
                     Continue While
