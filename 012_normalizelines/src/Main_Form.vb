@@ -90,12 +90,15 @@ Public Class Main_Form
         
         Dim angle As Double
         
-        ' The loop leaves only once the text converts to Double. Cancel returns an empty string,
-        ' which also fails conversion, so the prompt repeats.
+        ' The loop leaves only once the text converts to a nonzero Double. Cancel returns an
+        ' empty string, which ends the routine without changes.
         Do
             Try
                 ' The value later divides each segment angle, so it has to be nonzero.
-                angle = InputBox("What angle do you want to snap to? ")
+                Dim reply As String = InputBox("What angle do you want to snap to? ")
+                If reply = "" Then Exit Sub
+                angle = reply
+                If angle = 0 Then Throw New ArgumentException()
             Catch ex As Exception
                 MsgBox("Invalid input. Please try again.")
                 ' Jumps past Exit Do so the prompt is shown again.
@@ -393,6 +396,7 @@ nextrule:
         Catch ex As Exception
             ' Any exception in any loop ends the transaction with False instead of True.
             doc.TransactionEnd(False)
+            MsgBox("No shapes were snapped: " & ex.Message)
         End Try
         
     End Sub
@@ -617,20 +621,31 @@ nextrule:
         Dim line_int As line_intersection
         
         Dim l0 As line2
-        ' The last and first snapped lines meet at the closing vertex. It is written to both index
-        ' 0 and the last index, so a closed outline stays closed.
+        ' For a closed outline the last and first snapped lines meet at the closing vertex, written
+        ' to both index 0 and the last index. An open outline's ends are projected onto its end lines.
         l0 = lineslist(lineslist.Count - 1)
         Dim l1 As line2
         l1 = lineslist(0)
         
-        line_int = infinite_line_intersection(l0, l1)
+        Dim closedOutline As Boolean = CDbl(p(0, 0)) = CDbl(p(0, UBound(p, 2))) AndAlso CDbl(p(1, 0)) = CDbl(p(1, UBound(p, 2)))
+        If closedOutline Then
+            line_int = infinite_line_intersection(l0, l1)
+        End If
         
         Dim intersectPt As Point2D
-        intersectPt = line_int.pt
+        If closedOutline Then
+            intersectPt = line_int.pt
+        End If
         
+        If Not closedOutline Then
+            intersectPt = project_onto_line(l1, p(0, 0), p(1, 0))
+        End If
         p(0, 0) = intersectPt.X
         p(1, 0) = intersectPt.Y
         
+        If Not closedOutline Then
+            intersectPt = project_onto_line(l0, p(0, UBound(p, 2)), p(1, UBound(p, 2)))
+        End If
         p(0, UBound(p, 2)) = intersectPt.X
         p(1, UBound(p, 2)) = intersectPt.Y
         
@@ -657,6 +672,16 @@ nextrule:
     End Function
     
     
+    Private Function project_onto_line(ByVal l As line2, ByVal x As Double, ByVal y As Double) As Point2D
+        Dim dx As Double = l.X2 - l.X1
+        Dim dy As Double = l.Y2 - l.Y1
+        Dim t As Double = ((x - l.X1) * dx + (y - l.Y1) * dy) / (dx * dx + dy * dy)
+        Dim pt As New Point2D
+        pt.X = l.X1 + t * dx
+        pt.Y = l.Y1 + t * dy
+        Return pt
+    End Function
+
     ''' <summary>
     ''' Example: (0,0)-(8,2) gives (4,1).
     ''' </summary>

@@ -77,4 +77,35 @@ Public Class SnapTests
         Assert.Same(kept, doc.ConductiveAreas()(1))
         Assert.Equal(103.0, CDbl(kept.Geometry.PointsArray(EPcbUnit.epcbUnitCurrent)(0, 2)))
     End Sub
+
+    <Fact>
+    Public Sub AZeroAngleIsAskedAgainAndAnEmptyAnswerChangesNothing()
+        Dim doc = Design("0", "90", "", "90")
+        Dim ul = doc.SetupParameter.PutUserLayer("notes")
+        doc.PutUserLayerGfx(ul, 2, 5, Skewed(), False).Selected = True
+        Dim f As New Main_Form()
+        f.SnapSelectedToAngle()
+        Assert.Equal(3, prompts.Count)
+        Dim g = doc.UserLayerGfxs(EPcbSelectionType.epcbSelectAll, "*")(1)
+        AssertSidesOnTheGrid(g.Geometry.PointsArray(EPcbUnit.epcbUnitCurrent), 90)
+        ' An empty answer (Cancel) ends the job at once.
+        g.Selected = True
+        f.SnapSelectedToAngle()
+        Assert.Equal(4, prompts.Count)
+        Assert.Same(g, doc.UserLayerGfxs(EPcbSelectionType.epcbSelectAll, "*")(1))
+    End Sub
+
+    <Fact>
+    Public Sub AnOpenLineKeepsItsEndsOnItsSnappedEndSegments()
+        Dim doc = Design("90")
+        Dim ul = doc.SetupParameter.PutUserLayer("notes")
+        doc.PutUserLayerGfx(ul, 2, 3, New Object(,) {{0.0, 100.0, 103.0}, {0.0, 4.0, 60.0}, {0.0, 0.0, 0.0}}, False).Selected = True
+        Call New Main_Form().SnapSelectedToAngle()
+        Dim pts = doc.UserLayerGfxs(EPcbSelectionType.epcbSelectAll, "*")(1).Geometry.PointsArray(EPcbUnit.epcbUnitCurrent)
+        Dim got As New List(Of Double)
+        For i = 0 To 2
+            got.Add(Math.Round(CDbl(pts(0, i)), 6)) : got.Add(Math.Round(CDbl(pts(1, i)), 6))
+        Next
+        Assert.Equal({0.0, 2.0, 101.5, 2.0, 101.5, 60.0}, got)
+    End Sub
 End Class
