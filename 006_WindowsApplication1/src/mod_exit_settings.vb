@@ -47,10 +47,10 @@ Public Module mod_exit_settings
 
         ' Atan2(cross, dot) is the signed angle from v1 to v2. It is positive only when v2 lies
         ' counterclockwise of v1. Example: v1=(1,0) and v2=(0,1) give t=π/2, which returns True.
-        ' Parallel vectors give 0, which returns False.
+        ' Parallel vectors give 0 and opposite ones ±π, which return False.
         t = Math.Atan2(v1.X * v2.Y - v1.Y * v2.X, v1.X * v2.X + v1.Y * v2.Y)
 
-        If t > 0 Then
+        If t > 0 And t < Math.PI Then
             ang = True
         Else
             ang = False

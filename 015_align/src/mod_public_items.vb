@@ -107,7 +107,7 @@ Public Module mod_public_items
         Dim dot As Double = v1.x * v2.x + v1.y * v2.y
         Dim ang As Double = Math.Atan2(det, dot)
 
-        If ang > 0 Then
+        If ang > 0 And ang < Math.PI Then
             Return True
         Else
             Return False
