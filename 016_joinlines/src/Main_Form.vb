@@ -363,11 +363,11 @@ Public Class Main_Form
 			ptary2(0, p2_index) = p.x
 			ptary2(1, p2_index) = p.y
 
-			traces.Delete()
 			Try
 				' Both PutTrace calls share one transaction with DRC off. An exception ends it
 				' with False, so the drawn traces are undone together.
 				If (doc.TransactionStart(EPcbDRCMode.epcbDRCModeNone)) Then
+					traces.Delete()
 					'draw the first one
 					doc.PutTrace(layer1, net1, w1, UBound(ptary1, 2) + 1, ptary1, Nothing, EPcbAnchorType.epcbAnchorNone, doc.CurrentUnit)
 					doc.PutTrace(layer, net, w2, UBound(ptary2, 2) + 1, ptary2, Nothing, EPcbAnchorType.epcbAnchorNone, doc.CurrentUnit)
@@ -375,6 +375,7 @@ Public Class Main_Form
 				End If
 			Catch ex As Exception
 				doc.TransactionEnd(False) ' if error, undo changes
+				MsgBox("Could not join the traces: " & ex.Message)
 			End Try
 
 
