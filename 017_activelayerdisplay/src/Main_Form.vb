@@ -94,8 +94,9 @@ Public Class Main_Form
     End Sub
 
     ''' <summary>
-    ''' If doc is Nothing or the session has gone, reading IsValid throws. The empty Catch keeps the
-    ''' timer running so the next tick tries again.
+    ''' If doc is Nothing or the session has gone, reading IsValid throws. The Catch then reloads, and
+    ''' a failed reload is ignored so the timer keeps running and the next tick tries again. A document
+    ''' dropped by a refused licence is not retried, so the licence message is not repeated.
     ''' </summary>
     Private Sub t_Tick(sender As System.Object, e As System.EventArgs) Handles t.Tick
         ' ----------------------------------------------------------------------------
@@ -109,7 +110,12 @@ Public Class Main_Form
                 Load()
             End If
         Catch ex As Exception
-
+            If app Is Nothing Or doc IsNot Nothing Then
+                Try
+                    Load()
+                Catch
+                End Try
+            End If
         End Try
     End Sub
 

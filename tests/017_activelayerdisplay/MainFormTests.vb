@@ -66,6 +66,19 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
+    Public Sub TimerConnectsWhenNoSessionIsHeld()
+        Dim running = GetObject(, "MGCPCB.ExpeditionPCBApplication.1")
+        Using f = Opened()
+            ' The program was not running at start, or has gone: nothing is held.
+            MGCPCB_Disconnect()
+            Using Dismisser()
+                Raise(f.t, "OnTick", EventArgs.Empty)
+            End Using
+            Assert.Same(running, app)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DraggingWithTheLeftButtonMovesTheWindow()
         Using f = Opened()
             Dim start = f.Location
