@@ -6,7 +6,7 @@ Partial Class MainForm
     Inherits System.Windows.Forms.Form
 
     Public Sub do_the_word_file(ByVal word_file As String)
-        Dim oWord_Doc As New Microsoft.Office.Interop.Word.Document
+        Dim oWord_Doc As Microsoft.Office.Interop.Word.Document
 
         Dim oWord_App As New Microsoft.Office.Interop.Word.Application
 
@@ -315,7 +315,7 @@ Partial Class MainForm
         Dim person_data(3) As String
         Dim stEmailBody As New StringBuilder
         Dim stEmailBodyEmail As New StringBuilder
-        Dim olApp As New Microsoft.Office.Interop.Outlook.Application
+        Dim olApp As Microsoft.Office.Interop.Outlook.Application = Nothing
         Dim user_name As String
         Dim pcb_desgnr As String
         Dim subject_text As String
@@ -347,6 +347,11 @@ Partial Class MainForm
 
                 pcb_desgnr = pcb_designer.Text
                 Call get_name_data(pcb_desgnr)
+                If vals.Count <> 1 Then
+                    MessageBox.Show(Me, "No single directory account matches " & pcb_designer.Text & ". The e-mail was not sent.", "E-Mail Not Sent",
+                                    MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    Exit Sub
+                End If
                 person_data = vals.Item(0)
 
                 pcb_desgnr = person_data(3)
@@ -359,6 +364,7 @@ Partial Class MainForm
                 stEmailBody.Append(new_file_save_path & pcb_pn.Text & "_" & pcb_pn_rev.Text & "_Design_Info.txt" & ControlChars.NewLine & ControlChars.NewLine)
                 stEmailBody.Append("Thank you." & ControlChars.NewLine & ControlChars.NewLine)
                 Try
+                    olApp = New Microsoft.Office.Interop.Outlook.Application
                     Dim objNS = olApp.GetNamespace("MAPI")
                     ' No profile or password is given. With ShowDialog True, Outlook may
                     ' prompt the user to pick a profile.
@@ -378,6 +384,8 @@ Partial Class MainForm
                     ' The error is raised again after the warning, so the caller also sees the
                     ' failure.
                     Throw ex
+                Finally
+                    If olApp IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(olApp)
                 End Try
 
 
@@ -429,6 +437,7 @@ Partial Class MainForm
         Dim extn As String
         Dim filename As String
         Dim msg As String
+        Dim keep_assy_dir As Boolean = False
         ' design_path must already end with a backslash.
         de_assy_path = design_path & "PCB\Drawings_ASSY\"
 
@@ -463,13 +472,15 @@ Partial Class MainForm
                                     IO.Directory.Delete(de_assy_path2, True)
                                     My.Computer.FileSystem.CopyDirectory(seed_job_de_assy_path, de_assy_path2)
 
+                                Else
+                                    keep_assy_dir = True
                                 End If
                             End If  ' this test if the drawing editor directories exist
                         End If  ' This test if the drawing editor directory exists  for the variant which is the first one.
-                        ' This runs after the first variant's folder is handled, whatever the
-                        ' answer to the prompt above. From then on, only the suffixed folders
-                        ' remain.
-                        IO.Directory.Delete(de_assy_path, True)
+                        ' This runs after the first variant's folder is handled, unless the
+                        ' answer to the prompt above was No. From then on, only the suffixed
+                        ' folders remain.
+                        If Not keep_assy_dir Then IO.Directory.Delete(de_assy_path, True)
                     Else ' assy directory does not exist
                         If Not IO.Directory.Exists(de_assy_path2) Then
                             My.Computer.FileSystem.CopyDirectory(seed_job_de_assy_path, de_assy_path2)
@@ -508,14 +519,14 @@ Partial Class MainForm
                     ' InStrRev is 1-based, so Substring from that position returns the text
                     ' after the last dot. For "C:\a\b.mdf", the dot is at position 8 and
                     ' Substring(8) is "mdf". A name with no dot returns the whole path.
-                    extn = file.Substring(InStrRev(file, "."))
-                    ' The comparison is case-sensitive, so "MDF" or "PRJ" files are deleted.
-                    ' In the end, only <variant>.prj and .mdf files are kept.
+                    extn = file.Substring(InStrRev(file, ".")).ToLowerInvariant()
+                    ' The extension is compared in lower case, so "MDF" or "PRJ" files are
+                    ' treated the same. In the end, only <variant>.prj and .mdf files are kept.
                     If Not extn = "mdf" Then
                         If extn = "prj" Then
-                            ' This is an exact full-path comparison, so any .prj not named
-                            ' after this variant is deleted.
-                            If Not file = de_assy_path2 & keyValue.Key & ".prj" Then
+                            ' This is a full-path comparison ignoring case, so any .prj not
+                            ' named after this variant is deleted.
+                            If Not String.Equals(file, de_assy_path2 & keyValue.Key & ".prj", StringComparison.OrdinalIgnoreCase) Then
                                 IO.File.Delete(file)
                             End If
                         Else
