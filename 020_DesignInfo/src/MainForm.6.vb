@@ -59,6 +59,13 @@ Partial Public Class MainForm
                 s_bottom_layer_file = s_schemes_path & file_name
             End If
         Next
+        If s_bottom_layer_file = "" Then
+            msg = "No bottom_layer.dcs reference scheme was found in " & s_schemes_path & "."
+            msg = msg & vbCrLf & vbCrLf
+            msg = msg & "You need to correct that before this will work."
+            result = MessageBox.Show(Me, msg, "Missing Schemes . . .", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Exit Sub
+        End If
         ' A missing Config directory is skipped silently, and the copy goes on to the Fabrication
         ' directory.
         If System.IO.Directory.Exists(files_directory) Then
