@@ -119,6 +119,7 @@ Partial Public Class MainForm
 					field_label_exclusion_path = automation_config_path & "field_label_exclusion_list.txt"
 				End If
 			Next
+			automation_config_reg_key.Close()
 		End If
 		Debug.Print("automation_config_path is: " & automation_config_path)
 
@@ -186,6 +187,7 @@ Partial Public Class MainForm
 					For Each ctl As Control In form_found.Controls
 						add_controls_to_list(ctl)
 					Next
+					form_found.Dispose()
 
 				End If
 			Next
@@ -309,6 +311,7 @@ Partial Public Class MainForm
 				' The (-4, -4) source point matches the margin used for x and y above.
 				gr.CopyFromScreen(o.PointToScreen(New Point(-4, -4)), New Point(0, 0), New Size(w, h))
 				gr.DrawRectangle(pen, New Rectangle(0, 0, w, h))
+				gr.Dispose()
 				' overwrite the old control outline with the new one with markings
 				orig_copy = New System.Windows.Forms.Label
 				' The overlay label sits over the original and shows the copied image with its red
@@ -334,10 +337,13 @@ Partial Public Class MainForm
 					IO.File.Delete(image_path)
 				End If
 				Debug.Print("image_path is " & image_path)
-				TakeScreenShot(orig_copy, f, window_titlebar_height, window_border_width).Save(image_path, Imaging.ImageFormat.Png)
+				Using shot As Image = TakeScreenShot(orig_copy, f, window_titlebar_height, window_border_width)
+					shot.Save(image_path, Imaging.ImageFormat.Png)
+				End Using
 				' The overlay is disposed after saving so the form shows the original label again.
 				orig_copy.Dispose()
 				orig_copy = Nothing
+				bmp.Dispose()
 				o.Refresh()
 				o.Invalidate()
 				If tab_control_type = True Then
@@ -354,6 +360,7 @@ Partial Public Class MainForm
 				do_all_images(c)
 			Next
 		End If
+		pen.Dispose()
 
 
 	End Sub
@@ -370,6 +377,7 @@ Partial Public Class MainForm
 			err_msg = err_msg & "is not valid. Cloaing now."
 			MessageBox.Show(Me, err_msg, "Invalid Project File Path", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 			Me.Close()
+			Exit Sub
 		End If
 
 		temp_line = read_file(prj_path)

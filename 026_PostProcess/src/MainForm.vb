@@ -246,6 +246,7 @@ Public Class MainForm
                     For Each c In f.Controls
                         add_controls_to_list(c)
                     Next
+                    f.Dispose()
                 End If
             Next
         Catch ex As Exception
@@ -376,6 +377,7 @@ Public Class MainForm
                 ' with the area computed above. The form must be visible and uncovered.
                 gp.CopyFromScreen(lbl.PointToScreen(New Point(-4, -4)), New Point(0, 0), New Size(w, h))
                 gp.DrawRectangle(red_pen, New Rectangle(0, 0, w, h))
+                gp.Dispose()
 
 
                 temp_label = New Label
@@ -410,9 +412,12 @@ Public Class MainForm
 
                 ' The overlay label is disposed only after the screenshot is saved, because
                 ' TakeScreenShot captures it.
-                TakeScreenShot(temp_label, frm, title_bar_height, border_thickness).Save(image_path, ImageFormat.Png)
+                Using shot As Bitmap = TakeScreenShot(temp_label, frm, title_bar_height, border_thickness)
+                    shot.Save(image_path, ImageFormat.Png)
+                End Using
                 temp_label.Dispose()
                 temp_label = Nothing
+                bm1.Dispose()
 
                 lbl.Refresh()
                 lbl.Invalidate()
@@ -442,6 +447,7 @@ Public Class MainForm
             Next
 
         End If
+        red_pen.Dispose()
 
     End Sub
 

@@ -112,6 +112,7 @@ Public Class frm_cc1
                 ' into that margin.
                 mygraphics.CopyFromScreen(mylabel.PointToScreen(New Point(-4, -4)), New Point(0, 0), New Size(childwidth, childheight))
                 mygraphics.DrawRectangle(mypen, New Rectangle(0, 0, childwidth, childheight))
+                mygraphics.Dispose()
 
                 label2 = New Label
                 label2.Name = "lbl2"
@@ -140,11 +141,14 @@ Public Class frm_cc1
                 If System.IO.File.Exists(image_path) Then System.IO.File.Delete(image_path)
                 Debug.Print("image_path is " & image_path)
 
-                TakeScreenShot(label2, frm, form_banner_height, form_side_bar_width).Save(filename:=image_path,
-                                                                                          format:=System.Drawing.Imaging _
-                                                                                                    .ImageFormat.Png)
+                Using shot As Bitmap = TakeScreenShot(label2, frm, form_banner_height, form_side_bar_width)
+                    shot.Save(filename:=image_path,
+                              format:=System.Drawing.Imaging _
+                                        .ImageFormat.Png)
+                End Using
                 label2.Dispose()
                 label2 = Nothing
+                myimage.Dispose()
 
                 mylabel.Refresh()
                 mylabel.Invalidate()
@@ -164,6 +168,7 @@ Public Class frm_cc1
                 do_all_images(childcontrol)
             Next
         End If
+        mypen.Dispose()
     End Sub
 
     Public Sub process_selections()

@@ -98,6 +98,7 @@ Partial Public Class frm_characterization_input
                 ' 4-pixel margin on every side.
                 formGraphics.CopyFromScreen(lbl.PointToScreen(New Point(-4, -4)), New Point(0, 0), New Size(lbl_width, lbl_heght))
                 formGraphics.DrawRectangle(myPen, New Rectangle(0, 0, lbl_width, lbl_heght))
+                formGraphics.Dispose()
 
 
                 new_lbl = New Label
@@ -131,10 +132,13 @@ Partial Public Class frm_characterization_input
 
 
                 Debug.Print("image_path is " + tmp_path)
-                TakeScreenShot(new_lbl, parent_form, border_height, border_width).Save(tmp_path, Imaging.ImageFormat.Png)
+                Using shot As Bitmap = TakeScreenShot(new_lbl, parent_form, border_height, border_width)
+                    shot.Save(tmp_path, Imaging.ImageFormat.Png)
+                End Using
 
                 new_lbl.Dispose()
                 new_lbl = Nothing
+                bmp.Dispose()
                 lbl.Refresh()
                 lbl.Invalidate()
                 If (is_tab_ctrl) Then
@@ -156,6 +160,7 @@ Partial Public Class frm_characterization_input
 
             Next
         End If
+        myPen.Dispose()
 
     End Sub
 

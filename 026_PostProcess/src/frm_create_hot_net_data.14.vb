@@ -344,6 +344,7 @@ Partial Public Class frm_create_hot_net_data
 
             ' Labels named in field_label_exclusion_list get no image.
             If field_label_exclusion_list.Contains(lbl.Name) Then
+                red_pen.Dispose()
                 Exit Sub
             End If
 
@@ -398,6 +399,7 @@ Partial Public Class frm_create_hot_net_data
 
             ' The red frame is drawn on the captured bitmap, not on the form.
             gr.DrawRectangle(red_pen, New Rectangle(0, 0, new_w, new_h)) ' draw rectangle
+            gr.Dispose()
 
             ' to show a background for the label we need to create a new label, assign the image to it, and then place it on top of this label
 
@@ -438,12 +440,15 @@ Partial Public Class frm_create_hot_net_data
 
 
             Debug.Print("image_path is " & image_path)
-            TakeScreenShot(lbl2, the_form, title_height, border_width).Save(image_path, Imaging.ImageFormat.Png)
+            Using shot As Bitmap = TakeScreenShot(lbl2, the_form, title_height, border_width)
+                shot.Save(image_path, Imaging.ImageFormat.Png)
+            End Using
 
             ' The overlay exists only for the save; disposing it leaves the form showing its
             ' original label.
             lbl2.Dispose()
             lbl2 = Nothing
+            pic1.Dispose()
 
             lbl.Refresh()
             lbl.Invalidate()
@@ -470,6 +475,7 @@ Partial Public Class frm_create_hot_net_data
 
             Next
         End If
+        red_pen.Dispose()
 
     End Sub
 

@@ -88,6 +88,7 @@ Public Class frm_fab_drawing_checklist
         If ctrl.GetType = GetType(Label) Then
             lbl = ctrl
             If field_label_exclusion_list.Contains(lbl.Name) Then
+                pen.Dispose()
                 Exit Sub
             End If
             parent = ctrl.Parent
@@ -128,6 +129,7 @@ Public Class frm_fab_drawing_checklist
             ' image.
             g.CopyFromScreen(lbl.PointToScreen(New Point(-4, -4)), New Point(0, 0), New Size(width, height))
             g.DrawRectangle(pen, New Rectangle(0, 0, width, height))
+            g.Dispose()
 
             ' A temporary label over the original shows the framed capture; it is disposed after
             ' saving.
@@ -160,9 +162,11 @@ Public Class frm_fab_drawing_checklist
             Dim imageBeingSaved As System.Drawing.Image = TakeScreenShot(lbl2, f, title_height, border_width)
 
             imageBeingSaved.Save(path, System.Drawing.Imaging.ImageFormat.Png)
+            imageBeingSaved.Dispose()
 
             lbl2.Dispose()
             lbl2 = Nothing
+            bm.Dispose()
             lbl.Refresh()
             lbl.Invalidate()
             If is_tab = True Then
@@ -179,6 +183,7 @@ Public Class frm_fab_drawing_checklist
                 do_all_images(mctrl)
             Next
         End If
+        pen.Dispose()
     End Sub
 
     Sub setup_checklist_radio_buttons()

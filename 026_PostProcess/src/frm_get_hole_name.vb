@@ -69,6 +69,7 @@ Public Class frm_get_hole_name
 			lbl = ctrl
 
 			If field_label_exclusion_list.Contains(lbl.Name) Then
+				pen1.Dispose()
 				Return
 			End If
 
@@ -110,6 +111,7 @@ Public Class frm_get_hole_name
 			' uncovered at this point.
 			g.CopyFromScreen(lbl.PointToScreen(New Point(-4, -4)), New Point(0, 0), New Size(w, h))
 			g.DrawRectangle(pen1, New Rectangle(0, 0, w, h))
+			g.Dispose()
 
 			lbl2 = New Label
 			lbl2.Name = "lbl2"
@@ -140,10 +142,13 @@ Public Class frm_get_hole_name
 				System.IO.File.Delete(path)
 			End If
 			Debug.Print("image_path is " + path)
-			TakeScreenShot(lbl2, parent_form_of_the_control, LH, LW).Save(path, System.Drawing.Imaging.ImageFormat.Png)
+			Using shot As Bitmap = TakeScreenShot(lbl2, parent_form_of_the_control, LH, LW)
+				shot.Save(path, System.Drawing.Imaging.ImageFormat.Png)
+			End Using
 
 			lbl2.Dispose()
 			lbl2 = Nothing
+			mybitmap.Dispose()
 
 			lbl.Refresh()
 			lbl.Invalidate()
@@ -163,6 +168,7 @@ Public Class frm_get_hole_name
 				Call do_all_images(c)
 			Next
 		End If
+		pen1.Dispose()
 
 	End Sub
 	Public Sub load_combo_box()

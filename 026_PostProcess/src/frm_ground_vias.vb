@@ -172,6 +172,7 @@ SKIP_IMAGE_CREATION:
             '-----------------------------------------------------------------
             g.CopyFromScreen(label.PointToScreen(New Point(-4, -4)), New Point(0, 0), New Size(w, h))
             g.DrawRectangle(pen, New Rectangle(0, 0, w, h))
+            g.Dispose()
 
             '----------------------------------------------------------------
             'establish a label, place it on top of the label you just got an
@@ -200,9 +201,12 @@ SKIP_IMAGE_CREATION:
                 System.IO.File.Delete(image_path)
             End If
             Debug.Print("image_path is " + image_path)
-            TakeScreenShot(hidden_label, top_form, window_thickness, window_border).Save(image_path, Imaging.ImageFormat.Png)
+            Using shot As Bitmap = TakeScreenShot(hidden_label, top_form, window_thickness, window_border)
+                shot.Save(image_path, Imaging.ImageFormat.Png)
+            End Using
             hidden_label.Dispose()
             hidden_label = Nothing
+            bmp.Dispose()
             label.Refresh()
             label.Invalidate()
             If in_tab Then
@@ -220,10 +224,12 @@ SKIP_IMAGE_CREATION:
                 do_all_images(child_control)
             Next
         End If
+        pen.Dispose()
 
         Exit Sub
 skip_processing:
         Continue_this_Loop = True
+        pen.Dispose()
         Exit Sub
     End Sub
     Public Sub load_data()

@@ -72,6 +72,7 @@ Public Class frm_report_upload_files
         If ctrl.GetType() = GetType(Label) Then
             tmp_label = CType(ctrl, Label)
             If field_label_exclusion_list.Contains(tmp_label.Name) Then
+                p.Dispose()
                 Exit Sub
             End If
             tmp_ctrl = tmp_label.Parent
@@ -106,6 +107,7 @@ Public Class frm_report_upload_files
 
             g.CopyFromScreen(tmp_label.PointToScreen(New Point(-4, -4)), New Point(0, 0), New Size(w, h))
             g.DrawRectangle(p, New Rectangle(0, 0, w, h))
+            g.Dispose()
             t = New Label
             t.Name = "lbl2"
             t.Location = New Point(x, y)
@@ -133,10 +135,13 @@ Public Class frm_report_upload_files
             End If
 
             Debug.Print("image_path is " & image_path)
-            TakeScreenShot(t, tmp_ctrl_form, title_bar_height, curr_left_border_width).Save(image_path, System.Drawing.Imaging.ImageFormat.Png)
+            Using shot As Bitmap = TakeScreenShot(t, tmp_ctrl_form, title_bar_height, curr_left_border_width)
+                shot.Save(image_path, System.Drawing.Imaging.ImageFormat.Png)
+            End Using
 
             t.Dispose()
             t = Nothing
+            the_image.Dispose()
             tmp_label.Refresh()
             tmp_label.Invalidate()
             If (TabPageIsSelected = True) Then
@@ -154,6 +159,7 @@ Public Class frm_report_upload_files
                 do_all_images(tmp_ctrl)
             Next
         End If
+        p.Dispose()
 
 
     End Sub

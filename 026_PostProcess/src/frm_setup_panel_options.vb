@@ -119,6 +119,7 @@ Public Class frm_setup_panel_options
                 lbl1.Invalidate()
                 gdc.CopyFromScreen(lbl1.PointToScreen(New Point(-4, -4)), New Point(0, 0), New Size(f_width, f_height))
                 gdc.DrawRectangle(newpen, New Rectangle(0, 0, f_width, f_height))
+                gdc.Dispose()
                 lbl2 = New Label
                 lbl2.Name = "lbl2"
                 lbl2.Location = New Point(f_left, f_top)
@@ -142,9 +143,12 @@ Public Class frm_setup_panel_options
                 ' An earlier image at the same path is replaced.
                 If System.IO.File.Exists(sPath) Then System.IO.File.Delete(sPath)
                 Debug.Print("image_path is " & sPath)
-                TakeScreenShot(lbl2, myform, titleBarHeight, borderWidth).Save(sPath, System.Drawing.Imaging.ImageFormat.Png)
+                Using shot As Bitmap = TakeScreenShot(lbl2, myform, titleBarHeight, borderWidth)
+                    shot.Save(sPath, System.Drawing.Imaging.ImageFormat.Png)
+                End Using
                 lbl2.Dispose()
                 lbl2 = Nothing
+                bit1.Dispose()
                 lbl1.Refresh()
                 lbl1.Invalidate()
                 If flag_tabbed Then
@@ -161,6 +165,7 @@ Public Class frm_setup_panel_options
                 do_all_images(c)
             Next
         End If
+        newpen.Dispose()
     End Sub
 
 
