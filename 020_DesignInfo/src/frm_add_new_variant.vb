@@ -120,6 +120,7 @@ Public Class frm_add_new_variant
                 frm.CopyFromScreen(lbl.PointToScreen(New Point(-4, -4)), New Point(0, 0), New Size(formwidth, formheight))
 
                 frm.DrawRectangle(pen_red, New Rectangle(0, 0, formwidth, formheight))
+                frm.Dispose()
 
                 ' lbl2 shows the outlined capture in front of the real label at the same position.
                 ' It is disposed right after the save, which removes it from the form again.
@@ -150,10 +151,13 @@ Public Class frm_add_new_variant
                     System.IO.File.Delete(folder_path)
                 End If
 
-                TakeScreenShot(lbl2, formbox, formy, formx).Save(folder_path, System.Drawing.Imaging.ImageFormat.Png)
+                Using shot As Image = TakeScreenShot(lbl2, formbox, formy, formx)
+                    shot.Save(folder_path, System.Drawing.Imaging.ImageFormat.Png)
+                End Using
 
                 lbl2.Dispose()
                 lbl2 = Nothing
+                formimage.Dispose()
 
                 lbl.Refresh()
                 lbl.Invalidate()
@@ -174,6 +178,7 @@ Public Class frm_add_new_variant
             Next
         End If
 
+        pen_red.Dispose()
     End Sub
 
     Sub add_variant()
