@@ -111,6 +111,7 @@ Public Class frm_sync_variants
 
                 g.CopyFromScreen(Field_Name_Label.PointToScreen(New Point(-4, -4)), New Point(0, 0), New Size(width, height))
                 g.DrawRectangle(myPen, New Rectangle(0, 0, width, height))
+                g.Dispose()
 
                 ' A temporary label showing the red-framed image is laid over the original and
                 ' captured, then disposed.
@@ -138,10 +139,13 @@ Public Class frm_sync_variants
                 ' Any existing image is deleted so the new PNG replaces it.
                 If System.IO.File.Exists(Field_String) Then System.IO.File.Delete(Field_String)
                 Debug.Print("image_path is " & Field_String)
-                TakeScreenShot(new_label, fm, title_height, border_width).Save(Field_String, Drawing.Imaging.ImageFormat.Png)
+                Using shot As Image = TakeScreenShot(new_label, fm, title_height, border_width)
+                    shot.Save(Field_String, Drawing.Imaging.ImageFormat.Png)
+                End Using
 
                 new_label.Dispose()
                 new_label = Nothing
+                b.Dispose()
                 Field_Name_Label.Refresh()
                 Field_Name_Label.Invalidate()
 
@@ -161,6 +165,7 @@ Public Class frm_sync_variants
                 do_all_images(ctrl_child)
             Next
         End If
+        myPen.Dispose()
 
     End Sub
 
@@ -181,10 +186,12 @@ Public Class frm_sync_variants
         Next
         For Each s As String In arr
             new_variant_name = s
-            frm_add_new_variant.Show()
             ' This form drops TopMost so the add form can sit above it.
             Me.TopMost = False
-            frm_add_new_variant.TopMost = True
+            Dim add_form As New frm_add_new_variant
+            add_form.TopMost = True
+            add_form.ShowDialog()
+            add_form.Dispose()
         Next
         MainForm.save_data()
 

@@ -286,6 +286,77 @@ Public Class DesignInfoTests
     End Sub
 
     <Fact>
+    Public Sub MoveRightAddsEachCheckedDesignVariantToDesignInfo()
+        Loaded()
+        M.vmapp = New MGCVARIANTGUI.Application()
+        M.vmdoc = M.vmapp.VMDocument
+        For Each v In {"A1", "A2", "DV1", "DV2"}
+            M.vmdoc.PutVariant(v, v, "")
+        Next
+        ' A sync form left open by another test would keep its old lists.
+        Design_Info.My.MyProject.Forms.frm_sync_variants = Nothing
+        f.Cmd_sync_variantsClick(Nothing, EventArgs.Empty)
+        Dim sync = Design_Info.My.MyProject.Forms.frm_sync_variants
+        For Each i In sync.lstv_design_variants.Items.Cast(Of ListViewItem)()
+            i.Checked = True
+        Next
+        ' Each add form that opens gets an assembly drawing after its name and is added; a form is
+        ' left a few ticks to close before it is looked at again.
+        Dim shown As New List(Of String)
+        Dim ticks As Integer = 0
+        Dim seen As New Dictionary(Of Form, Integer)
+        Dim t As New Timer() With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               ticks += 1
+                               For Each a In Application.OpenForms.OfType(Of frm_add_new_variant)().Where(Function(x) x.Visible).ToArray()
+                                   If seen.ContainsKey(a) AndAlso ticks - seen(a) < 5 Then Continue For
+                                   seen(a) = ticks
+                                   shown.Add(a.top_level_bom.Text & "/" & a.assy_dwg.Text)
+                                   a.assy_dwg.Text = "D_" & a.top_level_bom.Text
+                                   a.Cmd_add_variantClick(Nothing, EventArgs.Empty)
+                               Next
+                           End Sub
+        t.Start()
+        sync.Cmd_move_rightClick(Nothing, EventArgs.Empty)
+        Dim until = Date.Now.AddSeconds(2)
+        While Date.Now < until
+            Application.DoEvents()
+        End While
+        t.Stop() : t.Dispose()
+        Assert.Equal({"DV1/", "DV2/"}, shown)
+        Assert.Equal({"A1", "A2", "DV1", "DV2"}, M.variants.Keys.ToArray())
+        Assert.Contains(String.Join(vbTab, {"DV2", "", "", "", "D_DV2", "", "", "", ""}), Saved())
+    End Sub
+
+    <Fact>
+    Public Sub SaveKeepsTheAssemblyFoldersAUserWantsToVerify()
+        Loaded()
+        M.seed_job_path = P("seed/")
+        Write("seed/PCB/Drawings_ASSY/seed.txt", "seed")
+        ' The un-suffixed folder and A1's own folder, which fails the database check.
+        Write("PCB/Drawings_ASSY/Layout/board.dat", "drawing")
+        Write("PCB/Drawings_ASSY_A1/A1.MDF", "database")
+        Write("PCB/Drawings_ASSY_A1/junk.txt", "")
+        dialogs.Answers("Update Title Block?") = DialogResult.No
+        f.save_drawing_editor_files()
+        Assert.Equal({"Update Title Block?"}, dialogs.Captions)
+        Assert.Equal({"drawing"}, IO.File.ReadAllLines(P("PCB/Drawings_ASSY/Layout/board.dat")))
+        ' The variant's own database stays (Mono lists the folder's files in a form the .prj name
+        ' test can't match, so the .prj is not looked at here).
+        Dim mdf = IO.Directory.GetFiles(P("PCB/Drawings_ASSY_A1"), "*.*").Where(Function(x) x.ToLower().EndsWith(".mdf")).ToArray()
+        Assert.Equal({"a1.mdf"}, mdf.Select(Function(x) IO.Path.GetFileName(x).ToLower()).ToArray())
+        Assert.Equal("database", IO.File.ReadAllText(mdf(0)).Trim())
+    End Sub
+
+    <Fact>
+    Public Sub AMissingProjectFileClosesTheFormWithoutReadingIt()
+        M.flow = "EE"
+        f.get_flow(P("missing.prj"))
+        Assert.Equal({"Invalid Project File Path"}, dialogs.Captions)
+        Assert.Equal("EE", M.flow)
+    End Sub
+
+    <Fact>
     Public Sub ClearEmptiesTheForm()
         Loaded()
         f.Cmd_clearClick(Nothing, EventArgs.Empty)
