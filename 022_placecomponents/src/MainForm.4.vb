@@ -87,7 +87,7 @@ Partial Public Class MainForm
             ' Fields are split on "!" after all spaces were stripped; a line with no "!" yields
             ' one element and is skipped.
             linearr = Split(list.Item(i), "!", -1, vbBinaryCompare)
-            If UBound(linearr) = 0 Then Continue For
+            If UBound(linearr) < 4 Then Continue For
 
             refdes = linearr(0)
             xpos = linearr(1)
@@ -239,9 +239,11 @@ Partial Public Class MainForm
 
         For Each comp In ary_comps
             pols = comp.PlacementOutlines
+            pol = Nothing
             For Each pol In pols
                 Exit For
             Next
+            If pol Is Nothing Then Continue For
 
             ' Each area is truncated by Int before summing, and only the first placement outline
             ' is used.
@@ -290,9 +292,11 @@ Partial Public Class MainForm
 
                 'get the actual component width after test placement so that room is made for it
                 'they are placed in a rectilinear clump together at the left
+                pol = Nothing
                 For Each pol In pols
                     Exit For
                 Next
+                If pol Is Nothing Then Continue For
 
                 extrema = pol.Extrema
                 ' ywidth holds half the outline's X span and xdim half its Y span.
@@ -376,6 +380,8 @@ Partial Public Class MainForm
             End If
             cnt = cnt + 1
         Next
+
+        If cnt < 3 Then Exit Sub
 
         If PcbDocument.TransactionStart(EPcbDRCMode.epcbDRCModeNone) Then
 
