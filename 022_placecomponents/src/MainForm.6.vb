@@ -595,6 +595,15 @@ Partial Public Class MainForm
                                 If cur_cg.GroupName = test_ref Then Exit For
                             Next
 
+                            If i > 0 Then
+                                Select Case align_direction
+                                    Case 0
+                                        x_datum = x_datum + cur_cg.Width / 2
+                                    Case 1
+                                        y_datum = y_datum + cur_cg.Height / 2
+                                End Select
+                            End If
+
                             ' The whole group is shifted by one delta, so its internal layout is
                             ' unchanged while its center lands on the datum.
                             delta_x = x_datum - cur_cg.CenterX
@@ -605,14 +614,14 @@ Partial Public Class MainForm
                                 comp.MoveRelative(delta_x, delta_y, PcbDocument.CurrentUnit)
                             Next
 
-                            ' Centers are stepped by this group's width or height plus clearance.
-                            ' For example, a width of 10 and a clearance of 2 put the next center
-                            ' 12 further on.
+                            ' Centers are stepped by half of each group's width or height plus clearance.
+                            ' For example, widths of 10 and 6 with a clearance of 2 put the next center
+                            ' 10 further on.
                             Select Case align_direction
                                 Case 0
-                                    x_datum = x_datum + cur_cg.Width + group_clearance
+                                    x_datum = x_datum + cur_cg.Width / 2 + group_clearance
                                 Case 1
-                                    y_datum = y_datum + cur_cg.Height + group_clearance
+                                    y_datum = y_datum + cur_cg.Height / 2 + group_clearance
                             End Select
                         Next
 
