@@ -86,7 +86,7 @@ Partial Public Class MainForm
         Catch ex As Exception
             nearest_angle = 45
             ' Writing 45 back keeps the combo showing the angle that was actually used.
-            cbo_nearest_angle.SelectedText = 45
+            cbo_nearest_angle.Text = 45
         End Try
         Try
             ' Every rotation runs inside one transaction with DRC off. It is committed only after
@@ -120,7 +120,7 @@ Partial Public Class MainForm
             pins = currcomp.Pins()
             For Each currpin In pins
                 pin_name = currpin.Name
-                net_name = currpin.Net.Name
+                If currpin.Net IsNot Nothing Then net_name = currpin.Net.Name Else net_name = ""
                 ' Each line is the pin name, a tab, then the net name. compare_pin_lists reads
                 ' files in exactly this format.
                 new_SB.AppendLine(pin_name & vbTab & net_name)
@@ -142,6 +142,7 @@ Partial Public Class MainForm
         Dim fromlist As New List(Of String)
         Dim tolist As New List(Of String)
         Dim nets_in_pcb As New List(Of String)
+        Dim pcb_net_names As New Dictionary(Of String, String)
         Dim pins_list As New List(Of String)
         Dim nets As MGCPCB.Nets
         Dim net As MGCPCB.Net
@@ -192,6 +193,7 @@ Partial Public Class MainForm
             ' like with like.
             nettotest = UCase(net.Name.Replace(" ", ""))
             If Not nets_in_pcb.Contains(nettotest) Then nets_in_pcb.Add(nettotest)
+            If Not pcb_net_names.ContainsKey(nettotest) Then pcb_net_names.Add(nettotest, net.Name)
         Next
         new_SB.Length = 0
         new_SB2.Length = 0
@@ -201,13 +203,13 @@ Partial Public Class MainForm
             If Not tolist.Contains(nettotest) Then
                 new_SB.AppendLine(nettotest)
                 If nets_in_pcb.Contains(nettotest) Then
-                    net = PcbDocument.FindNet(nettotest)
+                    net = PcbDocument.FindNet(pcb_net_names(nettotest))
                     pins = net.Pins(MGCPCB.EPcbSelectionType.epcbSelectAll)
                     pins_list.Clear()
                     For Each pin In pins
                         pins_list.Add(pin.Component.RefDes & "-" & pin.Name)
                     Next
-                    pin_str = pins_list(0)
+                    If pins_list.Count > 0 Then pin_str = pins_list(0) Else pin_str = ""
                     For i_ctr = 1 To pins_list.Count - 1
                         pin_str = pin_str & ", " & pins_list(i_ctr)
                     Next
