@@ -121,6 +121,7 @@ Public Class comp_group
         For Each comp In comps
             pins = comp.Pins("*")
             For Each pin In pins
+                If pin.Net Is Nothing Then Continue For
                 ' Each net name is kept once, in order of first appearance.
                 If Nets.Contains(pin.Net.Name) = False Then Nets.Add(pin.Net.Name)
             Next

@@ -111,6 +111,7 @@ Module mod_placement
         Dim point5 As New Point(list(4).X, list(4).Y)
         Dim curvePoints() As Point = {point1, point2, point3, point4, point5}
         g.DrawPolygon(pen, curvePoints)
+        g.Dispose()
         Return icon
     End Function
     Public Sub load_lcomps()
@@ -159,7 +160,7 @@ Module mod_placement
             Else
                 ' Joining the block path and the sheet number keeps sheets of different blocks
                 ' apart even when their numbers match.
-                sheet_num = scomp.Parent.GetName(ViewDraw.VdNameType.ICDB_FULL_PATH_NAME) & scomp.Parent.SheetNum
+                sheet_num = scomp.Parent.GetName(ViewDraw.VdNameType.ICDB_FULL_PATH_NAME) & "|" & scomp.Parent.SheetNum
                 Debug.Print("sheet_num: " & sheet_num)
                 refdet = scomp.Refdes
                 ' A mapping is followed one step here and one step again in the pass below; longer
@@ -592,6 +593,7 @@ Module mod_placement
             pins = comp.Pins("*")
             For Each pin In pins
                 net = pin.Net
+                If net Is Nothing Then Continue For
                 If dct_net_connections.ContainsKey(net.Name) = False Then
                     ' A net signature lists each connected pin as cell name and pin name with no
                     ' refdes. Two groups built from the same parts and wired alike give equal
@@ -645,6 +647,7 @@ Module mod_placement
                 list.Clear()
                 For Each pin In pins
                     net = pin.Net
+                    If net Is Nothing Then Continue For
                     ' Each pin becomes "pin name:net signature". The entries are sorted and joined
                     ' into one string per part, which go_copy_placement compares with JaroWink. It
                     ' must stay built exactly as in build_comps_to_place_netlist.
@@ -753,6 +756,7 @@ Module mod_placement
             pins = comp.Pins("*")
             For Each pin In pins
                 net = pin.Net
+                If net Is Nothing Then Continue For
                 If dct_net_connections.ContainsKey(net.Name) = False Then
                     dct_net_connections.Add(net.Name, comp.CellName & "-" & pin.Name & "!")
                 Else
@@ -799,6 +803,7 @@ Module mod_placement
                 list.Clear()
                 For Each pin In pins
                     net = pin.Net
+                    If net Is Nothing Then Continue For
                     net_pins = net.Pins(MGCPCB.EPcbSelectionType.epcbSelectAll)
                     ' This is built the same way as build_example_comps_netlist; a change made to
                     ' one side only lowers every similarity score.
@@ -909,8 +914,8 @@ Module mod_placement
                                         ' Parts are placed with no anchor. Parts with no matching
                                         ' example are left where they were.
                                         comp.Place(new_x, new_y, new_rot, blnSide, MGCPCB.EPcbAnchorType.epcbAnchorNone, MGCPCB.EPcbUnit.epcbUnitCurrent, MGCPCB.EPcbAngleUnit.epcbAngleUnitDegrees)
+                                        PcbDocument.TransactionEnd(True)
                                     End If
-                                    PcbDocument.TransactionEnd(True)
                                     Exit For
                                 End If
                             End If

@@ -76,10 +76,14 @@ Public Class PlacementJobTests
     Public Sub CopyPlacementPlacesMatchingPartsLikeTheExample()
         Dim doc = Design()
         ' Example: U1 with C1 100 right of it; to place: U2 (anchor, at 1000,1000) and C2, wired alike.
+        ' Each IC also has an unconnected pin 2, which the match leaves out.
         Dim u1 = Comp(doc, "U1", 0, 0, "SOIC8"), c1 = Comp(doc, "C1", 100, 0, "C0603")
         Pin(doc, u1, "1", 0, 0, "VCC1") : Pin(doc, c1, "1", 0, 0, "VCC1") : Pin(doc, c1, "2", 10, 0, "GND")
         Dim u2 = Comp(doc, "U2", 1000, 1000, "SOIC8"), c2 = Comp(doc, "C2", 5000, 5000, "C0603")
         Pin(doc, u2, "1", 0, 0, "VCC2") : Pin(doc, c2, "1", 0, 0, "VCC2") : Pin(doc, c2, "2", 10, 0, "GND")
+        For Each u In {u1, u2}
+            doc.Add(New Pin() With {.Name = "2", .X = u.X + 20, .Y = u.Y, .Component = u})
+        Next
         Dim f = Form()
         u1.Selected = True : c1.Selected = True
         Click("Cmd_read_example_partsClick")
@@ -115,8 +119,10 @@ Public Class NetConnectionJobTests
     <Fact>
     Public Sub GroupsWhoseNetlinesToTheCommonPartCrossSwapPlaces()
         Dim doc = Design()
-        ' Group A (R1) on the left wired to U9's right pin; group B (R2) on the right wired to its left pin.
+        ' Group A (R1) on the left wired to U9's right pin; group B (R2, on the bottom) on the right
+        ' wired to its left pin. After the swap R1 takes the bottom and R2 the top.
         Dim r1 = Comp(doc, "R1", 0, 0), r2 = Comp(doc, "R2", 1000, 0), u9 = Comp(doc, "U9", 500, 2000)
+        r2.Place(1000, 0, 0, False)
         Pin(doc, r1, "1", 0, 0, "NA") : Pin(doc, r2, "1", 0, 0, "NB")
         Pin(doc, u9, "1", 500, 0, "NA") : Pin(doc, u9, "2", -500, 0, "NB")
         Dim unused = Form().Handle
@@ -131,6 +137,7 @@ Public Class NetConnectionJobTests
         doc.FindNet("NA").Selected = True : doc.FindNet("NB").Selected = True
         Click("cmd_continue_ordering_component_groups_Click", DialogResult.No)
         Assert.Equal({1000.0, 0.0}, {r1.X, r2.X})
+        Assert.Equal({EPcbSide.epcbSideBottom, EPcbSide.epcbSideTop}, {r1.Side, r2.Side})
     End Sub
 
     <Fact>

@@ -109,4 +109,36 @@ Public Class GroupJobTests
         ' Group B now starts 10 right of group A's right edge (R1's outline ends at 220).
         Assert.Equal(230.0, doc.FindComponent("U2").Extrema.MinX, 3)
     End Sub
+
+    <Fact>
+    Public Sub GroupAlignAndCondenseStacksGroupsOfDifferentHeights()
+        Dim doc = Design()
+        ' Group A: U1, 100 high, centred at the origin; group B: U2, 300 high, far above it.
+        Comp(doc, "U1", 0, 0, w:=100, h:=100) : Comp(doc, "U2", 0, 2000, w:=100, h:=300)
+        Dim unused = Form().Handle
+        Click("cmd_order_groups_by_net_connection_Click")
+        pcbapp.Gui.ActiveCommand.MouseDragWindow(-300, -300, 300, 300)
+        pcbapp.Gui.ActiveCommand.MouseDragWindow(-300, 1700, 300, 2300)
+        pcbapp.Gui.TerminateCommand()
+        doc.UnSelectAll()
+        doc.FindComponent("U1").Selected = True : doc.FindComponent("U2").Selected = True
+        Form().rb_vertical.Checked = True
+        group_clearance = 10
+        Click("cmd_align_condense_component_groups_Click")
+        ' Group B now starts 10 above group A's top edge at 50.
+        Assert.Equal(60.0, doc.FindComponent("U2").Extrema.MinY, 3)
+    End Sub
+
+    <Fact>
+    Public Sub WindowPickGroupsAPartWithAnUnconnectedPin()
+        Dim doc = Design()
+        Dim u1 = Comp(doc, "U1", 0, 0)
+        Pin(doc, u1, "1", 0, 0, "A")
+        doc.Add(New Pin() With {.Name = "2", .X = 20, .Y = 0, .Component = u1})
+        Dim unused = Form().Handle
+        Click("cmd_order_groups_by_net_connection_Click")
+        pcbapp.Gui.ActiveCommand.MouseDragWindow(-300, -300, 300, 300)
+        pcbapp.Gui.TerminateCommand()
+        Assert.Equal({"A"}, saved_comp_groups.Single().Nets)
+    End Sub
 End Class
