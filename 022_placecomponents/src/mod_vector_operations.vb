@@ -695,14 +695,14 @@ Public Module mod_vector_operations
         l2.set_x2y2()
 
 
-        ' Rotates the vector a quarter turn, now of length A, and rescales it to length h.
+        ' Rotates the center-to-center vector a quarter turn and rescales it to length h.
         ' Stepping both ways from the chord midpoint gives the two points. For centers (0,0) and
         ' (8,0), this gives (4,3) and (4,-3).
         Dim temp As Double
-        temp = l2.Vector.X
-        l2.Vector.X = -l2.Vector.Y
+        temp = arc2.CenterX - arc1.CenterX
+        l2.Vector.X = -(arc2.CenterY - arc1.CenterY)
         l2.Vector.Y = temp
-        scale = h / A
+        scale = h / d
         l2.Vector.X *= scale
         l2.Vector.Y *= scale
         l2.set_x2y2()

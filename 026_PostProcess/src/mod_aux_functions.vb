@@ -2904,14 +2904,15 @@ Public Module mod_aux_functions
         Dim lh As line2
         lh = New line2(0, 0, 0, 0)
         lh.vect = l.vect
-        ' The vector along the center line is scaled by a / cd, turned 90 degrees and scaled by h
-        ' / a. The two candidates are taken on either side of it.
+        ' The vector along the center line is scaled by a / cd to reach the chord's midpoint; the
+        ' center-to-center vector, turned 90 degrees, is scaled by h / cd. The two candidates are
+        ' taken on either side of it.
         lh.vect.x = lh.vect.x * s : lh.vect.y = lh.vect.y * s
         lh.x1 = l.x1 + lh.vect.x : lh.y1 = l.y1 + lh.vect.y
         lh.set_x2y2()
-        t = lh.vect.x
-        lh.vect.x = -lh.vect.y : lh.vect.y = t
-        s = h / a
+        t = arc2.cx - arc1.cx
+        lh.vect.x = -(arc2.cy - arc1.cy) : lh.vect.y = t
+        s = h / cd
         lh.vect.x = lh.vect.x * s : lh.vect.y = lh.vect.y * s
         lh.set_x2y2()
         xhiy1cc = New pt2
