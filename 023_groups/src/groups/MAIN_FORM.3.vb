@@ -143,8 +143,8 @@ Namespace groups
                     Do While LikeMatcher.Invoke(Sentinel13.Invoke(ListAccess.Call(lines, ix)), ResourceStrings.GetString(4163), CType(Constants.GetInt(900), CompareMethod)) <= Constants.GetInt(904)
                         If LikeMatcher.Invoke(Sentinel13.Invoke(ListAccess.Call(lines, ix)), ResourceStrings.GetString(4103), CType(Constants.GetInt(864), CompareMethod)) > Constants.GetInt(868) Then
                             ' group_name carries over between sections. A section with no name
-                            ' line is stored under the previous section's name, or Nothing for the
-                            ' first section.
+                            ' line reuses the previous section's name, or Nothing for the first
+                            ' section, and is then not stored.
                             group_name = Sentinel13.Invoke(ListAccess.Call(lines, ix))
                             group_name = Sentinel48.Call(group_name, ResourceStrings.GetString(4103), "")
                             group_name = Sentinel48.Call(group_name, ResourceStrings.GetString(4116), "")
@@ -164,7 +164,9 @@ Namespace groups
                     Loop
                     ' The pair is stored only after the section's end line is reached, so it holds
                     ' the last name and list seen inside that section.
-                    DictionaryAdder.Call(MaskEngineLauncher.SectionMap, group_name, temp_list)
+                    If group_name IsNot Nothing AndAlso Not MaskEngineLauncher.SectionMap.ContainsKey(group_name) Then
+                        DictionaryAdder.Call(MaskEngineLauncher.SectionMap, group_name, temp_list)
+                    End If
                 End If
             Next
 
@@ -188,9 +190,9 @@ Namespace groups
                 ' selection is set.
                 SelectionSetter.Call(GroupComboProvider.Call(Me), Constants.GetInt(912))
                 EnabledSetter.Call(GroupComboProvider.Call(Me), Constants.GetInt(916) <> 0)
-                CursorManager.Call(ActiveDocumentProvider.Call(Me), ResourceStrings.GetString(4180))
-                WaitCursor.Invoke()
             End If
+            CursorManager.Call(ActiveDocumentProvider.Call(Me), ResourceStrings.GetString(4180))
+            WaitCursor.Invoke()
 
         End Sub
     End Class
