@@ -98,6 +98,13 @@ Public Class MainFormTests
             Dim doc = MaskEngineLauncher.ActiveDocument
             Assert.Equal({True, False, True}, {"C1", "C2", "C3"}.Select(Function(r) doc.FindComponent(r).Selected))
         End Using
+        ' A name typed in the box that no group has selects nothing.
+        Using f = Design({}, "G1=C1,C3")
+            f.cbo_select_group.Text = "G2"
+            Click(f.cmd_select_comps)
+            Dim doc = MaskEngineLauncher.ActiveDocument
+            Assert.Equal({False, False, False}, {"C1", "C2", "C3"}.Select(Function(r) doc.FindComponent(r).Selected))
+        End Using
     End Sub
 
     <Fact>

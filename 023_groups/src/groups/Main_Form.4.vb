@@ -85,8 +85,8 @@ Partial Public Class Main_Form
         Dim aGroupName As String = Me.cbo_select_group.Text
         Me.lbl_status.Text = "Selecting components in group """ & aGroupName & """"
         Application.DoEvents()
-        ' The Dictionary indexer throws KeyNotFoundException when the combo text does not name an
-        ' existing group.
+        ' When the combo text does not name an existing group, nothing is selected.
+        If MaskEngineLauncher.SectionMap.ContainsKey(aGroupName) = False Then Exit Sub
         Dim aComponents As List(Of String) = MaskEngineLauncher.SectionMap(aGroupName)
         Dim aPCBComponents As MGCPCB.Components = MaskEngineLauncher.CadApplication.Utility.NewComponents()
         Dim aPCBComponent As MGCPCB.Component
