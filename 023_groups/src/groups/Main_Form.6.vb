@@ -147,6 +147,7 @@ If MsgBox(Comment_for_outline_userlayer, MsgBoxStyle.YesNo + MsgBoxStyle.Questio
   "The userlayer : " & strip_layername_from_userlayer(ul) & vbCrLf & _
   "will be created on the board" & vbCrLf & _
   "Do you want to continue ?", MsgBoxStyle.Information + MsgBoxStyle.YesNo) = MsgBoxResult.No Then
+    ul = Nothing
     Do Until Not CBool(ul Is Nothing)
       ul = ask_for_userlayer()
     Loop
