@@ -52,6 +52,16 @@ Public Class ShortcutCatalogTests
         Assert.Equal("C:\Distrib\SmartProject\Server_3_8_2_20200115\unins000.exe", S.ShortcutVersions("Server_3_8_2_20200115").unins)
     End Sub
 
+    ' A setup shortcut to a program outside the versioned install folders is left out of the scan.
+    <Fact>
+    Public Sub AShortcutWithoutTheVersionMarkerIsSkipped()
+        Link("setup.exe.lnk", "C:\Distrib\SmartProject\Client_3_8_1_20190601\setup.exe")
+        Link("sub\setup.exe.lnk", "C:\Tools\setup.exe")
+        S.InstallPath = dir
+        Assert.True(S.ScanShortcutFolders())
+        Assert.Equal({"Client_3_8_1_20190601"}, S.ShortcutVersions.Keys.ToArray())
+    End Sub
+
     <Fact>
     Public Sub AnEmptyInstallFolderFindsNoVersion()
         S.InstallPath = dir

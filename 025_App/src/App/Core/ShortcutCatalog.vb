@@ -34,6 +34,7 @@ Module ShortcutCatalog
 
             Next
 
+            reg.Close()
 
         End If
 
@@ -73,6 +74,7 @@ Module ShortcutCatalog
 
             Dim a = GetShortcutKey(d)
 
+            If a Is Nothing Then Continue For
 
             If Not ShortcutVersions.ContainsKey(a) Then
                 Dim q As New MultiVerse.version
@@ -102,7 +104,7 @@ Module ShortcutCatalog
 
             Dim a = GetShortcutKey(d)
 
-            If ShortcutVersions.ContainsKey(a) Then
+            If a IsNot Nothing AndAlso ShortcutVersions.ContainsKey(a) Then
 
                 Dim b = ShortcutVersions.Item(a)
 
@@ -119,7 +121,7 @@ Module ShortcutCatalog
 
             Dim a = GetShortcutKey(d)
 
-            If ShortcutVersions.ContainsKey(a) Then
+            If a IsNot Nothing AndAlso ShortcutVersions.ContainsKey(a) Then
 
                 Dim b = ShortcutVersions.Item(a)
 
@@ -136,7 +138,7 @@ Module ShortcutCatalog
 
             Dim a = GetShortcutKey(d)
 
-            If ShortcutVersions.ContainsKey(a) Then
+            If a IsNot Nothing AndAlso ShortcutVersions.ContainsKey(a) Then
 
                 Dim b = ShortcutVersions.Item(a)
 
@@ -153,7 +155,7 @@ Module ShortcutCatalog
 
             Dim a = GetShortcutKey(d)
 
-            If ShortcutVersions.ContainsKey(a) Then
+            If a IsNot Nothing AndAlso ShortcutVersions.ContainsKey(a) Then
 
                 Dim b = ShortcutVersions.Item(a)
 
@@ -181,11 +183,13 @@ Module ShortcutCatalog
     ''' <summary>
     ''' The path must contain "_3_8_". With the marker at 1-based position 40, b is 34 and the slice
     ''' is characters 20 to 53. The key is the text after the last "\" in that slice, or the whole
-    ''' slice if it has none.
+    ''' slice if it has none. If the slice does not fit in the path, it returns Nothing.
     ''' </summary>
     Function GetShortcutKey(ByVal a As String) As String
 
         Dim b = InStr(a, "_3_8_") - 6
+
+        If b < 0 OrElse 20 + b > a.Length Then Return Nothing
 
         Dim d = a.Substring(20, b)
 
@@ -250,13 +254,15 @@ Module ShortcutCatalog
 
         End If
 
-        Dim s = CStr(reg.GetValue(""))
+        Try
+            Dim s = CStr(reg.GetValue(""))
 
-        ' Takes the number after the last ":" in the default value, so "x:12" gives 12. With no
-        ' ":", the whole value must be a number. CInt throws otherwise.
-        ShortcutTotal = CInt(s.Substring(InStrRev(s, ":")))
-
-        reg.Close()
+            ' Takes the number after the last ":" in the default value, so "x:12" gives 12. With no
+            ' ":", the whole value must be a number. CInt throws otherwise.
+            ShortcutTotal = CInt(s.Substring(InStrRev(s, ":")))
+        Finally
+            reg.Close()
+        End Try
 
 
     End Sub
