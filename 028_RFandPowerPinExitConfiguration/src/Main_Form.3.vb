@@ -280,6 +280,7 @@ Partial Public Class Main_Form
             v_x = padstack_L.PositionX
             v_y = padstack_L.PositionY
             comp_L = padstack_L.Component
+            If comp_L Is Nothing Then Continue For
             pins_L = comp_L.Pins()
             For Each pin As MGCPCB.Pin In pins_L
                 ' A pin is matched by exact position equality with the picked padstack. If nothing

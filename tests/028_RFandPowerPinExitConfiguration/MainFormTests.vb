@@ -220,6 +220,17 @@ Public Class MainFormTests
         Assert.Contains("Extension" & vbTab & "5", Config())
     End Sub
 
+    ' A via in the picked pin's pad, listed before the pin by the pick, has no component.
+    <Fact>
+    Public Sub AFirstClickOnAPinWithAViaInItsPadPicksThePin()
+        M.doc.Add(New MGCPCB.Via() With {.X = 1100, .Y = 1000})
+        Dim pin = PlacePart()
+        f.compute_radius()
+        M.gui.ActiveCommand.MouseClick(1100, 1000)
+        Assert.Same(pin, M.start_pin)
+        Assert.Equal(1, M.mouse_ctr)
+    End Sub
+
     <Fact>
     Public Sub AFirstClickOffAnyPinEndsTheCommand()
         PlacePart()
