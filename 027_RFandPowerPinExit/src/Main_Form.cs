@@ -1321,7 +1321,7 @@ namespace RF_and_Power_Pin_Exit
                 }
             }
 
-            if (mod_public_items.bend_radius <= r / 2)
+            if (mod_public_items.bend_radius <= r)
             {
                 Interaction.MsgBox("The bend radius must be greater than half of the trace width. ", Microsoft.VisualBasic.Constants.vbOKOnly);
                 Automation_Module.proceed = false;
@@ -1578,7 +1578,7 @@ namespace RF_and_Power_Pin_Exit
                 }
             }
 
-            if (mod_public_items.bend_radius <= r / 2)
+            if (mod_public_items.bend_radius <= r)
             {
                 Interaction.MsgBox("The bend radius must be greater than half of the trace width. ", Microsoft.VisualBasic.Constants.vbOKOnly);
                 Automation_Module.proceed = false;

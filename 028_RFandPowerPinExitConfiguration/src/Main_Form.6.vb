@@ -44,7 +44,7 @@ Partial Public Class Main_Form
 
         ' The other work is skipped and the input is returned unchanged, so the caller has to
         ' check proceed before using the result.
-        If bend_radius <= r / 2 Then
+        If bend_radius <= r Then
             MsgBox("The bend radius must be greater than half of the trace width. ")
             proceed = False
             Return ptary
