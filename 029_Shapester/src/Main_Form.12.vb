@@ -152,6 +152,9 @@ Partial Public Class Main_Form
                                 For Each pn In pns
                                     ee = pn.Layer
                                 Next
+                                ' A pin layer of 0 falls back to the active route layer before
+                                ' the outer-layer remap.
+                                If ee = 0 Then ee = app.Gui.ActiveRouteLayer
                                 ' These are two separate tests, unlike the ElseIf used per pin. On
                                 ' a 2-layer board, layer 1 becomes 2, and then 2, being the last
                                 ' layer, becomes 1.
