@@ -261,6 +261,7 @@ Partial Public Class Main_Form
             Catch ex As Exception
                 ' Rolls back a partly made conductive area so that no orphan object is committed.
                 doc.TransactionEnd(False)
+                conductive_area = Nothing
             End Try
 
             ' The original is deleted only after its replacement exists, so a failed put leaves
@@ -295,6 +296,7 @@ Partial Public Class Main_Form
                 End If
             Catch ex As Exception
                 doc.TransactionEnd(False)
+                plane_area = Nothing
             End Try
 
             ' The conductive area is removed only when the plane shape was created.
