@@ -332,7 +332,7 @@ TryAgain:
             temp_str = InputBox(msg, , , , )
             ' An empty reply or Cancel ends the command with nothing changed. Text that CDbl
             ' rejects asks again.
-            If temp_str = "" Then Exit Sub Else sm_width = CDbl(temp_str)
+            If temp_str = "" Then Me.TopMost = topmost_setting : Exit Sub Else sm_width = CDbl(temp_str)
         Catch ex As Exception
             msg = temp_str & " is not a valid numeric value.  Please try again."
             MsgBox(msg)
@@ -467,7 +467,7 @@ TryAgain:
         Try
             msg = "How far in from the board outline do you want to make the route border? (in " & units & ")" & vbNewLine & vbNewLine
             temp_str = InputBox(msg, , , , )
-            If temp_str = "" Then Exit Sub Else dist = CDbl(temp_str)
+            If temp_str = "" Then Me.TopMost = topmost_setting : Exit Sub Else dist = CDbl(temp_str)
         Catch ex As Exception
             msg = temp_str & " is not a valid numeric value.  Please try again."
             MsgBox(msg)
