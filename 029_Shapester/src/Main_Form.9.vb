@@ -34,10 +34,10 @@ Partial Public Class Main_Form
         txt = txt & "(This would be the width from the board edge inward)"
 
         response = InputBox(txt)
+        ' Cancel returns an empty string, which ends the command without changes.
+        If response = "" Then Exit Sub
 
         Try
-            ' Cancel returns an empty string, which also fails conversion and sends the user back
-            ' to the prompt.
             clearance_dist = CDbl(response)
         Catch ex As Exception
             txt = response & " is not a valid numeric value.  Please try again."
@@ -89,12 +89,21 @@ Partial Public Class Main_Form
         points = Nothing
 
         Dim ro As RouteBorder
+        ro = doc.RouteBorder
         geob = ro.Geometry
         points = geob.Points(EPcbUnit.epcbUnitCurrent)
 
         num_points = UBound(points, 2) + 1
 
         msk_solder_mask.Shapes.AddByPointsArray(num_points, points, False)
+
+        'Shrink the outline copy by the clearance width and cut it from the mask
+        msk_outline.Oversize(-clearance_dist, MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineOversizeType.emeOversizeTypeRound)
+        For Each shp_bo In msk_outline.Shapes
+            points = shp_bo.Points(MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineUnit.emeUnitCurrent)
+            num_points = UBound(points, 2) + 1
+            msk_solder_mask.Shapes.AddByPointsArray(num_points, points, False)
+        Next
 
         Dim ulx As FabricationLayerGfx = Nothing
         Dim uly As FabricationLayerGfx = Nothing
@@ -283,6 +292,9 @@ Partial Public Class Main_Form
 
                     Catch e As Exception
                         doc.TransactionEnd(False)
+                        MsgBox("The conductive area could not be created: " & e.Message)
+                        lbl_status.Text = "Conductive shape was not created."
+                        Exit Sub
                     End Try
                 End If
 
@@ -369,6 +381,11 @@ Partial Public Class Main_Form
         Next
 
         pins = doc.Pins(EPcbSelectionType.epcbSelectSelected)
+
+        If pins.Count = 0 Then
+            MsgBox("You must select a pin to run this function.")
+            Exit Sub
+        End If
 
         For Each pin In pins
             theNet = pin.Net

@@ -81,6 +81,13 @@ Public Class MakeShapesTests
         Dim obs = d.Doc.Obstructs()
         Assert.Equal(2, obs.Count)
         Assert.All(obs.Cast(Of Obstruct)(), Sub(o) Assert.Equal(2, o.Layer))
+
+        ' As a group, a through-hole pin (layer 0) takes the active layer, as it does per pin.
+        d = New Design()
+        Dim tht = d.Pin(0, 0, 10, "GND", 3) : tht.IsSMD = False : tht.Layer = 0
+        Automation_Module.app.Gui.ActiveRouteLayer = 3
+        d.Click("Cmd_add_plane_clearance_under_padsClick")
+        Assert.Equal({3}, d.Doc.Obstructs().Cast(Of Obstruct)().Select(Function(o) o.Layer))
     End Sub
 
     <Fact>

@@ -26,6 +26,14 @@ Public Class MoreShapesTests
         Assert.Equal("VCC", p.Net.Name)
         Assert.Equal(4, p.Layer)
         Assert.Equal(1600, d.Area(p.Geometry.PointsArray(EPcbUnit.epcbUnitCurrent)), 0)
+
+        ' With no pin selected there is no net or layer: no plane, and the user is told.
+        d = New Design()
+        ul = d.Doc.SetupParameter.PutUserLayer("notes")
+        d.Doc.PutUserLayerGfx(ul, 0, 5, Design.Rect(0, 0, 40, 40), False).Selected = True
+        d.Click("cmd_make_plane_shape_from_polygon_Click")
+        Assert.Equal(0, d.Doc.PlaneShapes().Count)
+        Assert.Contains(Design.Shown, Function(s) s.Contains("select a pin"))
     End Sub
 
     <Fact>
@@ -101,6 +109,32 @@ Public Class MoreShapesTests
     End Sub
 
     <Fact>
+    Public Sub FullLayerSolderMaskJoinsTouchingPadsAcrossCellsAndTakesEachPinOnce()
+        ' On a 1000 x 1200 board the grid has 3 x 4 cells. The pin at y 985 lies in the last cell
+        ' of the row below the top; the chain above it (25 gaps, each pad grown by 25) touches it.
+        Dim d As New Design()
+        d.Doc.PutBoardOutline(5, Design.Rect(0, 0, 1000, 1200))
+        d.Pin(900, 1120, 10) : d.Pin(900, 1030, 10) : d.Pin(900, 1075, 10) : d.Pin(900, 985, 10)
+        ' A pin with a second pad on the layer.
+        Dim two = d.Pin(300, 300, 20)
+        Dim pd As New Pad() With {.Layer = 1}
+        pd.GeometryList.Add(New Geometry(Design.Rect(310, 280, 330, 320)))
+        two.PadList.Add(pd)
+        For Each p As Pin In d.Doc.Pins()
+            p.Selected = False
+        Next
+        d.Click("cmd_auto_full_layer_sm_pad_clearance_Click")
+        Dim f = Global.Shapester.My.MyProject.Forms.frm_full_layer_sm_clearance
+        f.cbo_select_layer.Text = "Top"
+        GetType(frm_full_layer_sm_clearance).GetMethod("cmd_go_Click", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f, {Nothing, EventArgs.Empty})
+        Dim cover = d.Doc.FabricationLayerGfxs(EPcbFabricationType.epcbFabSoldermask).Cast(Of FabricationLayerGfx)().Single()
+        ' One opening over the whole chain: the gap between the two lowest pads is open too.
+        Assert.False(cover.Geometry.IsPointEnclosed(900, 1007.5))
+        Assert.False(cover.Geometry.IsPointEnclosed(300, 300))
+        Assert.Equal(2, cover.Geometry.Cutouts.Count)
+    End Sub
+
+    <Fact>
     Public Sub ComputeMinRadiusFindsTheFactorAndSliderForTheRadius()
         Dim d As New Design()
         d.Click("cmd_compute_min_radius_Click")
@@ -112,6 +146,12 @@ Public Class MoreShapesTests
         f.txt_oversize_factor.Text = "4"
         GetType(frm_compute_min_radius).GetMethod("cmd_get_slider_value_Click", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f, {Nothing, EventArgs.Empty})
         Assert.Equal("5", f.txt_minimum_slider_value.Text)
+        ' A factor of 0 never grows the radius: the search still ends, at step 1.
+        f.txt_oversize_factor.Text = "0"
+        Dim search As New Threading.Thread(Sub() f.get_slider_value()) With {.IsBackground = True}
+        search.Start()
+        Assert.True(search.Join(5000), "get slider value did not end")
+        Assert.Equal("1", f.txt_minimum_slider_value.Text)
         f.Close()
     End Sub
 
