@@ -47,6 +47,8 @@ Public Class frm_compute_min_radius
             ' Radius for a slider step is twice the factor times the step, less the oversize. For
             ' example, factor 2, oversize 4 and desired 40 stop at step 11, since 2*2*11-4 = 40.
             test_radius = (2 * ovs_factor * SliderValue) - oversize
+            ' A factor of zero or less never grows the radius, so step 1 is reported as it stands.
+            If ovs_factor <= 0 Then Exit Do
             If test_radius < DesiredRadius Then SliderValue += 1
         Loop
         txt_minimum_slider_value.Text = SliderValue
@@ -170,7 +172,7 @@ Public Class frm_compute_min_radius
             txt_oversize_value.SelectionStart = txt_oversize_value.Text.Length + 1
         End If
 
-        oversize = txt_oversize_value.Text
+        Double.TryParse(txt_oversize_value.Text, oversize)
     End Sub
 
     Private Sub cmd_set_slider_value_Click(sender As Object, e As EventArgs) Handles cmd_set_slider_value.Click
