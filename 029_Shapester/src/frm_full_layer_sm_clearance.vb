@@ -59,8 +59,9 @@ Public Class frm_full_layer_sm_clearance
         ' later DoEvents calls.
         Application.DoEvents()
 
-        ' CDbl throws here if the text is not numeric, before anything has been changed.
-        Dim orig_oversize_val As Double = CDbl(Main_Form.txt_oversize_value.Text)
+        ' The text box string is parsed to a Double. Empty or non-numeric text gives 0.
+        Dim orig_oversize_val As Double
+        Double.TryParse(Main_Form.txt_oversize_value.Text, orig_oversize_val)
 
         ' Ranges are 25 and 500 in mils, converted to the document unit. In mm they are 0.635 and
         ' 12.7.
@@ -159,8 +160,10 @@ Public Class frm_full_layer_sm_clearance
             For Each pad In pads
                 If pad.Layer = layer Then
                     pin_comp_indx = get_component_index(pin1.PositionX(MGCPCB.EPcbUnit.epcbUnitCurrent), pin1.PositionY(MGCPCB.EPcbUnit.epcbUnitCurrent))
-                    pin_idx.Add(pin1.UniqueId, pin_comp_indx)
-                    pinids.Add(pin1.UniqueId, pin1)
+                    If Not pinids.ContainsKey(pin1.UniqueId) Then
+                        pin_idx.Add(pin1.UniqueId, pin_comp_indx)
+                        pinids.Add(pin1.UniqueId, pin1)
+                    End If
                     geoms = pad.Geometries
                     For Each geom In geoms
                         g = geom.PointsArray(MGCPCB.EPcbUnit.epcbUnitCurrent)
@@ -514,6 +517,7 @@ next_new_group:
         Application.DoEvents()
 
         geom = sm_layer.Geometry
+        Dim failed_cutouts As Integer = 0
 
         For Each shape In mask2.Shapes
             g = shape.Points(MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineUnit.emeUnitCurrent)
@@ -526,6 +530,8 @@ next_new_group:
                 End If
             Catch ex As Exception
                 doc.TransactionEnd(False)
+                failed_cutouts += 1
+                Debug.Print("Cutout failed: " & ex.Message)
             End Try
             pb_status.PerformStep()
             Application.DoEvents()
@@ -543,11 +549,15 @@ next_new_group:
         mask1 = Nothing
         mask2 = Nothing
         mask3 = Nothing
-        ' The value was read with CDbl at the start, so it is written back in CStr's format.
+        ' The value was parsed at the start, so it is written back in CStr's format.
         Main_Form.txt_oversize_value.Text = CStr(orig_oversize_val)
         Main_Form.PadHugTrackBar.Value = resetted_progbar_val
 
-        lbl_status.Text = "Done with Auto Full Layer SM clearance."
+        If failed_cutouts > 0 Then
+            lbl_status.Text = "Done with Auto Full Layer SM clearance, but " & failed_cutouts & " cutout(s) could not be placed."
+        Else
+            lbl_status.Text = "Done with Auto Full Layer SM clearance."
+        End If
 
     End Sub
 
