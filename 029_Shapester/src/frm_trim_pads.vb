@@ -31,6 +31,7 @@ Public Class frm_trim_pads
         Dim user_layer As IMGCPCBUserLayer
         Dim new_user_layer_gfx As IMGCPCBUserLayerGfx
 
+        mskeng.Masks.Delete()
         my_oversize_mask = mskeng.Masks.Add
         trim_object_mask = mskeng.Masks.Add
         'create mask to trim all selected traces
