@@ -125,7 +125,7 @@ CHECK_DISTANCE:
         ' Every removal restarts the scan from the first point, so indexes stay valid after
         ' RemoveAt.
         k = 0
-        Do While k < const_z_ary.Count - 2
+        Do While k < const_z_ary.Count - 1
             ' A nonzero Z on the next point marks it as an arc centre. The span k → k+1 → k+2 is
             ' then measured by its arc length, not its chord.
             If const_z_ary(1 + k).Z <> 0 Then
@@ -878,7 +878,7 @@ CHECK_DISTANCE:
 
             'N.W.
             p = 0
-            If q = YDivisions - 1 Or q = YDivisions Then
+            If (q = YDivisions - 1 And r <> 0) Or q = YDivisions Then
                 p = 0
             Else
                 If r = 1 Then
@@ -891,7 +891,7 @@ CHECK_DISTANCE:
 
             'N.
             w = 0
-            If q = YDivisions - 1 Or q = YDivisions Then
+            If (q = YDivisions - 1 And r <> 0) Or q = YDivisions Then
                 w = 0
             Else
                 w = i + XDivisions
@@ -1262,9 +1262,8 @@ CHECK_DISTANCE:
             Next
         End If
 
-        ' Assigning the text box string to a Double converts it. Empty or non-numeric text throws
-        ' InvalidCastException here.
-        oversize = Main_Form.txt_oversize_value.Text
+        ' The text box string is parsed to a Double. Empty or non-numeric text gives 0.
+        Double.TryParse(Main_Form.txt_oversize_value.Text, oversize)
 
         area1 = msk(EMaskEngineUnit.emeUnitCurrent)
         ptary = do_the_magic(msk)
@@ -1751,7 +1750,7 @@ CHECK_DISTANCE:
 
         'now that we know how many pads are there, decide how much to oversize according to the pad_hug_coefficient
 
-        oversize = Main_Form.txt_oversize_value.Text
+        Double.TryParse(Main_Form.txt_oversize_value.Text, oversize)
 
         msk = do_the_magic_2(msk, oversize)
 
