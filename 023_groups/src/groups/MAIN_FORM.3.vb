@@ -109,7 +109,7 @@ Namespace groups
             Dim temp_list As List(Of String) = StringListFactory.Invoke()
             CursorManager.Call(ActiveDocumentProvider.Call(Me), ResourceStrings.GetString(3881))
             WaitCursor.Invoke()
-            Sentinel70.Invoke(StringConcat.Invoke(ResourceStrings.GetString(3922), DirectoryResolver.Call(MaskEngineLauncher.ActiveDocument)))
+            DebugPrinter.Invoke(StringConcat.Invoke(ResourceStrings.GetString(3922), DirectoryResolver.Call(MaskEngineLauncher.ActiveDocument)))
 
             MaskEngineLauncher.PendingText = StringConcat.Invoke(DirectoryResolver.Call(MaskEngineLauncher.ActiveDocument), ResourceStrings.GetString(3943))
             ' The exit comes before SectionMap is reassigned and before the combo is cleared. A
@@ -120,7 +120,7 @@ Namespace groups
                 Exit Sub
             End If
 
-            MaskEngineLauncher.SectionMap = Sentinel49.Invoke()
+            MaskEngineLauncher.SectionMap = SectionMapFactory.Invoke()
             Dim group_name As String = Nothing
             Dim fields As String()
             Dim lines As ArrayList = MaskEngineLauncher.ReadLinesToList(MaskEngineLauncher.PendingText)
@@ -146,8 +146,8 @@ Namespace groups
                             ' line reuses the previous section's name, or Nothing for the first
                             ' section, and is then not stored.
                             group_name = Sentinel13.Invoke(ListAccess.Call(lines, ix))
-                            group_name = Sentinel48.Call(group_name, ResourceStrings.GetString(4103), "")
-                            group_name = Sentinel48.Call(group_name, ResourceStrings.GetString(4116), "")
+                            group_name = TextReplacer.Call(group_name, ResourceStrings.GetString(4103), "")
+                            group_name = TextReplacer.Call(group_name, ResourceStrings.GetString(4116), "")
                         End If
                         If LikeMatcher.Invoke(Sentinel13.Invoke(ListAccess.Call(lines, ix)), ResourceStrings.GetString(4131), CType(Constants.GetInt(872), CompareMethod)) > Constants.GetInt(876) Then
                             ' A fresh list per block keeps sections from sharing entries. Without
@@ -175,8 +175,8 @@ Namespace groups
             Dim enumerator As Dictionary(Of String, List(Of String)).Enumerator = Nothing
             If ElementCounter.Call(MaskEngineLauncher.SectionMap) <> 0 Then
                 Try
-                    enumerator = Sentinel60.Call(MaskEngineLauncher.SectionMap)
-                    While Sentinel76.Invoke(enumerator)
+                    enumerator = SectionMapEnumerator.Call(MaskEngineLauncher.SectionMap)
+                    While EnumeratorAdvancer.Invoke(enumerator)
                         group = DictionaryCurrent.Invoke(enumerator)
                         group_name = PairKey.Invoke(group)
                         ' Items appear in the dictionary's enumeration order, which .NET does not

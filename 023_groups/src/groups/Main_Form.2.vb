@@ -41,13 +41,13 @@ Partial Public Class Main_Form
       ' instance.
       MaskEngineLauncher.MaskEngineInstance = MaskEngineConverter.ToMaskEngine(ComObjectFactory.Create(ResourceStrings.GetString(1966), ""))
       ' The resolution unit is set before the document unit, in the same order in both branches.
-      Sentinel50.Apply(MaskEngineLauncher.MaskEngineInstance, CType(Constants.GetValue(648), MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineResolutionUnit))
+      ResolutionSetter.Apply(MaskEngineLauncher.MaskEngineInstance, CType(Constants.GetValue(648), MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineResolutionUnit))
       UnitSetter.Apply(MaskEngineLauncher.MaskEngineInstance, CType(DocumentUnitReader.GetUnit(MaskEngineLauncher.ActiveDocument), MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineUnit))
     Catch ex As Exception
       Try
         ' The fallback name adds the formatted active version to a second base name.
         MaskEngineLauncher.MaskEngineInstance = MaskEngineConverter.ToMaskEngine(ComObjectFactory.Create(ResourceStrings.GetString(2015) & VersionFormatter.Format(MaskEngineLauncher.ActiveVersion), ""))
-        Sentinel50.Apply(MaskEngineLauncher.MaskEngineInstance, CType(Constants.GetValue(652), MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineResolutionUnit))
+        ResolutionSetter.Apply(MaskEngineLauncher.MaskEngineInstance, CType(Constants.GetValue(652), MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineResolutionUnit))
         UnitSetter.Apply(MaskEngineLauncher.MaskEngineInstance, CType(DocumentUnitReader.GetUnit(MaskEngineLauncher.ActiveDocument), MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineUnit))
       Catch ex2 As Exception
         ' Only the first attempt's exception is reported. The fallback's exception is discarded.

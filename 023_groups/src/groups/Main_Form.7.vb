@@ -22,7 +22,7 @@ Partial Public Class Main_Form
         oUserLayer = UserLayerLocator.Invoke(MaskEngineLauncher.ActiveDocument, MaskEngineLauncher.ScratchText)
 
         'Get user layer selection for cols.
-        oUserLayerGfxs = Sentinel19.Invoke(MaskEngineLauncher.ActiveDocument, CType(Constants.GetInt32(1584), MGCPCB.EPcbSelectionType), MaskEngineLauncher.ScratchText, Constants.GetInt32(1588) <> 0)
+        oUserLayerGfxs = UserLayerGfxsReader.Invoke(MaskEngineLauncher.ActiveDocument, CType(Constants.GetInt32(1584), MGCPCB.EPcbSelectionType), MaskEngineLauncher.ScratchText, Constants.GetInt32(1588) <> 0)
 
         ProgressBinder.Invoke(FormControlProvider.Invoke(Me), Constants.GetInt32(1592))
         nTotalNumberOfItems = GfxCounter.Invoke(oUserLayerGfxs)
@@ -36,7 +36,7 @@ Partial Public Class Main_Form
 
                     ' Only graphics for which this lookup returns a value are released; the others
                     ' stay on the layer but still count toward progress.
-                    If Sentinel40.Invoke(oUserLayerGfx, ResourceStrings.GetString(5580)) IsNot Nothing Then
+                    If PropertyFinder.Invoke(oUserLayerGfx, ResourceStrings.GetString(5580)) IsNot Nothing Then
                         GfxReleaser.Invoke(oUserLayerGfx)
                     End If
 
@@ -81,7 +81,7 @@ Partial Public Class Main_Form
     End Sub
 
     Private Sub OnToggleOutlineVisibilityChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        If Sentinel18.Invoke(Sentinel77.Invoke(Me)) Then
+        If CheckedReader.Invoke(KeepOnTopBox.Invoke(Me)) Then
             OutlineVisibilitySetter.Run(Me, Constants.GetInt32(1628) <> 0)
         Else
             OutlineVisibilitySetter.Run(Me, Constants.GetInt32(1632) <> 0)

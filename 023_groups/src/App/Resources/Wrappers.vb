@@ -127,12 +127,12 @@ Namespace App.Resources
             combo.Enabled = enabled
         End Sub
     End Module
-    Module Sentinel77
+    Module KeepOnTopBox
         Public Function Invoke(ByVal form As Main_Form) As CheckBox
             Return form.chk_keep_on_top
         End Function
     End Module
-    Module Sentinel18
+    Module CheckedReader
         Public Function Invoke(ByVal box As CheckBox) As Boolean
             Return box.Checked
         End Function
@@ -164,7 +164,7 @@ Namespace App.Resources
             Return CType(engine, MASKENGINEAUTOMATIONCONTROLLERLib.MaskEngine)
         End Function
     End Module
-    Module Sentinel50
+    Module ResolutionSetter
         Public Sub Apply(ByVal engine As MASKENGINEAUTOMATIONCONTROLLERLib.MaskEngine, ByVal resolution As MASKENGINEAUTOMATIONCONTROLLERLib.EMaskEngineResolutionUnit)
             engine.Resolution = resolution
         End Sub
@@ -199,7 +199,7 @@ Namespace App.Resources
             Return doc.FindUserLayer(name)
         End Function
     End Module
-    Module Sentinel19
+    Module UserLayerGfxsReader
         Public Function Invoke(ByVal doc As MGCPCB.Document, ByVal selection As MGCPCB.EPcbSelectionType, ByVal layerName As String, ByVal includeComponents As Boolean) As MGCPCB.UserLayerGfxs
             Return doc.UserLayerGfxs(selection, layerName, includeComponents)
         End Function
@@ -219,7 +219,7 @@ Namespace App.Resources
             doc.TransactionEnd(commit)
         End Sub
     End Module
-    Module Sentinel40
+    Module PropertyFinder
         Public Function Invoke(ByVal gfx As MGCPCB.UserLayerGfx, ByVal name As String) As MGCPCB.Property
             Return gfx.FindProperty(name)
         End Function
@@ -266,7 +266,7 @@ Namespace App.Resources
             Return New String(count - 1) {}
         End Function
     End Module
-    Module Sentinel49
+    Module SectionMapFactory
         Public Function Invoke() As Dictionary(Of String, List(Of String))
             Return New Dictionary(Of String, List(Of String))()
         End Function
@@ -301,7 +301,7 @@ Namespace App.Resources
             Return Split(text, delimiter, limit, compare)
         End Function
     End Module
-    Module Sentinel48
+    Module TextReplacer
         Public Function [Call](ByVal text As String, ByVal find As String, ByVal replacement As String) As String
             Return Replace(text, find, replacement)
         End Function
@@ -311,7 +311,7 @@ Namespace App.Resources
             Return CompilerServices.Operators.CompareString(first, second, textCompare)
         End Function
     End Module
-    Module Sentinel70
+    Module DebugPrinter
         Public Sub Invoke(ByVal text As String)
             Debug.Print(text)
         End Sub
@@ -326,12 +326,12 @@ Namespace App.Resources
             Return map.Count
         End Function
     End Module
-    Module Sentinel60
+    Module SectionMapEnumerator
         Public Function [Call](ByVal map As Dictionary(Of String, List(Of String))) As Dictionary(Of String, List(Of String)).Enumerator
             Return map.GetEnumerator()
         End Function
     End Module
-    Module Sentinel76
+    Module EnumeratorAdvancer
         Public Function Invoke(ByRef enumerator As Dictionary(Of String, List(Of String)).Enumerator) As Boolean
             Return enumerator.MoveNext()
         End Function
