@@ -107,7 +107,7 @@ Namespace groups
         Public Sub load_groups()
 
             Dim temp_list As List(Of String) = StringListFactory.Invoke()
-            CursorManager.Call(ActiveDocumentProvider.Call(Me), ResourceStrings.GetString(3881))
+            StatusTextSetter.Call(StatusLabelProvider.Call(Me), ResourceStrings.GetString(3881))
             WaitCursor.Invoke()
             DebugPrinter.Invoke(StringConcat.Invoke(ResourceStrings.GetString(3922), DirectoryResolver.Call(MaskEngineLauncher.ActiveDocument)))
 
@@ -115,7 +115,7 @@ Namespace groups
             ' The exit comes before SectionMap is reassigned and before the combo is cleared. A
             ' missing file leaves the previous sections and combo items in place.
             If Not PathExistence.Invoke(MaskEngineLauncher.PendingText) Then
-                CursorManager.Call(ActiveDocumentProvider.Call(Me), ResourceStrings.GetString(3978))
+                StatusTextSetter.Call(StatusLabelProvider.Call(Me), ResourceStrings.GetString(3978))
                 WaitCursor.Invoke()
                 Exit Sub
             End If
@@ -191,7 +191,7 @@ Namespace groups
                 SelectionSetter.Call(GroupComboProvider.Call(Me), Constants.GetInt(912))
                 EnabledSetter.Call(GroupComboProvider.Call(Me), Constants.GetInt(916) <> 0)
             End If
-            CursorManager.Call(ActiveDocumentProvider.Call(Me), ResourceStrings.GetString(4180))
+            StatusTextSetter.Call(StatusLabelProvider.Call(Me), ResourceStrings.GetString(4180))
             WaitCursor.Invoke()
 
         End Sub

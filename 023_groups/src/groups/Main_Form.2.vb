@@ -33,7 +33,7 @@ Partial Public Class Main_Form
   End Sub
 
   Private Sub ConnectMaskEngine(sender As Object, e As EventArgs)
-    CursorManager.SetStatus(ActiveDocumentProvider.GetTarget(Me), ResourceStrings.GetString(1871))
+    StatusTextSetter.SetStatus(StatusLabelProvider.GetTarget(Me), ResourceStrings.GetString(1871))
     WaitCursor.Show()
     Try
       ' The first attempt uses a fixed class name. Any exception in the three steps, including
@@ -55,8 +55,8 @@ Partial Public Class Main_Form
         ApplicationTerminator.Terminate()
       End Try
     End Try
-    CursorManager.SetStatus(ActiveDocumentProvider.GetTarget(Me), ResourceStrings.GetString(2066))
-    FormBinder.Apply(Me)
+    StatusTextSetter.SetStatus(StatusLabelProvider.GetTarget(Me), ResourceStrings.GetString(2066))
+    FormRefresher.Apply(Me)
   End Sub
 End Class
 End Namespace

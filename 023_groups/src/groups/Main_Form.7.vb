@@ -15,8 +15,8 @@ Partial Public Class Main_Form
         Dim nCounter As Integer
         Dim nTotalNumberOfItems As Integer
 
-        FormBinder.Run(Me)
-        CursorManager.Invoke(ActiveDocumentProvider.Invoke(Me), ResourceStrings.GetString(6091))
+        FormRefresher.Run(Me)
+        StatusTextSetter.Invoke(StatusLabelProvider.Invoke(Me), ResourceStrings.GetString(6091))
         WaitCursor.Run()
 
         oUserLayer = UserLayerLocator.Invoke(MaskEngineLauncher.ActiveDocument, MaskEngineLauncher.ScratchText)
@@ -24,14 +24,14 @@ Partial Public Class Main_Form
         'Get user layer selection for cols.
         oUserLayerGfxs = UserLayerGfxsReader.Invoke(MaskEngineLauncher.ActiveDocument, CType(Constants.GetInt32(1584), MGCPCB.EPcbSelectionType), MaskEngineLauncher.ScratchText, Constants.GetInt32(1588) <> 0)
 
-        ProgressBinder.Invoke(FormControlProvider.Invoke(Me), Constants.GetInt32(1592))
+        ProgressBinder.Invoke(ProgressBarProvider.Invoke(Me), Constants.GetInt32(1592))
         nTotalNumberOfItems = GfxCounter.Invoke(oUserLayerGfxs)
         nCounter = Constants.GetInt32(1596)
 
         Try
             ' Graphics are released only when this mode check passes; otherwise nothing is
             ' removed, but the progress bar and cursor are still reset below.
-            If DrcModeChecker.Invoke(MaskEngineLauncher.ActiveDocument, CType(Constants.GetInt32(1600), MGCPCB.EPcbDRCMode)) Then
+            If TransactionStarter.Invoke(MaskEngineLauncher.ActiveDocument, CType(Constants.GetInt32(1600), MGCPCB.EPcbDRCMode)) Then
                 For Each oUserLayerGfx In oUserLayerGfxs
 
                     ' Only graphics for which this lookup returns a value are released; the others
@@ -42,24 +42,24 @@ Partial Public Class Main_Form
 
                     ' Integer "/" in VB yields a Double, so the ratio is not truncated to zero
                     ' before it is scaled.
-                    ProgressSetter.Invoke(FormControlProvider.Invoke(Me), CInt(PercentConverter.Run(nCounter / nTotalNumberOfItems * Constants.GetDouble(1604))))
+                    ProgressSetter.Invoke(ProgressBarProvider.Invoke(Me), CInt(PercentConverter.Run(nCounter / nTotalNumberOfItems * Constants.GetDouble(1604))))
                     WaitCursor.Run()
                     nCounter += Constants.GetInt32(1612)
 
                 Next
 
-                LayerFlagSetter.Invoke(MaskEngineLauncher.ActiveDocument, Constants.GetInt32(1616) <> 0)
+                TransactionEnder.Invoke(MaskEngineLauncher.ActiveDocument, Constants.GetInt32(1616) <> 0)
             End If
 
         Catch ex As Exception
             ' An exception stops the loop partway, and graphics already released stay released.
-            LayerFlagSetter.Invoke(MaskEngineLauncher.ActiveDocument, Constants.GetInt32(1620) <> 0)
+            TransactionEnder.Invoke(MaskEngineLauncher.ActiveDocument, Constants.GetInt32(1620) <> 0)
         End Try
 
         ' This runs after both success and failure, because the Catch does not rethrow; an
         ' exception before the Try skips it.
-        ProgressSetter.Invoke(FormControlProvider.Invoke(Me), Constants.GetInt32(1624))
-        CursorManager.Invoke(ActiveDocumentProvider.Invoke(Me), ResourceStrings.GetString(6174))
+        ProgressSetter.Invoke(ProgressBarProvider.Invoke(Me), Constants.GetInt32(1624))
+        StatusTextSetter.Invoke(StatusLabelProvider.Invoke(Me), ResourceStrings.GetString(6174))
         WaitCursor.Run()
 
     End Sub
@@ -82,9 +82,9 @@ Partial Public Class Main_Form
 
     Private Sub OnToggleOutlineVisibilityChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If CheckedReader.Invoke(KeepOnTopBox.Invoke(Me)) Then
-            OutlineVisibilitySetter.Run(Me, Constants.GetInt32(1628) <> 0)
+            TopMostSetter.Run(Me, Constants.GetInt32(1628) <> 0)
         Else
-            OutlineVisibilitySetter.Run(Me, Constants.GetInt32(1632) <> 0)
+            TopMostSetter.Run(Me, Constants.GetInt32(1632) <> 0)
         End If
     End Sub
 

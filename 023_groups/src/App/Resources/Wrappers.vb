@@ -36,7 +36,7 @@ Namespace App.Resources
             Application.Exit()
         End Sub
     End Module
-    Module FormBinder
+    Module FormRefresher
         Public Sub Apply(ByVal form As Main_Form)
             form.Refresh()
         End Sub
@@ -44,7 +44,7 @@ Namespace App.Resources
             form.Refresh()
         End Sub
     End Module
-    Module ActiveDocumentProvider
+    Module StatusLabelProvider
         Public Function GetTarget(ByVal form As Main_Form) As Label
             Return form.lbl_status
         End Function
@@ -55,7 +55,7 @@ Namespace App.Resources
             Return form.lbl_status
         End Function
     End Module
-    Module CursorManager
+    Module StatusTextSetter
         Public Sub SetStatus(ByVal target As Label, ByVal text As String)
             target.Text = text
         End Sub
@@ -77,7 +77,7 @@ Namespace App.Resources
             Application.DoEvents()
         End Sub
     End Module
-    Module FormControlProvider
+    Module ProgressBarProvider
         Public Function Invoke(ByVal form As Main_Form) As ProgressBar
             Return form.pb_status
         End Function
@@ -137,7 +137,7 @@ Namespace App.Resources
             Return box.Checked
         End Function
     End Module
-    Module OutlineVisibilitySetter
+    Module TopMostSetter
         Public Sub Run(ByVal form As Main_Form, ByVal onTop As Boolean)
             form.TopMost = onTop
         End Sub
@@ -209,12 +209,12 @@ Namespace App.Resources
             Return gfxs.Count
         End Function
     End Module
-    Module DrcModeChecker
+    Module TransactionStarter
         Public Function Invoke(ByVal doc As MGCPCB.Document, ByVal mode As MGCPCB.EPcbDRCMode) As Boolean
             Return doc.TransactionStart(mode)
         End Function
     End Module
-    Module LayerFlagSetter
+    Module TransactionEnder
         Public Sub Invoke(ByVal doc As MGCPCB.Document, ByVal commit As Boolean)
             doc.TransactionEnd(commit)
         End Sub
