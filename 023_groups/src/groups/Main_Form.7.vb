@@ -80,7 +80,7 @@ Partial Public Class Main_Form
         OnRefreshViewAltHandler.Run(Me)
     End Sub
 
-    Private Sub OnToggleOutlineVisibilityChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnKeepOnTopChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If CheckedReader.Invoke(KeepOnTopBox.Invoke(Me)) Then
             TopMostSetter.Run(Me, Constants.GetInt32(1628) <> 0)
         Else

@@ -50,7 +50,7 @@ Partial Public Class Main_Form
         Text = "Groups"
         AddHandler Load, AddressOf Main_FormLoad
         AddHandler FormClosing, AddressOf SaveUserStateOnClosing
-        AddHandler chk_keep_on_top.CheckedChanged, AddressOf OnToggleOutlineVisibilityChanged
+        AddHandler chk_keep_on_top.CheckedChanged, AddressOf OnKeepOnTopChanged
     End Sub
 End Class
 End Namespace
