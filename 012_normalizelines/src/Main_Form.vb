@@ -628,16 +628,11 @@ nextrule:
         l1 = lineslist(0)
         
         Dim closedOutline As Boolean = CDbl(p(0, 0)) = CDbl(p(0, UBound(p, 2))) AndAlso CDbl(p(1, 0)) = CDbl(p(1, UBound(p, 2)))
-        If closedOutline Then
-            line_int = infinite_line_intersection(l0, l1)
-        End If
-        
         Dim intersectPt As Point2D
         If closedOutline Then
+            line_int = infinite_line_intersection(l0, l1)
             intersectPt = line_int.pt
-        End If
-        
-        If Not closedOutline Then
+        Else
             intersectPt = project_onto_line(l1, p(0, 0), p(1, 0))
         End If
         p(0, 0) = intersectPt.X
