@@ -286,6 +286,9 @@ Partial Public Class Main_Form
         Dim propval As String = "True"
         Dim s As String
         Dim ss As Integer
+        Dim placed_areas As New List(Of Object)
+        Dim placed_obstructs As New List(Of Object)
+        Dim k As Integer
 
         ' Shapes are placed with DRC off, and nothing is placed if the transaction cannot start.
         If doc.TransactionStart(EPcbDRCMode.epcbDRCModeNone) Then
@@ -304,6 +307,8 @@ Partial Public Class Main_Form
                             pc1.PutProperty(propname, propval)
                             pd1 = doc.PutPlacementObstruct(1, 0.0, total_points, pd_points_array, 0.0, Nothing, EPcbUnit.epcbUnitCurrent)
                             pd1.PutProperty(propname, propval)
+                            placed_areas.Add(pc1)
+                            placed_obstructs.Add(pd1)
                         End If
                     Next
 
@@ -313,10 +318,13 @@ Partial Public Class Main_Form
                         If shp3.Solid Then
 
                         Else
-                            ' Every hole shape is cut into the area and obstruct created last in
-                            ' the loop above. A failing cutout is reported and skipped, and the
+                            ' Every hole shape is cut into the area and obstruct of the solid that
+                            ' holds it. A failing cutout is reported and skipped, and the
                             ' transaction is still committed.
                             Try
+                                k = hole_owner(placed_areas, pd_points_array)
+                                pc1 = placed_areas(k)
+                                pd1 = placed_obstructs(k)
                                 pc1.Geometry.PutCutout(pd_points_array, EPcbUnit.epcbUnitCurrent)
                                 pd1.Geometry.PutCutout(pd_points_array, EPcbUnit.epcbUnitCurrent)
                             Catch ex As Exception
@@ -335,6 +343,8 @@ Partial Public Class Main_Form
                             pc1.PutProperty(propname, propval)
                             pd1 = doc.PutPlacementObstruct(512, 0.0, total_points, pd_points_array, 0.0, Nothing, EPcbUnit.epcbUnitCurrent)
                             pd1.PutProperty(propname, propval)
+                            placed_areas.Add(pc1)
+                            placed_obstructs.Add(pd1)
                         End If
                     Next
 
@@ -346,6 +356,9 @@ Partial Public Class Main_Form
                         Else
 
                             Try
+                                k = hole_owner(placed_areas, pd_points_array)
+                                pc1 = placed_areas(k)
+                                pd1 = placed_obstructs(k)
                                 pc1.Geometry.PutCutout(pd_points_array, EPcbUnit.epcbUnitCurrent)
                                 pd1.Geometry.PutCutout(pd_points_array, EPcbUnit.epcbUnitCurrent)
                             Catch ex As Exception

@@ -11,6 +11,7 @@ Partial Public Class Main_Form
         Dim fab_gfx As MGCPCB.FabricationLayerGfx
         Dim prop_name As String = "SHIELDS"
         Dim prop_val As String = "True"
+        Dim placed As New List(Of Object)
 
         With Automation_Module.doc
             If .TransactionStart() Then
@@ -29,15 +30,17 @@ Partial Public Class Main_Form
                                 fab_gfx = .PutFabricationLayerGfx(EPcbFabricationType.epcbFabSoldermask, EPcbSide.epcbSideTop, 0, num_points, shape_items)
                                 ' Each solid is tagged SHIELDS=True.
                                 fab_gfx.PutProperty(prop_name, prop_val)
+                                placed.Add(fab_gfx)
                             End If
                         Next
 
-                        ' Cutouts go into fab_gfx, which holds the last solid placed, so this pass
-                        ' must run after all solids exist.
+                        ' Each cutout goes into the solid that holds it, so this pass must run after
+                        ' all solids exist.
                         For Each mask_eng_shape As MASKENGINEAUTOMATIONCONTROLLERLib.Shape In mask.Shapes
                             Dim shape_items As Object = mask_eng_shape.PointsArray(EMaskEngineUnit.emeUnitCurrent)
                             If mask_eng_shape.Solid = False Then
                                 Try
+                                    fab_gfx = placed(hole_owner(placed, shape_items))
                                     fab_gfx.Geometry.PutCutout(shape_items)
                                 Catch ex As Exception
                                     MsgBox("There is a bad geometry trying to make a cutout in the Soldermask on the top side of the board.", MsgBoxStyle.SystemModal)
@@ -52,6 +55,7 @@ Partial Public Class Main_Form
                             If mask_eng_shape.Solid Then
                                 fab_gfx = .PutFabricationLayerGfx(EPcbFabricationType.epcbFabSoldermask, EPcbSide.epcbSideBottom, 0, num_points, shape_items)
                                 fab_gfx.PutProperty(prop_name, prop_val)
+                                placed.Add(fab_gfx)
                             End If
                         Next
 
@@ -61,6 +65,7 @@ Partial Public Class Main_Form
                             ' shape.
                             Try
                                 If mask_eng_shape.Solid = False Then
+                                    fab_gfx = placed(hole_owner(placed, shape_items))
                                     fab_gfx.Geometry.PutCutout(shape_items)
                                 End If
                             Catch ex As Exception

@@ -50,10 +50,13 @@ Partial Public Class Main_Form
                         numpoints = UBound(points, 2) + 1
                         userlayergfx = doc.PutUserLayerGfx(userlayer, 0, numpoints, points, True)
 
-                        ' do cutouts now
+                        ' do cutouts now: only the holes that lie in this solid
                         For Each cutout_shape In walls.Shapes
                             If cutout_shape.Solid = False Then
-                                userlayergfx.Geometry.PutCutout(cutout_shape.PointsArray(EMaskEngineUnit.emeUnitCurrent))
+                                points = cutout_shape.PointsArray(EMaskEngineUnit.emeUnitCurrent)
+                                If userlayergfx.Geometry.IsPointEnclosed(points(0, 0), points(1, 0), EPcbUnit.epcbUnitCurrent) Then
+                                    userlayergfx.Geometry.PutCutout(points)
+                                End If
                             End If
                         Next cutout_shape
                         ' delete_shield_objects finds objects by this property name alone. The

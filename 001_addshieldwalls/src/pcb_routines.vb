@@ -40,6 +40,30 @@ Module pcb_routines
     End Function
 
     ''' <summary>
+    ''' The index in placed of the object that holds the hole pts: of the objects whose outline encloses
+    ''' the hole's first point, the one with the smallest extent, as a shape lying in another's hole lies
+    ''' within that one's extent. -1 when none encloses it.
+    ''' </summary>
+    Public Function hole_owner(ByVal placed As List(Of Object), ByVal pts As Object) As Integer
+        Dim k As Integer
+        Dim ext As Extrema
+        Dim size As Double
+        Dim best As Double
+        Dim owner As Integer = -1
+        For k = 0 To placed.Count - 1
+            If placed(k).Geometry.IsPointEnclosed(pts(0, 0), pts(1, 0), EPcbUnit.epcbUnitCurrent) Then
+                ext = placed(k).Geometry.Extrema
+                size = (ext.MaxX - ext.MinX) * (ext.MaxY - ext.MinY)
+                If owner = -1 Or size < best Then
+                    owner = k
+                    best = size
+                End If
+            End If
+        Next
+        Return owner
+    End Function
+
+    ''' <summary>
     ''' Draws a marker circle (a points array) on the RF walls output user layer.
     ''' </summary>
     Public Sub draw_circle_on_userlayer(ByVal p As Object)

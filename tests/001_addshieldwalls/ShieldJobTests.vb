@@ -73,6 +73,43 @@ Public Class ShieldJobTests
     End Sub
 
     <Fact>
+    Public Sub AddExternalWallsCutsEachHoleIntoItsOwnShape()
+        Using f = NewForm()
+            ' Two boss paths drawn as loops (their ends 1 mm apart) become rings inside the wall band.
+            Dim boss = doc.SetupParameter.PutUserLayer("BOSS")
+            doc.PutUserLayerGfx(boss, 2, 5, New Double(,) {{20, 40, 40, 20, 20}, {20, 20, 40, 40, 21}, {0, 0, 0, 0, 0}}, False)
+            doc.PutUserLayerGfx(boss, 2, 5, New Double(,) {{60, 80, 80, 60, 60}, {20, 20, 40, 40, 21}, {0, 0, 0, 0, 0}}, False)
+            f.cbo_select_chassis_net.Items.Add("GND")
+            f.cbo_select_chassis_net.SelectedIndex = 0
+            f.cbo_external_walls_boss_source.Text = "BOSS"
+            Box(f, "txt_screw_mount_boss_diameter").Text = "4"
+            Box(f, "txt_cutout_to_sm_clearance").Text = "0.5"
+            Box(f, "txt_wall_thickness_ext").Text = "2"
+            Box(f, "txt_smoothing_factor").Text = "1"
+            f.rb_top_shield.Checked = True
+
+            f.add_wall_for_shield_around_board_outline()
+
+            Dim areas = doc.ConductiveAreas(EPcbSelectionType.epcbSelectAll, 1)
+            Assert.Equal(3, areas.Count)
+            For Each area As ConductiveArea In areas
+                Assert.Single(area.Geometry.Cutouts)
+            Next
+            For Each obstruct As PlacementObstruct In doc.PlacementObstructs(EPcbSelectionType.epcbSelectAll, 1)
+                Assert.Single(obstruct.Geometry.Cutouts)
+            Next
+            Dim mask = doc.FabricationLayerGfxs(EPcbFabricationType.epcbFabSoldermask, EPcbSelectionType.epcbSelectAll, EPcbSide.epcbSideTop)
+            Assert.Equal(3, mask.Count)
+            For Each sm As FabricationLayerGfx In mask
+                Assert.Single(sm.Geometry.Cutouts)
+            Next
+            For Each area As ConductiveArea In areas
+                Assert.False(area.Geometry.IsPointEnclosed(30, 30), "metal inside a boss ring's hole")
+            Next
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CombineShapesMergesTheWallShapes()
         Using f = NewForm()
             Gfx("WALLS", Rect(0, 0, 10, 10))
@@ -85,6 +122,29 @@ Public Class ShieldJobTests
             Assert.NotNull(walls(1).FindProperty("SHIELDS"))
             Assert.Equal(0, walls(1).Geometry.Extrema.MinX, 6)
             Assert.Equal(15, walls(1).Geometry.Extrema.MaxX, 6)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CombineShapesKeepsEachRingsOwnHole()
+        Using f = NewForm()
+            Gfx("WALLS", Rect(0, 0, 100, 80)).Geometry.PutCutout(Rect(2, 2, 98, 78))
+            Gfx("WALLS", Rect(10, 10, 30, 30)).Geometry.PutCutout(Rect(12, 12, 28, 28))
+            Gfx("WALLS", Rect(50, 10, 70, 30)).Geometry.PutCutout(Rect(52, 12, 68, 28))
+
+            Raise(f.cmd_combine_shapes, "Click")
+
+            Dim walls = doc.UserLayerGfxs(EPcbSelectionType.epcbSelectAll, "WALLS")
+            Assert.Equal(3, walls.Count)
+            Dim metal = Function(x As Double, y As Double) walls.Cast(Of UserLayerGfx)().Count(Function(w) w.Geometry.IsPointEnclosed(x, y))
+            Assert.Equal(1, metal(1, 1))     ' the outer ring
+            Assert.Equal(1, metal(11, 11))   ' the inner rings keep their metal
+            Assert.Equal(1, metal(51, 11))
+            Assert.Equal(0, metal(20, 20))   ' and their holes
+            Assert.Equal(0, metal(40, 40))
+            For Each w As UserLayerGfx In walls
+                If w.Geometry.Extrema.MinX > 0 Then Assert.Single(w.Geometry.Cutouts)
+            Next
         End Using
     End Sub
 
