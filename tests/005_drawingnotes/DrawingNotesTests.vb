@@ -18,7 +18,7 @@ Public Class DrawingNotesTests
         layer = doc.SetupParameter.PutUserLayer("NOTES")
         B.EditorApp = app : B.ActiveDocument = doc : B.EditorGui = app.Gui
         B.UserLayerName = "NOTES" : B.LabelText = "NOTES:" : B.FontName = "VeriBest Gerber 0"
-        B.UnitName = "in" : B.TextHeight = 1 : B.TextLineCount = 8 : B.ScaleFactor = 1 : B.UnitDivisor = 1 : B.GfxWidth = 0.1
+        B.UnitName = "mils" : B.TextHeight = 1 : B.TextLineCount = 8 : B.ScaleFactor = 1 : B.UnitDivisor = 1 : B.GfxWidth = 0.1
         B.LeaderLength = 0 : B.MarginX = 0 : B.MarginY = 100 : B.ColumnHeight = 2 : B.ColumnWidth = 50 : B.RowHeight = 1000
         B.NotesByKey.Clear()
     End Sub
@@ -207,7 +207,7 @@ Public Class DrawingNotesTests
     Public Sub PlaceNotesPutsTheHeaderNumbersRowsAndBullets()
         ' A micron design, its sizes in µm as a Place left them: rows 1000 apart, a new column past 5000.
         doc.CurrentUnit = MGCPCB.EPcbUnit.epcbUnitUM
-        B.UnitName = "thou" : B.TextHeight = 500 : B.MarginY = 50000 : B.ColumnHeight = 1000 : B.ColumnWidth = 20000 : B.RowHeight = 5000
+        B.UnitName = "um" : B.TextHeight = 500 : B.MarginY = 50000 : B.ColumnHeight = 1000 : B.ColumnWidth = 20000 : B.RowHeight = 5000
         AddNote(2, "SECOND NOTE" & Chr(10) & vbCr & "AFTER A BREAK" & Chr(10) & "<t>" & vbCr & vbCr & "AFTER TWO")
         AddNote(1, "FIRST ROW" & Chr(10) & "<b>BULLET ROW")
         AddNote(3, "THIRD NOTE")
@@ -221,6 +221,26 @@ Public Class DrawingNotesTests
             Assert.Equal(1, doc.UserLayerGfxs().Count)
             f.delete_notes()
         Next
+    End Sub
+
+    <Fact>
+    Public Sub PlaceNotesTakesSetupSizesIntoTheDrawingsUnitAndNamesIt()
+        ' A setup in mils placed into an inch drawing, twice: 50 mils is 0.05 in each time.
+        doc.CurrentUnit = MGCPCB.EPcbUnit.epcbUnitInch
+        B.UnitName = "mils" : B.TextHeight = 50
+        AddNote(1, "FIRST")
+        For Each pass In {1, 2}
+            f.place_notes()
+            Assert.Equal(0.05, doc.UserLayerTexts().Cast(Of MGCPCB.UserLayerText)().First().Format.Height, 9)
+            Assert.Equal("Units: in (thou)", f.lbl_font_size_unit.Text)
+            f.delete_notes()
+        Next
+        ' A setup in inches placed into a mils drawing: 0.05 in is 50 mils.
+        doc.CurrentUnit = MGCPCB.EPcbUnit.epcbUnitMils
+        B.UnitName = "in" : B.TextHeight = 0.05
+        f.place_notes()
+        Assert.Equal(50.0, doc.UserLayerTexts().Cast(Of MGCPCB.UserLayerText)().First().Format.Height, 9)
+        Assert.Equal("Units: mils (thou)", f.lbl_font_size_unit.Text)
     End Sub
 
     <Fact>

@@ -609,13 +609,13 @@ ExitHere:
         ' depending on selected unit, convert font size and x/y coordinates
         Dim currentUnit As Integer
 
-        ' The first pass brings every size from UnitName into thou: "mils" ×1000, "mm"
-        ' ×39.37007874015748, "UNIT_PLACEHOLDER" ×39370.07874015748, "thou" ÷25.4. Any other
-        ' UnitName, including "in", leaves the values as they are.
+        ' The first pass brings every size from UnitName into thou: "in" ×1000, "mm"
+        ' ×39.37007874015748, "UNIT_PLACEHOLDER" ×39370.07874015748, "um" ÷25.4. Any other
+        ' UnitName, including "mils" and "thou", leaves the values as they are.
         Select Case UnitName
 
-            Case "in"
             Case "mils"
+            Case "in"
                 TextHeight = TextHeight * 1000
                 LineWidth = LineWidth * 1000
                 LeaderLength = LeaderLength * 1000
@@ -645,7 +645,7 @@ ExitHere:
                 MarginX = MarginX * 39370.07874015748
                 MarginY = MarginY * 39370.07874015748
                 ColumnHeight = ColumnHeight * 39370.07874015748
-            Case "thou"
+            Case "um"
                 TextHeight = TextHeight / 25.4
                 LineWidth = LineWidth / 25.4
                 LeaderLength = LeaderLength / 25.4
@@ -672,7 +672,7 @@ ExitHere:
         ' unscaled; any code outside 2 to 5 leaves UnitName and UnitDivisor unchanged.
         Select Case currentUnit
             Case 2
-                UnitName = "in"
+                UnitName = "mils"
                 UnitDivisor = 80
             Case 3
                 TextHeight = TextHeight * 0.001
@@ -685,7 +685,7 @@ ExitHere:
                 MarginY = MarginY * 0.001
                 ColumnHeight = ColumnHeight * 0.001
                 UnitDivisor = 0.08
-                UnitName = "mils"
+                UnitName = "in"
             Case 4
                 TextHeight = TextHeight * 0.0254
                 LineWidth = LineWidth * 0.0254
@@ -709,7 +709,7 @@ ExitHere:
                 MarginY = MarginY * 25.4
                 ColumnHeight = ColumnHeight * 25.4
                 UnitDivisor = 2032
-                UnitName = "thou"
+                UnitName = "um"
         End Select
 
         ' For unit codes 2 to 5, UnitDivisor is 80 times the factor just applied (80, 0.08, 2.032,
