@@ -94,7 +94,7 @@ Public Module mod_exit_settings
             padstacks = doc.Padstacks("*")
             via_padstack = Nothing
             ' The last padstack matching both name and span wins. If none matches, via_padstack
-            ' stays Nothing.
+            ' stays Nothing and no vias are added.
             For Each padstack In padstacks
                 If padstack.Name = via_name Then
                     vias = padstack.Vias
@@ -105,6 +105,13 @@ Public Module mod_exit_settings
                     Next
                 End If
             Next
+        End If
+
+        ' With no padstack for the span the user is told, and the exits are drawn without vias.
+        If via_padstack Is Nothing Then
+            MsgBox("No via padstack """ & via_name & """ was found for layers " & span_start & " to " & span_end & ". The exits are drawn without vias.")
+            add_vias = False
+            Exit Sub
         End If
 
         'get the radius of the via pad on the appropriate layer

@@ -144,7 +144,7 @@ Public Module mod_public_items
 
     ''' <summary>
     ''' Results go to the module fields via_padstack and ViaPadRadius; nothing is returned. Depends
-    ''' on via_name, span_start and span_end being set.
+    ''' on via_name, span_start and span_end being set. Clears add_vias when no padstack is found.
     ''' </summary>
     Public Sub get_via_radius(ByVal net As MGCPCB.Net, ByVal layer As Integer)
 
@@ -171,7 +171,7 @@ Public Module mod_public_items
             padstacks = doc.Padstacks("*")
             via_padstack = Nothing
             ' The last padstack matching both name and span wins. If none matches, via_padstack
-            ' stays Nothing.
+            ' stays Nothing and no vias are added.
             For Each padstack In padstacks
                 If padstack.Name = via_name Then
                     vias = padstack.Vias
@@ -182,6 +182,13 @@ Public Module mod_public_items
                     Next
                 End If
             Next
+        End If
+
+        ' With no padstack for the span the user is told, and the exits are drawn without vias.
+        If via_padstack Is Nothing Then
+            MsgBox("No via padstack """ & via_name & """ was found for layers " & span_start & " to " & span_end & ". The exits are drawn without vias.")
+            add_vias = False
+            Exit Sub
         End If
 
         'get the radius of the via pad on the appropriate layer

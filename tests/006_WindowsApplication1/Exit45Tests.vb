@@ -186,6 +186,33 @@ Public Class Exit45Tests
             End If
         End Using
     End Sub
+    ' The configured via has no padstack for the configured span: the user is told, and the pin exits
+    ' are drawn without vias.
+    <Fact>
+    Public Sub AViaNameWithoutPadstackForTheSpanDrawsTheExitsWithoutVias()
+        Using f = Design()
+            doc.FullName = IO.Path.Combine(IO.Path.GetTempPath(), "exit45" & Guid.NewGuid().ToString("N"), "design.pcb")
+            IO.Directory.CreateDirectory(IO.Path.Combine(doc.Path, "Config"))
+            IO.File.WriteAllLines(IO.Path.Combine(doc.Path, "Config", "exit_45_configuration.txt"), {
+                "<unit>" & CInt(doc.CurrentUnit) & "</unit>", "<vias>", "<add_vias>True</add_vias>", "<via_name>via20</via_name>",
+                "<span_start>1</span_start>", "<span_end>4</span_end>", "</vias>"})
+            ' via20 exists, but only from layer 1 to layer 2.
+            Dim ps As New Padstack With {.Name = "via20"}
+            ps.ViaList.Add(New Via With {.StartLayer = 1, .EndLayer = 2})
+            doc.LibraryPadstacks.Add(ps)
+            Dim p = NewNet("P"), n = NewNet("N")
+            WithPad(New Pin With {.X = 0, .Y = 0, .Layer = 1, .Net = p, .Selected = True}, 8)
+            WithPad(New Pin With {.X = 40, .Y = 0, .Layer = 1, .Net = n, .Selected = True}, 8)
+            doc.Add(New Pin With {.X = 20, .Y = 100, .Net = p})
+
+            ' The message box may close unseen (see ThreeSelectedViasAreRefused); the design shows the outcome.
+            Messages(AddressOf f.go)
+
+            Assert.Equal(1, p.Traces().Count)
+            Assert.Equal(1, n.Traces().Count)
+            Assert.Equal(0, doc.Vias().Count)
+        End Using
+    End Sub
     <Fact>
     Public Sub ThreeSelectedViasAreRefused()
         Using f = Design()
