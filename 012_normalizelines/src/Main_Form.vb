@@ -632,6 +632,10 @@ nextrule:
         If closedOutline Then
             line_int = infinite_line_intersection(l0, l1)
             intersectPt = line_int.pt
+            If intersectPt Is Nothing Then
+                ' Both lines snapped to one angle: the vertex moves onto the first line.
+                intersectPt = project_onto_line(l1, p(0, 0), p(1, 0))
+            End If
         Else
             intersectPt = project_onto_line(l1, p(0, 0), p(1, 0))
         End If
@@ -650,6 +654,10 @@ nextrule:
             
             line_int = infinite_line_intersection(lineslist(k), lineslist(k + 1))
             intersectPt = line_int.pt
+            If intersectPt Is Nothing Then
+                ' Both lines snapped to one angle and never meet: the vertex moves onto line k.
+                intersectPt = project_onto_line(lineslist(k), p(0, k + 1), p(1, k + 1))
+            End If
             
             p(0, k + 1) = intersectPt.X
             p(1, k + 1) = intersectPt.Y

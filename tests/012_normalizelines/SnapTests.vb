@@ -96,6 +96,26 @@ Public Class SnapTests
     End Sub
 
     <Fact>
+    Public Sub TwoSidesSnappedToTheSameAngleMeetOnTheirLine()
+        Dim doc = Design("90")
+        Dim ul = doc.SetupParameter.PutUserLayer("notes")
+        ' The bottom side is split by a point 1 off its line; both halves snap to 0 degrees.
+        doc.PutUserLayerGfx(ul, 2, 6, New Object(,) {{0.0, 50.0, 100.0, 103.0, -2.0, 0.0}, {0.0, 1.0, 0.0, 60.0, 58.0, 0.0}, {0.0, 0.0, 0.0, 0.0, 0.0, 0.0}}, False).Selected = True
+        ' The same outline begun at that point, so the closing vertex sits between the two halves.
+        doc.PutUserLayerGfx(ul, 2, 6, New Object(,) {{50.0, 100.0, 103.0, -2.0, 0.0, 50.0}, {1.0, 0.0, 60.0, 58.0, 0.0, 1.0}, {0.0, 0.0, 0.0, 0.0, 0.0, 0.0}}, False).Selected = True
+        Call New Main_Form().SnapSelectedToAngle()
+        Dim pts = doc.UserLayerGfxs(EPcbSelectionType.epcbSelectAll, "*")(1).Geometry.PointsArray(EPcbUnit.epcbUnitCurrent)
+        AssertSidesOnTheGrid(pts, 90)
+        Assert.Equal(50.0, CDbl(pts(0, 1)), 6)
+        Assert.Equal(0.5, CDbl(pts(1, 1)), 6)
+        Assert.Equal(101.5, CDbl(pts(0, 2)), 6)
+        pts = doc.UserLayerGfxs(EPcbSelectionType.epcbSelectAll, "*")(2).Geometry.PointsArray(EPcbUnit.epcbUnitCurrent)
+        AssertSidesOnTheGrid(pts, 90)
+        Assert.Equal(50.0, CDbl(pts(0, 0)), 6)
+        Assert.Equal(0.5, CDbl(pts(1, 5)), 6)
+    End Sub
+
+    <Fact>
     Public Sub AnOpenLineKeepsItsEndsOnItsSnappedEndSegments()
         Dim doc = Design("90")
         Dim ul = doc.SetupParameter.PutUserLayer("notes")
