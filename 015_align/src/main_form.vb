@@ -21,6 +21,7 @@ Public Class Main_Form
         If Not proceed Then
             MsgBox("Unable to find registry keys needed for automation access to EXpedition.")
             Me.Close()
+            Exit Sub
         End If
 
         Call MGCPCB_Connect()
@@ -653,7 +654,8 @@ got_p1:
             c1 = Nothing
             c1 = c2
             pins = Nothing
-            pins = doc.Pins(MGCPCB.EPcbSelectionType.epcbSelectSelected)
+            ' The pins were deselected above, so the kept set is used rather than the selection.
+            pins = pins_temp
             For Each p2 In pins
                 If p2.Component.RefDes = c1.RefDes Then
                     pin_temp = p2

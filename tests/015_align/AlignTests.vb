@@ -123,6 +123,16 @@ Public Class AlignTests
     End Sub
 
     <Fact>
+    Public Sub FourPinsTakeThePartWithMorePinsAsAnchorWhenItIsListedSecond()
+        Design()
+        Dim u2 = Part("U2", 50, 8, -5, -5, -5, 5), u1 = Part("U1", 0, 5, 0, -5, 0, 5, -20, -5, -20, 5)
+        [Select](u2, "1", "2") : [Select](u1, "1", "2")
+        Go()
+        Assert.Equal({0.0, 5.0}, {u1.X, u1.Y})
+        Assert.Equal({50.0, 5.0}, {Math.Round(u2.X, 6), Math.Round(u2.Y, 6)})
+    End Sub
+
+    <Fact>
     Public Sub ThreePinsOnOnePartOnlyTellTheUser()
         Design()
         Dim u1 = Part("U1", 0, 0, 0, 0, 0, 50, 0, 100)
