@@ -311,7 +311,9 @@ Partial Public Class MainForm
                 Debug.Print("last_x: " & last_x)
             Next
 
-            If Not ic_caps.Count Mod 2 = 0 Then
+            ' An even count fills the last column and leaves px at its far edge. An odd count
+            ' leaves px at the last capacitor's center, and its empty odd slot takes the inductor.
+            If ic_caps.Count Mod 2 = 0 Then
             Else
                 Debug.Print("kicking px back to the left side of the last part")
 
@@ -442,6 +444,7 @@ Partial Public Class MainForm
         If proceed = False Then
             MsgBox("Unable to connect to the XDX Designer session.")
             Me.Close()
+            Exit Sub
         End If
         ' Red while running, green when done. DoEvents lets the button repaint before the long
         ' work starts.

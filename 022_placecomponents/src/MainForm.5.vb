@@ -218,14 +218,15 @@ Partial Public Class MainForm
         Select Case PcbDocument.CurrentUnit
             Case EPcbUnit.epcbUnitMils
                 ' These factors turn a nanometre value into the design unit, since 1 mil = 25400
-                ' nm, 1 in = 25.4e6 nm and 1 mm = 1e6 nm. A height of 254000 becomes 10 mils. For
-                ' um and any unit not listed, h is returned unchanged.
+                ' nm, 1 in = 25.4e6 nm, 1 mm = 1e6 nm and 1 um = 1000 nm. A height of 254000
+                ' becomes 10 mils. For any unit not listed, h is returned unchanged.
                 h *= 3.937007874015748E-05
             Case EPcbUnit.epcbUnitInch
                 h *= 3.937007874015748E-08
             Case EPcbUnit.epcbUnitMM
                 h *= 0.000001
             Case EPcbUnit.epcbUnitUM
+                h *= 0.001
         End Select
         Return h
     End Function

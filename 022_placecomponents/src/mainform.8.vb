@@ -140,7 +140,7 @@ Partial Public Class MainForm
                         l1 = get_line_From_fromto_and_pin_locs(net1.Name, pin_locs1, pin_locs2)
                         If l1 Is Nothing Then
                             MessageBox.Show(Me, "Failed to find a line for L1", "L1 Failure!", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                            Exit Sub
+                            Exit Do
                         End If
 
 
@@ -151,7 +151,7 @@ Partial Public Class MainForm
                             net2 = pin2.Net
                             fromtos2 = net2.FromTos(EPcbSelectionType.epcbSelectAll, EPcbFromToType.epcbFromToUnconnected)
                             ' If building the other line throws, only this pair is skipped. A
-                            ' Nothing result instead ends the whole routine.
+                            ' Nothing result instead ends the ordering.
                             Try
                                 l2 = get_line_From_fromto_and_pin_locs(net2.Name, pin_locs1, pin_locs2)
                             Catch ex As Exception
@@ -160,7 +160,7 @@ Partial Public Class MainForm
 
                             If l2 Is Nothing Then
                                 MessageBox.Show(Me, "Failed to find a line for L2", "L2 Failure!", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                                Exit Sub
+                                Exit Do
                             End If
 
                             'Check for conditional crossing.
@@ -198,14 +198,19 @@ Partial Public Class MainForm
 
                                             'commit works
                                             PcbDocument.TransactionEnd(True)
+                                        Else
+                                            Exit Do
                                         End If
 
                                     Catch ex As Exception
                                         PcbDocument.TransactionEnd(False)
+                                        Exit Do
                                     End Try
 
                                     ' Restart the scan, since the swap changed the lines that
-                                    ' earlier pins were tested against.
+                                    ' earlier pins were tested against. A swap that could not
+                                    ' be made ends the ordering above, as the scan would only
+                                    ' find the same crossing again.
                                     Continue Do
                                 Case 2 'lines on same plane and connected at an end point
                             End Select

@@ -35,6 +35,27 @@ Public Class ComponentJobTests
         Dim lines = IO.File.ReadAllLines(path)
         Assert.Equal("R1" & vbTab & "100" & vbTab & "200" & vbTab & "90" & vbTab & "TOP", lines(1))
     End Sub
+
+    <Fact>
+    Public Sub PowerFilterInductorGoesBeyondAFullCapacitorColumn()
+        Dim doc = Design()
+        ' U1's VIN pad faces right at (40,0). C1 (VIN pin up) and C2 (VIN pin down) fill one column
+        ' right of it, below and above the pad's axis (the job's value sort puts C1 first); L1 comes
+        ' after, above the axis.
+        Dim u1 = Comp(doc, "U1", 0, 0), c1 = Comp(doc, "C1", 300, 300, w:=20, h:=40), c2 = Comp(doc, "C2", 400, 300, w:=20, h:=40), l1 = Comp(doc, "L1", 500, 300, w:=60, h:=20)
+        For Each p In {Pin(doc, u1, "1", 40, 0, "VIN"), Pin(doc, c1, "1", 0, 15, "VIN"), Pin(doc, c1, "2", 0, -15, "GND"), Pin(doc, c2, "1", 0, -15, "VIN"), Pin(doc, c2, "2", 0, 15, "GND"), Pin(doc, l1, "1", -20, 0, "VIN"), Pin(doc, l1, "2", 20, 0, "OUT")}
+            p.Geometry = New Geometry(pcbapp.Utility.CreateRectXYR(p.X - 5, p.Y - 5, p.X + 5, p.Y + 5))
+        Next
+        c1.PutProperty("SCHEMATIC_VALUE", "2nF") : c2.PutProperty("SCHEMATIC_VALUE", "1nF")
+        For Each c In {u1, c1, c2, l1}
+            c.Selected = True
+        Next
+        Click("Cmd_autoplace_power_filters_Click")
+        Assert.Equal({70.0, -15.0}, {c1.X, c1.Y})
+        Assert.Equal({70.0, 40.0}, {c2.X, c2.Y})
+        ' L1 starts at C2's far edge (80) instead of reaching into it.
+        Assert.Equal({110.0, 30.0}, {l1.X, l1.Y})
+    End Sub
 End Class
 
 <Collection("form")>
@@ -114,6 +135,32 @@ Public Class NetConnectionJobTests
                                                                           End Sub))
         Assert.Single(messages)
         Assert.Equal({100.0, 0.0}, {r1.X, r2.X})
+    End Sub
+
+    <Fact>
+    Public Sub ALockedPartEndsTheOrderingWithoutMoving()
+        Dim doc = Design()
+        Dim r1 = Comp(doc, "R1", 0, 0), r2 = Comp(doc, "R2", 100, 0), u1 = Comp(doc, "U1", 50, 1000)
+        Dim a1 = Pin(doc, r1, "1", 0, 0, "A"), b1 = Pin(doc, r2, "1", 0, 0, "B")
+        Dim a2 = Pin(doc, u1, "1", 50, 0, "A"), b2 = Pin(doc, u1, "2", -50, 0, "B")
+        r1.FixLock = 1
+        a1.Selected = True : b1.Selected = True
+        ' Should the job keep retrying the swap it can't make, this unlocks R1 after 10 s, so the
+        ' test ends and shows the parts swapped.
+        Dim done As New Threading.ManualResetEvent(False), stuck As Boolean
+        Dim watchdog As New Threading.Thread(Sub()
+                                                 If Not done.WaitOne(10000) Then stuck = True : r1.FixLock = 0
+                                             End Sub) With {.IsBackground = True}
+        watchdog.Start()
+        Dim messages = Click("cmd_order_comps_by_fromtos_Click", New Action(Sub()
+                                                                              a2.Selected = True
+                                                                              b2.Selected = True
+                                                                          End Sub))
+        done.Set()
+        Assert.False(stuck, "the ordering kept retrying the locked part")
+        Assert.Single(messages)
+        Assert.Equal({0.0, 100.0}, {r1.X, r2.X})
+        Assert.Equal("Ordering components by net connections is complete.", Form().lbl_status.Text)
     End Sub
 
     <Fact>

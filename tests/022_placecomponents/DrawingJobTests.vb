@@ -26,6 +26,21 @@ Public Class DrawingJobTests
     End Sub
 
     <Fact>
+    Public Sub ProfileHeightsInAMicronDesignAreInMicrons()
+        Dim doc = Design()
+        doc.CurrentUnit = EPcbUnit.epcbUnitUM
+        doc.SetupParameter.PutUserLayer("PROFILE")
+        Dim u1 = Comp(doc, "U1", 0, 0)
+        u1.PutProperty("Height", "50000")   ' 50 um, in nm
+        u1.Selected = True
+        Form().cbo_userlayer.Text = "PROFILE"
+        Click("cmd_draw_component_profiles_Click")
+        ' The side view stands 2 x 50 right of the part's edge at 50 and is 50 wide.
+        Dim side = Gfxs(doc, "PROFILE").Single(Function(x) x.Extrema.MaxX = 150 AndAlso x.Extrema.MinX < 150)
+        Assert.Equal({100.0, -50.0, 50.0}, {side.Extrema.MinX, side.Extrema.MinY, side.Extrema.MaxY})
+    End Sub
+
+    <Fact>
     Public Sub WaveClearancesSurroundThroughHolePadsOnTheFarSide()
         Dim doc = Design()
         Dim j = Comp(doc, "J1", 0, 0)
