@@ -19,6 +19,24 @@ Public Class MainFormTests
         Return d
     End Function
 
+    ' Answers the part's boxes in turn: a name box gets the text given (or its Cancel button), a message
+    ' box the button named. Past the answers given, a name box gets "Outlines" and a message box Yes.
+    Private Shared Function Type(ParamArray answers As String()) As Timer
+        Dim d As New Timer With {.Interval = 50}
+        Dim n As Integer = 0
+        AddHandler d.Tick, Sub()
+                               For Each box In System.Windows.Forms.Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal).ToList()
+                                   Dim answer = If(n < answers.Length, answers(n), Nothing) : n += 1
+                                   Dim text = AllControls(box).OfType(Of TextBox)().FirstOrDefault()
+                                   If text IsNot Nothing AndAlso answer <> "Cancel" Then text.Text = If(answer, "Outlines") : answer = "OK"
+                                   Dim b = AllControls(box).OfType(Of System.Windows.Forms.Button)().FirstOrDefault(Function(x) x.Text.Replace("&", "") = If(answer, "Yes"))
+                                   If b IsNot Nothing Then b.PerformClick() Else box.Close()
+                               Next
+                           End Sub
+        d.Start()
+        Return d
+    End Function
+
     ' Clicks a button as the user does, on a form the tests don't show.
     Private Shared Sub Click(b As System.Windows.Forms.Button)
         Try
@@ -178,6 +196,26 @@ Public Class MainFormTests
             Dim lines = IO.File.ReadAllLines(MaskEngineLauncher.PendingText)
             Assert.Equal({"Name: G1", "Refdes:", "C1", "C2", "SubroutineStart", "SubroutineEnd", "", New String("#"c, 74), "Name: G2", "Refdes:", "C3"}, lines.Skip(1).Take(11))
             Assert.Equal("Groups saved.", f.lbl_status.Text)
+        End Using
+    End Sub
+
+    ' A layer name that the design lacks, or a cancelled name box, then No to going on ends the asking
+    ' with no layer, also where the outline layer is asked for.
+    <Fact>
+    Public Sub NoToGoingOnAfterAnUnknownUserLayerEndsTheAsking()
+        Using f = Design({})
+            MaskEngineLauncher.ActiveDocument.SetupParameter.PutUserLayer("Outlines")
+            ' The design's folder, where the outline layer prompt writes its log.
+            IO.Directory.CreateDirectory(MaskEngineLauncher.ActiveDocument.Path)
+            Using Type("Outlinez", "No")
+                Assert.Null(f.ask_for_userlayer())
+            End Using
+            Using Type("Yes", "Cancel", "No")
+                Assert.Null(f.get_group_outline_userlayer())
+            End Using
+            Using Type("No", "Outlinez", "No")
+                Assert.Null(f.get_group_outline_userlayer())
+            End Using
         End Using
     End Sub
 

@@ -133,28 +133,32 @@ Return msk
 End Function
 
 ''' <summary>
-''' Returns a user layer found in the active document, since every path repeats the prompt until the
-''' lookup succeeds.
+''' Returns a user layer found in the active document, or Nothing once the user answers No to going on
+''' after a name that is not found.
 ''' </summary>
 Function get_group_outline_userlayer() As UserLayer
 Dim ul As UserLayer
 If MsgBox(Comment_for_outline_userlayer, MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.Yes Then
-  ' ul starts as Nothing, so this asks at least once.
+  ' ul starts as Nothing, so this asks at least once; Nothing back means the user stopped.
   Do Until Not CBool(ul Is Nothing)
     ul = ask_for_userlayer()
+    If ul Is Nothing Then Exit Do
   Loop
-  If MsgBox("Not found in the database." & vbCrLf & _
+  If ul IsNot Nothing AndAlso MsgBox("Not found in the database." & vbCrLf & _
   "The userlayer : " & strip_layername_from_userlayer(ul) & vbCrLf & _
   "will be created on the board" & vbCrLf & _
   "Do you want to continue ?", MsgBoxStyle.Information + MsgBoxStyle.YesNo) = MsgBoxResult.No Then
     ul = Nothing
     Do Until Not CBool(ul Is Nothing)
       ul = ask_for_userlayer()
+      If ul Is Nothing Then Exit Do
     Loop
   End If
 Else
   ul = ask_for_userlayer()
   Do Until CBool(ul IsNot Nothing)
+    ' Nothing back means the user stopped, so it is not asked again.
+    If ul Is Nothing Then Exit Do
     ul = ask_for_userlayer()
   Loop
 End If
@@ -162,7 +166,8 @@ write_to_logfile("exiting " & CurrentSubOrFuncName)
 Return ul
 End Function
 ''' <summary>
-''' Keeps asking for a layer name, and only a found layer ends the loop.
+''' Keeps asking for a layer name until a layer is found, or returns Nothing when the user answers No
+''' to going on after a name that is not found.
 ''' </summary>
 Function ask_for_userlayer() As UserLayer
 Dim ul As UserLayer
@@ -172,9 +177,11 @@ Do
   "the block outline(s) this should be done with", "", "")
   ul = UserLayerLocator.Invoke(MaskEngineLauncher.ActiveDocument, MaskEngineLauncher.ScratchText)
   If ul Is Nothing Then
-    ' Neither answer leaves the loop, so the name is asked for again.
+    ' Yes asks for the name again; No leaves the loop with no layer.
     Select Case MsgBox(MaskEngineLauncher.ScratchText & " not found." & vbCrLf & _
       "Do you want to continue ?", MsgBoxStyle.SystemModal + MsgBoxStyle.Question + MsgBoxStyle.YesNo)
+      Case MsgBoxResult.No
+        Exit Do
     End Select
   Else
     Exit Do
