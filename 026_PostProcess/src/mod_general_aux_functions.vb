@@ -867,11 +867,15 @@ Public Module mod_general_aux_functions
             one_result = all_results.Item(i)
             al.Clear()
 
-            val = one_result.Properties.Item("givenname").Item(0)
-            If val <> "" And first = "" Then first = val
+            If one_result.Properties.Item("givenname").Count > 0 Then
+                val = one_result.Properties.Item("givenname").Item(0)
+                If val <> "" And first = "" Then first = val
+            End If
 
-            val = one_result.Properties.Item("sn").Item(0)
-            If val <> "" And last = "" Then last = val
+            If one_result.Properties.Item("sn").Count > 0 Then
+                val = one_result.Properties.Item("sn").Item(0)
+                If val <> "" And last = "" Then last = val
+            End If
 
             If one_result.Properties.Item("telephoneNumber").Count > 0 Then
                 val = one_result.Properties.Item("telephoneNumber").Item(0)
@@ -906,9 +910,9 @@ Public Module mod_general_aux_functions
 
         close_window_name_list.Clear()
 
-        ' This list becomes the shared read_file list, so a later read_file call clears and
-        ' refills it.
-        close_window_name_list = read_file(setup_path & "close_window_name_list.txt")
+        ' The lines are copied out of the shared read_file list, so a later read_file call leaves
+        ' this list as it is.
+        close_window_name_list.AddRange(read_file(setup_path & "close_window_name_list.txt"))
 
         ' Lines starting with "!" are dropped; the loop runs backwards so RemoveAt does not skip
         ' the line after a removed one.
@@ -967,7 +971,7 @@ Public Module mod_general_aux_functions
             Case EPcbUnit.epcbUnitMM
                 board_thickness = board_thickness / 25.4
             Case EPcbUnit.epcbUnitUM
-                board_thickness = board_thickness / 0.0254
+                board_thickness = board_thickness / 25400
         End Select
         Debug.Print("board thickness in inches is " & CStr(board_thickness))
 

@@ -26,6 +26,9 @@ Public Class FormTests
         Assert.Equal({"V1", "V2"}, vm.FXEData.Written)
         Assert.True(output_variants_complete)
         Assert.True(IO.File.Exists(Folder(doc) & "PCB/board.pcb"))
+        ' The windows to close stay listed when another file is read afterwards.
+        Form().read_design_info_file()
+        Assert.Equal({"Variant Manager"}, close_window_name_list.Cast(Of String)())
     End Sub
 
     <Fact>

@@ -14,6 +14,18 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
+    Public Sub StartSumsTheBoardThicknessInInches()
+        ' What setup does once it has connected, on a design in microns.
+        Dim doc = Design()
+        doc.CurrentUnit = EPcbUnit.epcbUnitUM
+        For Each t In {35.0, 1504.8, 35.0}
+            doc.LayerStackList.Add(New LayerObject() With {.Thickness = t})
+        Next
+        get_board_thickness()
+        Assert.Equal(0.062, board_thickness, 4)
+    End Sub
+
+    <Fact>
     Public Sub ExportIpc356WritesTheViasOfEachNet()
         Dim doc = Design()
         Via(doc, 100, 200, "GND")
