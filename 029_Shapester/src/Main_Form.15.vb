@@ -365,7 +365,7 @@ Partial Public Class Main_Form
         Try
             If doc.TransactionStart Then
                 gnd_plane_clearance_rule = chamfer_dist
-                If gnd_plane_clearance_rule = 0 Then Exit Sub
+                If gnd_plane_clearance_rule = 0 Then doc.TransactionEnd(False) : Exit Try
 
                 ' Both are cleared so that only the object found by get_point for this click is
                 ' used.
@@ -400,6 +400,8 @@ rp:
                     End If
 
                 Next
+                ' A point that is no vertex (a circle's snap point) is never found: nothing changes.
+                If i > UBound(pts, 2) Then doc.TransactionEnd(False) : Exit Try
 
                 ' The corner needs a previous point at il - 1, so a match at index 0 rotates the
                 ' array and searches again.
@@ -554,6 +556,9 @@ rp:
                             clg_ra = LastConductorLayerGfx
                             clgfx2 = doc.PutRuleArea(clg_ra.Layer, clg_ra.Geometry.LineWidth(EPcbUnit.epcbUnitCurrent), ubound_pts, new_pts, clg_ra.Name, doc.CurrentUnit)
 
+                        Case Else
+                            ' No replacement is put for any other type, so the original stays.
+                            doc.TransactionEnd(False) : Exit Try
                     End Select
 
 

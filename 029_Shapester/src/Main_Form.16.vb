@@ -23,9 +23,9 @@ Partial Public Class Main_Form
         Try
             Dim dist As Double = chamfer_dist
 
-            ' A zero chamfer distance returns before any transaction and before motion graphics
-            ' are cleared.
-            If dist = 0 Then Exit Sub
+            ' A zero chamfer distance changes nothing; the command still ends and motion
+            ' graphics are cleared.
+            If dist = 0 Then GoTo skip_transaction
 
 
             LastUserLayerGfx = Nothing
@@ -79,6 +79,8 @@ Partial Public Class Main_Form
 
                     End If
                 Next
+                ' A point that is no vertex (a circle's snap point) is never found: nothing changes.
+                If i > uba Then GoTo skip_transaction
                 Debug.Print("i: " & i_i)
                 If i_i <> 0 Then Exit Do
                 Debug.Print("rotating pointsarray forward")
@@ -234,7 +236,9 @@ Partial Public Class Main_Form
                                 Dim new_gfx As MGCPCB.RuleArea = doc.PutRuleArea(ra.Layer, ra.Geometry.LineWidth, num_points,
                                                                                  new_pointsarray, ra.Name, doc.CurrentUnit)
 
-
+                            Case Else
+                                ' No replacement is put for any other type, so the original stays.
+                                doc.TransactionEnd(False) : Exit Try
                         End Select
 
                         LastConductorLayerGfx.Delete()

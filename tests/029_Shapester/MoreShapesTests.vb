@@ -68,6 +68,35 @@ Public Class MoreShapesTests
         Assert.Equal(5, UBound(pts, 2))
         ' The 10 x 10 corner triangle is gone.
         Assert.Equal(5000 - 50, d.Area(pts), 3)
+
+        ' A trace obstruct has no replacement to put, so it is kept as it was.
+        Dim ob = d.Doc.PutObstruct(1, 0, 5, Design.Rect(200, 0, 300, 50), EPcbObstructType.epcbObstructTrace)
+        ob.Type2 = EPcbConductorLayerGfxType.epcbGfxTraceKeepOut
+        d.Click("cmd_chamfer_corner_Click")
+        Automation_Module.app.Gui.ActiveCommand.MouseClick(299, 49)
+        Assert.Equal(1, d.Doc.Obstructs().Count)
+        Assert.Equal(4, UBound(d.Doc.Obstructs()(1).Geometry.PointsArray(EPcbUnit.epcbUnitCurrent), 2))
+
+        ' A zero distance changes nothing but still ends the command and clears the marker.
+        d.Ctl(Of TextBox)("txt_chamfer_distance").Text = "0"
+        d.Click("txt_chamfer_distance_Leave")
+        d.Click("cmd_chamfer_corner_Click")
+        d.Doc.ActiveView.MotionGfxPutPointsArray(Design.Rect(0, 0, 1, 1), , mod_public_items.tagmotion0)
+        Automation_Module.app.Gui.ActiveCommand.MouseClick(1, 1)
+        Assert.Equal(5, UBound(d.Doc.UserLayerGfxs()(1).Geometry.PointsArray(EPcbUnit.epcbUnitCurrent), 2))
+        Assert.Null(Automation_Module.app.Gui.ActiveCommand)
+        Assert.Empty(d.Doc.ActiveView.MotionGfx)
+        d.Ctl(Of TextBox)("txt_chamfer_distance").Text = "10"
+        d.Click("txt_chamfer_distance_Leave")
+
+        ' The top of a circle is a snap point but no vertex: the search ends and the circle stays.
+        d.Doc.PutUserLayerGfx(d.Doc.UserLayerGfxs()(1).UserLayer, 0, 5, New Object(,) {{410, 400, 390, 400, 410}, {0, 0, 0, 0, 0}, {0, 10, 0, 10, 0}}, False)
+        d.Click("cmd_chamfer_corner_Click")
+        Dim search As New Threading.Thread(Sub() Automation_Module.app.Gui.ActiveCommand.MouseClick(400, 9)) With {.IsBackground = True}
+        search.Start()
+        Assert.True(search.Join(5000), "chamfer corner on a circle did not end")
+        Assert.Equal(4, UBound(d.Doc.UserLayerGfxs()(2).Geometry.PointsArray(EPcbUnit.epcbUnitCurrent), 2))
+        Assert.Null(Automation_Module.app.Gui.ActiveCommand)
     End Sub
 
     <Fact>
@@ -177,6 +206,36 @@ Public Class MoreShapesTests
         arcs = Enumerable.Range(0, UBound(pts, 2) + 1).Where(Function(i) CDbl(pts(2, i)) <> 0).ToList()
         Assert.Equal(2, arcs.Count)
         Assert.Contains(arcs, Function(i) Math.Abs(CDbl(pts(0, i)) - 10) < 0.001 AndAlso Math.Abs(CDbl(pts(1, i)) - 10) < 0.001)
+
+        ' A trace obstruct has no replacement to put, so it is kept as it was.
+        Dim ob = d.Doc.PutObstruct(1, 0, 5, Design.Rect(200, 0, 300, 50), EPcbObstructType.epcbObstructTrace)
+        ob.Type2 = EPcbConductorLayerGfxType.epcbGfxTraceKeepOut
+        d.Click("cmd_round_corner_Click")
+        Automation_Module.app.Gui.ActiveCommand.MouseClick(299, 49)
+        Assert.Equal(1, d.Doc.Obstructs().Count)
+        Assert.Equal(4, UBound(d.Doc.Obstructs()(1).Geometry.PointsArray(EPcbUnit.epcbUnitCurrent), 2))
+
+        ' A zero radius changes nothing but still ends the command and clears the marker.
+        d.Ctl(Of TextBox)("txt_chamfer_distance").Text = "0"
+        d.Click("txt_chamfer_distance_Leave")
+        d.Click("cmd_round_corner_Click")
+        d.Doc.ActiveView.MotionGfxPutPointsArray(Design.Rect(0, 0, 1, 1), , mod_public_items.tagmotion0)
+        Automation_Module.app.Gui.ActiveCommand.MouseClick(99, 1)
+        pts = d.Doc.UserLayerGfxs()(1).Geometry.PointsArray(EPcbUnit.epcbUnitCurrent)
+        Assert.Equal(2, Enumerable.Range(0, UBound(pts, 2) + 1).Count(Function(i) CDbl(pts(2, i)) <> 0))
+        Assert.Null(Automation_Module.app.Gui.ActiveCommand)
+        Assert.Empty(d.Doc.ActiveView.MotionGfx)
+        d.Ctl(Of TextBox)("txt_chamfer_distance").Text = "10"
+        d.Click("txt_chamfer_distance_Leave")
+
+        ' The top of a circle is a snap point but no vertex: the search ends and the circle stays.
+        d.Doc.PutUserLayerGfx(d.Doc.UserLayerGfxs()(1).UserLayer, 0, 5, New Object(,) {{410, 400, 390, 400, 410}, {0, 0, 0, 0, 0}, {0, 10, 0, 10, 0}}, False)
+        d.Click("cmd_round_corner_Click")
+        Dim search As New Threading.Thread(Sub() Automation_Module.app.Gui.ActiveCommand.MouseClick(400, 9)) With {.IsBackground = True}
+        search.Start()
+        Assert.True(search.Join(5000), "round corner on a circle did not end")
+        Assert.Equal(4, UBound(d.Doc.UserLayerGfxs()(2).Geometry.PointsArray(EPcbUnit.epcbUnitCurrent), 2))
+        Assert.Null(Automation_Module.app.Gui.ActiveCommand)
     End Sub
 
     ' The hidden panel's TEST button redraws the selected graphic with its points turned back one
