@@ -40,19 +40,24 @@ Public Class ShieldJobTests
         Return o
     End Function
 
+    ' The external walls' settings both wall tests use: GND walls 2 thick on top around the BOSS layer's bosses.
+    Private Shared Sub ExternalWallSettings(f As Main_Form)
+        f.cbo_select_chassis_net.Items.Add("GND")
+        f.cbo_select_chassis_net.SelectedIndex = 0
+        f.cbo_external_walls_boss_source.Text = "BOSS"
+        Box(f, "txt_screw_mount_boss_diameter").Text = "4"
+        Box(f, "txt_cutout_to_sm_clearance").Text = "0.5"
+        Box(f, "txt_wall_thickness_ext").Text = "2"
+        Box(f, "txt_smoothing_factor").Text = "1"
+        f.rb_top_shield.Checked = True
+    End Sub
+
     <Fact>
     Public Sub AddExternalWallsPutsShieldMetalInsideTheOutline()
         Using f = NewForm()
             Gfx("BOSS", app.Utility.CreateCircleXYR(5, 5, 1))
             doc.Add(New Trace With {.Layer = 1, .Net = doc.FindNet("SIG"), .Geometry = New Geometry(Rect(50, -5, 50, 10), 0.2)})
-            f.cbo_select_chassis_net.Items.Add("GND")
-            f.cbo_select_chassis_net.SelectedIndex = 0
-            f.cbo_external_walls_boss_source.Text = "BOSS"
-            Box(f, "txt_screw_mount_boss_diameter").Text = "4"
-            Box(f, "txt_cutout_to_sm_clearance").Text = "0.5"
-            Box(f, "txt_wall_thickness_ext").Text = "2"
-            Box(f, "txt_smoothing_factor").Text = "1"
-            f.rb_top_shield.Checked = True
+            ExternalWallSettings(f)
 
             f.add_wall_for_shield_around_board_outline()
 
@@ -79,14 +84,7 @@ Public Class ShieldJobTests
             Dim boss = doc.SetupParameter.PutUserLayer("BOSS")
             doc.PutUserLayerGfx(boss, 2, 5, New Double(,) {{20, 40, 40, 20, 20}, {20, 20, 40, 40, 21}, {0, 0, 0, 0, 0}}, False)
             doc.PutUserLayerGfx(boss, 2, 5, New Double(,) {{60, 80, 80, 60, 60}, {20, 20, 40, 40, 21}, {0, 0, 0, 0, 0}}, False)
-            f.cbo_select_chassis_net.Items.Add("GND")
-            f.cbo_select_chassis_net.SelectedIndex = 0
-            f.cbo_external_walls_boss_source.Text = "BOSS"
-            Box(f, "txt_screw_mount_boss_diameter").Text = "4"
-            Box(f, "txt_cutout_to_sm_clearance").Text = "0.5"
-            Box(f, "txt_wall_thickness_ext").Text = "2"
-            Box(f, "txt_smoothing_factor").Text = "1"
-            f.rb_top_shield.Checked = True
+            ExternalWallSettings(f)
 
             f.add_wall_for_shield_around_board_outline()
 
