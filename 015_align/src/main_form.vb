@@ -1036,8 +1036,8 @@ got_p1:
         Dim pins As MGCPCB.Pins
         pins = doc.Pins(MGCPCB.EPcbSelectionType.epcbSelectSelected)
 
-        ' More than two pins or vias is rejected. One pin with one via has its own routine, and
-        ' every other case is handled as two pins with two vias.
+        ' More than two pins or vias, or a different number of each, is rejected. One pin with one
+        ' via has its own routine, and two pins with two vias are handled below.
         If pins.Count > 2 Then
             MsgBox("too many pins")
             Me.Close()
@@ -1048,6 +1048,11 @@ got_p1:
         vias = doc.Vias(MGCPCB.EPcbSelectionType.epcbSelectSelected)
         If vias.Count > 2 Then
             MsgBox("too many vias")
+            Me.Close()
+            Exit Sub
+        End If
+        If pins.Count <> vias.Count Then
+            MsgBox("wrong number of vias. as many vias as pins must be selected.")
             Me.Close()
             Exit Sub
         End If
@@ -1914,6 +1919,7 @@ got_p1:
             End If
             Exit Sub
         Catch
+            doc.TransactionEnd(False)
             MsgBox("DRC Violation.  Please adjust and try again.")
         End Try
 
@@ -2111,6 +2117,7 @@ got_p1:
             End If
             Exit Sub
         Catch
+            doc.TransactionEnd(False)
             MsgBox("DRC Violation.  Please adjust and try again.")
 
         End Try
@@ -2235,6 +2242,7 @@ got_p1:
                         doc.TransactionEnd(True)
                     End If
                 Catch
+                    doc.TransactionEnd(False)
                     MsgBox("DRC Violation.  Please adjust and try again.")
 
                 End Try
@@ -2473,13 +2481,13 @@ got_p1:
                 doc.TransactionStart(MGCPCB.EPcbDRCMode.epcbDRCModeDRC)
                 ' Only grid points that fall inside the pad outline get a via, so corners of
                 ' non-rectangular pads stay empty. DRC is on for these transactions. An exception
-                ' on one point is swallowed, so the remaining points are still tried.
+                ' on one point ends its transaction undone, and the remaining points are still tried.
                 If pin_geom.IsPointEnclosed(distx, disty, doc.CurrentUnit) Then
                     doc.PutVia(distx, disty, padstr_temp, pin.Net, Nothing, MGCPCB.EPcbAnchorType.epcbAnchorNone, MGCPCB.EPcbUnit.epcbUnitCurrent)
                 End If
                 doc.TransactionEnd(True)
             Catch ex As Exception
-
+                doc.TransactionEnd(False)
             End Try
         Next n
         Dim done As Boolean

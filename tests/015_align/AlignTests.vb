@@ -206,6 +206,19 @@ Public Class AlignTests
     End Sub
 
     <Fact>
+    Public Sub PinsAndViasOfDifferentCountsOnlyTellTheUser()
+        Design()
+        Dim u1 = Part("U1", 20, 0, -20, 0, 20, 0)
+        [Select](u1, "1", "2")
+        Dim v1 = Via(10, 50, 5)
+        Assert.Contains("wrong number of vias. as many vias as pins must be selected.", Go())
+        u1.Pins("2")(1).Selected = False
+        Dim v2 = Via(30, 70, 5)
+        Assert.Contains("wrong number of vias. as many vias as pins must be selected.", Go())
+        Assert.Equal({10.0, 50.0, 30.0, 70.0}, At(v1).Concat(At(v2)))
+    End Sub
+
+    <Fact>
     Public Sub OnePinAndOneViaSnapTheViaToA45DegreeRay()
         Design()
         Dim u1 = Part("U1", 0, 0, 0, 0)
