@@ -236,7 +236,7 @@ Partial Public Class MainForm
         For Each ul In PcbDocument.UserLayers
             cbo_userlayer.Items.Add(ul.Name)
         Next
-        cbo_userlayer.SelectedIndex = 0
+        If cbo_userlayer.Items.Count > 0 Then cbo_userlayer.SelectedIndex = 0
     End Sub
 
     Public Sub draw_thru_hole_pin_clearances_for_wave_solder()

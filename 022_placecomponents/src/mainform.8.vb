@@ -187,17 +187,16 @@ Partial Public Class MainForm
                                             comp1.Move(comp_x2, comp_y2, PcbDocument.CurrentUnit)
                                             comp2.Move(comp_x1, comp_y1, PcbDocument.CurrentUnit)
 
-                                            'swap pin co-ords
-                                            pt3 = pt1
-                                            pt1 = pt2
-                                            pt2 = pt3
-
-                                            'save pin co-ords with key of net name
-                                            pin_locs1(pin1.Net.Name) = pt1
-                                            pin_locs1(pin2.Net.Name) = pt2
+                                            're-read the moved pins' co-ords, saved with key of net name
+                                            For Each pin3 As Pin In pin_locs1_pins
+                                                pin_locs1(pin3.Net.Name) = New Point2D(pin3.PositionX(EPcbUnit.epcbUnitCurrent), pin3.PositionY(EPcbUnit.epcbUnitCurrent))
+                                            Next
 
                                             'commit works
                                             PcbDocument.TransactionEnd(True)
+                                            ' A swap that leaves the two lines crossing (always so for two pins on one component)
+                                            ' would be found and made again, so it ends the ordering as a locked part does.
+                                            If line_intersection_with_line(get_line_From_fromto_and_pin_locs(net1.Name, pin_locs1, pin_locs2), get_line_From_fromto_and_pin_locs(net2.Name, pin_locs1, pin_locs2)).status = 1 Then Exit Do
                                         Else
                                             Exit Do
                                         End If

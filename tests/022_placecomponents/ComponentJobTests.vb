@@ -138,6 +138,20 @@ Public Class NetConnectionJobTests
     End Sub
 
     <Fact>
+    Public Sub PinsAtOtherOffsetsAreTestedWhereTheSwapPutThem()
+        Dim doc = Design()
+        ' Swapping R1 and R2 puts pin A at 140 and B at -40 (not at 60 and 40), so A's line then
+        ' crosses C's (from 100) and R1 must swap with R3 too.
+        Dim r1 = Comp(doc, "R1", 0, 0), r2 = Comp(doc, "R2", 100, 0), r3 = Comp(doc, "R3", 50, 0), u1 = Comp(doc, "U1", 100, 1000)
+        Pin(doc, r1, "1", 40, 0, "A").Selected = True : Pin(doc, r2, "2", -40, 0, "B").Selected = True : Pin(doc, r3, "1", 50, 0, "C").Selected = True
+        Dim ends = {Pin(doc, u1, "1", 0, 0, "A"), Pin(doc, u1, "2", -100, 0, "B"), Pin(doc, u1, "3", 100, 0, "C")}
+        Click("cmd_order_comps_by_fromtos_Click", New Action(Sub()
+                                                                 For Each p In ends : p.Selected = True : Next
+                                                             End Sub))
+        Assert.Equal({50.0, 0.0, 100.0}, {r1.X, r2.X, r3.X})
+    End Sub
+
+    <Fact>
     Public Sub ALockedPartEndsTheOrderingWithoutMoving()
         Dim doc = Design()
         Dim r1 = Comp(doc, "R1", 0, 0), r2 = Comp(doc, "R2", 100, 0), u1 = Comp(doc, "U1", 50, 1000)

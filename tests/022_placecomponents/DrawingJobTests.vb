@@ -26,6 +26,13 @@ Public Class DrawingJobTests
     End Sub
 
     <Fact>
+    Public Sub ADesignWithoutUserLayersLoadsAnEmptyLayerList()
+        Design()
+        Form().load_userlayers()
+        Assert.Empty(Form().cbo_userlayer.Items)
+    End Sub
+
+    <Fact>
     Public Sub ProfileHeightsInAMicronDesignAreInMicrons()
         Dim doc = Design()
         doc.CurrentUnit = EPcbUnit.epcbUnitUM
