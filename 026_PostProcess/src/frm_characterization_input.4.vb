@@ -5,7 +5,7 @@ Partial Public Class frm_characterization_input
     Inherits System.Windows.Forms.Form
 
     Public Sub process_characterization_file()
-        Dim worddoc As New Word.Document
+        Dim worddoc As Word.Document
         Dim wordapp As New Word.Application
         Dim doc_file As String
         Dim pdf_file As String

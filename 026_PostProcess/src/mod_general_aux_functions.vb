@@ -1040,7 +1040,7 @@ Public Module mod_general_aux_functions
         'This routine converts a WORD file to a PDF
         '==========================================================================================
         create_verify_directories()
-        Dim oDoc As New Word.Document
+        Dim oDoc As Word.Document
         Dim oWord As New Word.Application
         Dim doc_path As String = design_info_data.Item("pcb_dir") + "_" + design_info_data.Item("pcb_dir_rev") + "_PCB_CHARACTERIZATION.doc"
         doc_path = fab_dir_path + doc_path

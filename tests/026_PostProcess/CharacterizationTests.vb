@@ -1,4 +1,5 @@
 Imports MGCPCB
+Imports Microsoft.Office.Interop
 Imports Post_Process
 
 ' The quote sheet's jobs, run on the form without its Load: Load reconnects to the CAD program in its
@@ -20,9 +21,13 @@ Public Class CharacterizationTests
         IO.File.WriteAllText(fab_dir_path & "123_A_PCB_CHARACTERIZATION.doc", "")
         Box("txt_designer").Text = "Ann Lee"
         Box("txt_fab_dir").Text = "123"
+        Dim open = Word.Document.OpenDocuments.Count
         Using New Dialogs()
             Sheet().Cmd_process_form_to_documentClick(Nothing, EventArgs.Empty)
+            Word2PDF(Nothing, Nothing)
         End Using
+        ' Neither the sheet nor Word2PDF leaves a Word document open.
+        Assert.Equal(open, Word.Document.OpenDocuments.Count)
         For Each ext In {"doc", "pdf"}
             Dim lines = IO.File.ReadAllLines(fab_dir_path & "123_A_PCB_CHARACTERIZATION." & ext)
             Assert.Contains("designer" & vbTab & "Ann Lee", lines)

@@ -7,6 +7,9 @@ Namespace Microsoft.Office.Interop.Word
         Public ReadOnly Property Documents As New Documents()
 
         Public Overrides Sub Quit()
+            For Each d As Document In Documents
+                Document.OpenDocuments.Remove(d)
+            Next
             Documents.Clear()
         End Sub
         Private sel As Selection

@@ -5,6 +5,12 @@ Namespace Microsoft.Office.Interop.Word
         Inherits _Document
         Public ReadOnly Property Bookmarks As New Bookmarks()
         Public Property FullName As String = ""
+        ' Every document made (New, or an application's Open/Add) and not yet closed or quit.
+        Public Shared ReadOnly Property OpenDocuments As New List(Of Document)
+
+        Public Sub New()
+            OpenDocuments.Add(Me)
+        End Sub
 
         Friend Sub Load(ByVal file As String)
             FullName = file
@@ -20,6 +26,7 @@ Namespace Microsoft.Office.Interop.Word
         End Sub
 
         Public Overrides Sub Close()
+            OpenDocuments.Remove(Me)
         End Sub
         ' Saves in the given format (the stand-in writes the same bookmark lines).
         Public Sub SaveAs2(Optional ByVal FileName As Object = Nothing, Optional ByVal FileFormat As Object = Nothing)
