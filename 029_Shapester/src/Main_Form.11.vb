@@ -252,6 +252,7 @@ Partial Public Class Main_Form
         For Each shp_to_trim In pshps
             Exit For
         Next
+        If shp_to_trim Is Nothing Then MsgBox("No plane shape was selected to be trimmed. Please select one then try again.") : Exit Sub
         ' Clearing the selection keeps the first shape out of the tool selection made next.
         pshps.Selected = False
         MsgBox("Select the plane shape TO BE USED AS A TRIM TOOL then press OK")
@@ -259,6 +260,7 @@ Partial Public Class Main_Form
         For Each tool_shp In pshps
             Exit For
         Next
+        If tool_shp Is Nothing Then MsgBox("No plane shape was selected as the trim tool. Please select one then try again.") : Exit Sub
         pshps.Selected = False
 
         mskeng.Masks.Delete()
@@ -320,12 +322,14 @@ Partial Public Class Main_Form
         For Each shp_to_trim In pshps
             Exit For
         Next
+        If shp_to_trim Is Nothing Then MsgBox("No plane shape was selected to be trimmed. Please select one then try again.") : Exit Sub
         pshps.Selected = False
         MsgBox("Select the plane shape TO BE USED AS A TRIM TOOL then press OK")
         pshps = doc.PlaneShapes(MGCPCB.EPcbSelectionType.epcbSelectSelected)
         For Each tool_shp In pshps
             Exit For
         Next
+        If tool_shp Is Nothing Then MsgBox("No plane shape was selected as the trim tool. Please select one then try again.") : Exit Sub
         pshps.Selected = False
 
         mskeng.Masks.Delete()
@@ -373,13 +377,14 @@ Partial Public Class Main_Form
             Try
                 ' Each piece is placed in its own DRC transaction. A piece is skipped when
                 ' TransactionStart returns False, and an exception ends the transaction with
-                ' False.
+                ' False and is reported.
                 If doc.TransactionStart(MGCPCB.EPcbDRCMode.epcbDRCModeDRC) = True Then
                     shp_to_trim = doc.PutPlaneShape(layerNum, n, ptsarr, netofPlane2, pshpRouteObstruct, pshphatchpattern, pshphatchwidth, pshphatchdistance, Nothing, doc.CurrentUnit)
                     doc.TransactionEnd(True)
                 End If
             Catch ex As Exception
                 doc.TransactionEnd(False)
+                MsgBox("A trimmed piece could not be placed: " & ex.Message)
             End Try
         Next
         msk_to_trim = Nothing

@@ -163,7 +163,7 @@ Partial Public Class Main_Form
 
         Catch ex As Exception
             ClearMotionGraphics0()
-
+            GoTo skip_transaction
         End Try
         Dim num_points As Integer
         ' If new_pointsarray was never allocated, UBound throws and no edit is attempted.
@@ -791,9 +791,10 @@ skip_transaction:
 
         lbl_status.Text = "Changing diameter of Userlayer circles . . ."
 
-        ' InputBox returns a String, converted implicitly. A blank or non-numeric answer throws
-        ' here.
-        Dim dia As Double = InputBox("What diameter do you want the circles to be?")
+        ' InputBox returns a String. A blank (Cancel) or non-numeric answer changes nothing.
+        Dim answer As String = InputBox("What diameter do you want the circles to be?")
+        If Not IsNumeric(answer) Then Exit Sub
+        Dim dia As Double = answer
 
 
         Dim ulgfxs As UserLayerGfxs

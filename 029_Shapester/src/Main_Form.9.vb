@@ -154,7 +154,6 @@ Partial Public Class Main_Form
         Dim x, y As Double
         Dim theNet As Net = Nothing
         Dim ca As ConductiveArea
-        Dim crs As ConductiveAreas
         Dim plane_clearance As Double
         Dim userlayer_list_of_objects As New List(Of Object)
         Dim close_objects_list_of_objects As New List(Of String)
@@ -234,6 +233,7 @@ Partial Public Class Main_Form
 
         'Add the userlayer polygon to the open msk object
         For Each ulgfx In ulgfxs
+            Dim new_cas As New List(Of ConductiveArea)
 
             ul = ulgfx.UserLayer
             geo = ulgfx.Geometry
@@ -287,6 +287,7 @@ Partial Public Class Main_Form
                         'Create the conductive shape and put in the document
                         If doc.TransactionStart() Then
                             ca = doc.PutConductiveArea(layer, theNet, num_points, coords)
+                            new_cas.Add(ca)
                             doc.TransactionEnd(True)
                         End If
 
@@ -303,11 +304,9 @@ Partial Public Class Main_Form
             'Cleanup any open objects in the sutract mask
             For Each CurrentShape In msk_cls.Shapes
 
-                ' The cutout is applied to every conductive area of this net on the layer,
-                ' including ones that existed before this command ran.
-                crs = theNet.ConductiveAreas(EPcbSelectionType.epcbSelectAll, layer)
-
-                For Each ca In crs
+                ' The cutout is applied to the conductive areas created here, not to other
+                ' areas of this net on the layer.
+                For Each ca In new_cas
 
                     geo = ca.Geometry
 
@@ -328,11 +327,8 @@ Partial Public Class Main_Form
                 Next
             Next
 
-            ' Any conductive area of this net on this layer that does not enclose the pin origin
-            ' is deleted, not only pieces created here.
-            crs = theNet.ConductiveAreas(EPcbSelectionType.epcbSelectAll, layer)
-
-            For Each ca In crs
+            ' A conductive area created here that does not enclose the pin origin is deleted.
+            For Each ca In new_cas
 
                 geo = ca.Geometry
 
@@ -461,8 +457,9 @@ Partial Public Class Main_Form
 
                             ' Coordinates are read once before any corner changes, so every corner
                             ' is located by its original position. Only points whose third value
-                            ' is zero are processed.
-                            For i = 0 To UBound(coords, 2)
+                            ' is zero are processed, and the last point, which repeats the first,
+                            ' is left out.
+                            For i = 0 To UBound(coords, 2) - 1
                                 If coords(2, i) = 0 Then
                                     x = coords(0, i)
                                     y = coords(1, i)
@@ -507,7 +504,7 @@ Partial Public Class Main_Form
 
                             coords = geo.Points(EPcbUnit.epcbUnitCurrent)
 
-                            For i = 0 To UBound(coords, 2)
+                            For i = 0 To UBound(coords, 2) - 1
                                 If coords(2, i) = 0 Then
                                     x = coords(0, i)
                                     y = coords(1, i)

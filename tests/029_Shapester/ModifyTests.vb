@@ -50,6 +50,16 @@ Public Class ModifyTests
         Dim e = big.Geometry.Cutouts(1).Extrema
         Assert.Equal(35, e.MinX, 1) : Assert.Equal(65, e.MaxX, 1)
         Assert.Equal(0, tool.Geometry.Cutouts.Count)
+
+        ' OK with no plane to trim, then with no tool, ends the job with a message, in the older
+        ' routine too.
+        For Each run As Action In {Sub() d.Click("cmd_trim_plane_with_another_plane_Click"), AddressOf d.Form.trim_plane_with_another_plane_old}
+            d.Answer("") : d.AnswerAfter(Sub() tool.Selected = True) : run()
+            d.AnswerAfter(Sub() big.Selected = True) : run()
+        Next
+        Assert.Equal(4, Design.Shown.Where(Function(s) s.StartsWith("No plane shape was selected")).Count)
+        Assert.Equal(1, big.Geometry.Cutouts.Count)
+        Assert.Equal(2, d.Doc.PlaneShapes().Count)
     End Sub
 
     <Fact>
@@ -82,6 +92,12 @@ Public Class ModifyTests
         Dim pts = gfx(1).Geometry.PointsArray(EPcbUnit.epcbUnitCurrent)
         Assert.Equal({pts(0, 0), pts(1, 0)}, {pts(0, 2), pts(1, 2)})
         Assert.Same(ul, gfx(1).UserLayer)
+
+        ' A blank answer (or Cancel) leaves the circle as it was.
+        gfx(1).Selected = True
+        d.Answer("")
+        d.Click("cmd_set_diameter_of_userlayer_circles_Click")
+        Assert.Equal(15, d.Doc.UserLayerGfxs()(1).Geometry.CircleR, 3)
     End Sub
 End Class
 

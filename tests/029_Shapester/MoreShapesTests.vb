@@ -53,6 +53,12 @@ Public Class MoreShapesTests
         ' The VCC pad (65..75) grown by the 5 clearance is cut out.
         Dim hole = areas(1).Geometry.Cutouts(1).Extrema
         Assert.Equal(60, hole.MinX, 1) : Assert.Equal(80, hole.MaxX, 1)
+
+        ' A GND area already on the layer away from the pin is neither cut nor deleted.
+        Dim other = d.Doc.PutConductiveArea(1, d.Net("GND"), 5, Design.Rect(200, 0, 300, 100))
+        d.Click("cmd_make_conductive_shape_from_polygon_Click_1")
+        Assert.Contains(other, d.Doc.ConductiveAreas().Cast(Of ConductiveArea)())
+        Assert.Equal(0, other.Geometry.Cutouts.Count)
     End Sub
 
     <Fact>
@@ -97,6 +103,20 @@ Public Class MoreShapesTests
         Assert.True(search.Join(5000), "chamfer corner on a circle did not end")
         Assert.Equal(4, UBound(d.Doc.UserLayerGfxs()(2).Geometry.PointsArray(EPcbUnit.epcbUnitCurrent), 2))
         Assert.Null(Automation_Module.app.Gui.ActiveCommand)
+
+        ' The end of an open line has no next edge: the line is kept as it was.
+        Dim line = New Object(,) {{500.0, 600.0, 600.0}, {0.0, 0.0, 100.0}, {0.0, 0.0, 0.0}}
+        d.Doc.PutUserLayerGfx(d.Doc.UserLayerGfxs()(1).UserLayer, 0, 3, line, False)
+        d.Click("cmd_chamfer_corner_Click")
+        Automation_Module.app.Gui.ActiveCommand.MouseClick(600, 99)
+        Assert.Equal(line, d.Doc.UserLayerGfxs()(3).Geometry.PointsArray(EPcbUnit.epcbUnitCurrent))
+
+        ' The entire shape cuts each corner once: the closing point repeats the first corner.
+        d.Doc.PutUserLayerGfx(d.Doc.UserLayerGfxs()(1).UserLayer, 0, 5, Design.Rect(700, 0, 800, 50), False)
+        d.Ctl(Of CheckBox)("chk_do_entire_shape").Checked = True
+        d.Click("cmd_chamfer_corner_Click")
+        Automation_Module.app.Gui.ActiveCommand.MouseClick(799, 49)
+        Assert.Equal(5000 - 4 * 50, d.Area(d.Doc.UserLayerGfxs()(4).Geometry.PointsArray(EPcbUnit.epcbUnitCurrent)), 3)
     End Sub
 
     <Fact>
