@@ -75,13 +75,7 @@ Public Class MoreShapesTests
         ' The 10 x 10 corner triangle is gone.
         Assert.Equal(5000 - 50, d.Area(pts), 3)
 
-        ' A trace obstruct has no replacement to put, so it is kept as it was.
-        Dim ob = d.Doc.PutObstruct(1, 0, 5, Design.Rect(200, 0, 300, 50), EPcbObstructType.epcbObstructTrace)
-        ob.Type2 = EPcbConductorLayerGfxType.epcbGfxTraceKeepOut
-        d.Click("cmd_chamfer_corner_Click")
-        Automation_Module.app.Gui.ActiveCommand.MouseClick(299, 49)
-        Assert.Equal(1, d.Doc.Obstructs().Count)
-        Assert.Equal(4, UBound(d.Doc.Obstructs()(1).Geometry.PointsArray(EPcbUnit.epcbUnitCurrent), 2))
+        TraceObstructIsKept(d, "cmd_chamfer_corner_Click")
 
         ' A zero distance changes nothing but still ends the command and clears the marker.
         d.Ctl(Of TextBox)("txt_chamfer_distance").Text = "0"
@@ -227,13 +221,7 @@ Public Class MoreShapesTests
         Assert.Equal(2, arcs.Count)
         Assert.Contains(arcs, Function(i) Math.Abs(CDbl(pts(0, i)) - 10) < 0.001 AndAlso Math.Abs(CDbl(pts(1, i)) - 10) < 0.001)
 
-        ' A trace obstruct has no replacement to put, so it is kept as it was.
-        Dim ob = d.Doc.PutObstruct(1, 0, 5, Design.Rect(200, 0, 300, 50), EPcbObstructType.epcbObstructTrace)
-        ob.Type2 = EPcbConductorLayerGfxType.epcbGfxTraceKeepOut
-        d.Click("cmd_round_corner_Click")
-        Automation_Module.app.Gui.ActiveCommand.MouseClick(299, 49)
-        Assert.Equal(1, d.Doc.Obstructs().Count)
-        Assert.Equal(4, UBound(d.Doc.Obstructs()(1).Geometry.PointsArray(EPcbUnit.epcbUnitCurrent), 2))
+        TraceObstructIsKept(d, "cmd_round_corner_Click")
 
         ' A zero radius changes nothing but still ends the command and clears the marker.
         d.Ctl(Of TextBox)("txt_chamfer_distance").Text = "0"
@@ -279,5 +267,15 @@ Public Class MoreShapesTests
         view.MotionGfxPutPointsArray(Design.Rect(0, 0, 1, 1), , 7)
         d.Click("Button1_Click")
         Assert.Equal({7}, view.MotionGfx.Select(Function(g) g.Key).ToArray())
+    End Sub
+
+    ' A trace obstruct has no replacement to put, so the corner command keeps it as it was.
+    Private Shared Sub TraceObstructIsKept(d As Design, command As String)
+        Dim ob = d.Doc.PutObstruct(1, 0, 5, Design.Rect(200, 0, 300, 50), EPcbObstructType.epcbObstructTrace)
+        ob.Type2 = EPcbConductorLayerGfxType.epcbGfxTraceKeepOut
+        d.Click(command)
+        Automation_Module.app.Gui.ActiveCommand.MouseClick(299, 49)
+        Assert.Equal(1, d.Doc.Obstructs().Count)
+        Assert.Equal(4, UBound(d.Doc.Obstructs()(1).Geometry.PointsArray(EPcbUnit.epcbUnitCurrent), 2))
     End Sub
 End Class
